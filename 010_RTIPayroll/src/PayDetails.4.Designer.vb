@@ -1,0 +1,51 @@
+Partial Class PayDetails
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ESEnroleDate As System.Windows.Forms.TextBox
+    Friend WithEvents optESIn As System.Windows.Forms.RadioButton
+    Friend WithEvents btnAutoEnrole As System.Windows.Forms.Button
+    Friend WithEvents PCDatePaid As System.Windows.Forms.TextBox
+    Friend WithEvents PCEmperPenConts As System.Windows.Forms.TextBox
+    Friend WithEvents PCEmpeePenConts As System.Windows.Forms.TextBox
+    Friend WithEvents PCGrossQualEarn As System.Windows.Forms.TextBox
+    Friend WithEvents Label50 As System.Windows.Forms.Label
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents Label46 As System.Windows.Forms.Label
+    Friend WithEvents pnlPD2 As System.Windows.Forms.Panel
+    Friend WithEvents DEAAmt As System.Windows.Forms.TextBox
+    Friend WithEvents Label51 As System.Windows.Forms.Label
+    Friend WithEvents pnlAE As System.Windows.Forms.Panel
+    Friend WithEvents pnlAE2 As System.Windows.Forms.Panel
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents optCBBasicEmp As System.Windows.Forms.RadioButton
+    Friend WithEvents optCBAllEmp As System.Windows.Forms.RadioButton
+    Friend WithEvents optCBFixedEmp As System.Windows.Forms.RadioButton
+    Friend WithEvents optCBNAEmp As System.Windows.Forms.RadioButton
+    Friend WithEvents optCBQualEmp As System.Windows.Forms.RadioButton
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents CBEmployerAmt As System.Windows.Forms.TextBox
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents Label44 As System.Windows.Forms.Label
+    Friend WithEvents CBEmployerPC As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label45 As System.Windows.Forms.Label
+    Friend WithEvents CBEmployeeAmt As System.Windows.Forms.TextBox
+    Friend WithEvents optCBBasic As System.Windows.Forms.RadioButton
+    Friend WithEvents optCBAll As System.Windows.Forms.RadioButton
+    Friend WithEvents optCBFixed As System.Windows.Forms.RadioButton
+    Friend WithEvents Label53 As System.Windows.Forms.Label
+    Friend WithEvents Label54 As System.Windows.Forms.Label
+    Friend WithEvents CBEmployeePC As System.Windows.Forms.TextBox
+    Friend WithEvents optCBNA As System.Windows.Forms.RadioButton
+    Friend WithEvents optCBQual As System.Windows.Forms.RadioButton
+    Friend WithEvents Bonus As System.Windows.Forms.TextBox
+    Friend WithEvents Label56 As System.Windows.Forms.Label
+    Friend WithEvents Overtime As System.Windows.Forms.TextBox
+    Friend WithEvents Label55 As System.Windows.Forms.Label
+    Friend WithEvents BasicPay As System.Windows.Forms.TextBox
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents pnlP As System.Windows.Forms.Panel
+    Friend WithEvents pnlP2 As System.Windows.Forms.Panel
+    Friend WithEvents pnlP3 As System.Windows.Forms.Panel
+End Class
