@@ -1,0 +1,101 @@
+Imports System.Net
+
+''' <summary>
+''' Submission history: the files in the Submission History folder (under the DOCS folder of the
+''' user settings, else AppDataPath\UserDocs), newest first. A file can be viewed, or sent again to
+''' the submission server; the reply is kept beside it as name_receipt.xml and filed through
+''' MoveReceipt.
+''' </summary>
+Public Class SubHist
+    Inherits Form
+
+    Public Delegate Sub PopulatePRCBDelegate(ByRef cb As ComboBox, ByRef AutoSel As Boolean)
+    Public Delegate Sub LoadPRDataForDPSDelegate(ByRef i As Integer, ByRef SN As String, ByRef SP As String, ByRef tr As String, ByRef HWM As Integer, ByRef Typ As String)
+    Public Delegate Sub MoveReceiptDelegate(ByVal Typ As String)
+    Public Delegate Function NextFileNameDelegate(ByVal Typ As String, ByVal PN As String, ByRef FN As String) As String
+    Public Delegate Sub ClearSubDelegate(ByVal RecID As String)
+    Public Delegate Function UpdStatsDelegate(ByVal CorrID As String, ByVal Status As String, ByVal ErrMsg As String) As Boolean
+
+    Public APP_REF, AppRef, AppDataPath, SubServer, SERVSTAT As String
+    Public ClearSubOnError As Boolean
+    Public PopulatePRCB As PopulatePRCBDelegate
+    Public LoadPRDataForDPS As LoadPRDataForDPSDelegate
+    Public MoveReceipt As MoveReceiptDelegate
+    Public NextFileName As NextFileNameDelegate
+    Public ClearSub As ClearSubDelegate
+    Public UpdStats As UpdStatsDelegate
+
+    Friend WithEvents cbPayroll As New ComboBox With {.Dock = DockStyle.Top, .DropDownStyle = ComboBoxStyle.DropDownList}
+    Friend WithEvents lvSubs As New ListView With {.Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True, .MultiSelect = False}
+    Friend WithEvents btnView As New Button With {.Text = "View", .Dock = DockStyle.Right}
+    Friend WithEvents btnResend As New Button With {.Text = "Resend", .Dock = DockStyle.Right}
+    Friend WithEvents btnClose As New Button With {.Text = "Close", .Dock = DockStyle.Right, .DialogResult = DialogResult.Cancel}
+
+    Public Sub New()
+        Text = "Submission History"
+        Width = 800
+        Height = 500
+        Dim Btns As New Panel With {.Dock = DockStyle.Bottom, .Height = 30}
+        Btns.Controls.AddRange({btnView, btnResend, btnClose})
+        lvSubs.Columns.Add("File", 360)
+        lvSubs.Columns.Add("Type", 80)
+        lvSubs.Columns.Add("Date", 140)
+        Controls.AddRange({lvSubs, cbPayroll, Btns})
+        CancelButton = btnClose
+    End Sub
+
+    Public ReadOnly Property SubHistFolder As String
+        Get
+            Dim Docs As String = ""
+            Try
+                Dim Doc As New XmlDocument
+                Doc.Load(Path.Combine(AppDataPath, "Settings", "xml", "UserSettings.xml"))
+                Dim Nd As XmlNode = Doc.SelectSingleNode("HSDRTI/Folders/DOCS")
+                If Nd IsNot Nothing Then Docs = Nd.InnerText
+            Catch ex As Exception
+            End Try
+            If Docs = "" Then Docs = Path.Combine(AppDataPath, "UserDocs")
+            Return Path.Combine(Docs, "Submission History")
+        End Get
+    End Property
+
+    Private Sub SubHist_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        If PopulatePRCB IsNot Nothing Then PopulatePRCB(cbPayroll, True)
+        RefreshList()
+    End Sub
+
+    Public Sub RefreshList()
+        lvSubs.Items.Clear()
+        If Not Directory.Exists(SubHistFolder) Then Exit Sub
+        For Each F As FileInfo In New DirectoryInfo(SubHistFolder).GetFiles("*.xml").OrderByDescending(Function(x) x.LastWriteTime)
+            Dim Li As ListViewItem = lvSubs.Items.Add(F.Name)
+            Li.SubItems.Add(F.Name.Split("-"c)(0))
+            Li.SubItems.Add(F.LastWriteTime.ToString("dd/MM/yyyy HH:mm"))
+            Li.Tag = F.FullName
+        Next
+    End Sub
+
+    Private Sub btnView_Click(sender As Object, e As EventArgs) Handles btnView.Click, lvSubs.DoubleClick
+        If lvSubs.SelectedItems.Count = 0 Then Exit Sub
+        VELROLIXXmlViewer.HSDXMLViewer.ShowXML({CStr(lvSubs.SelectedItems(0).Tag)}, True)
+    End Sub
+
+    Private Sub btnResend_Click(sender As Object, e As EventArgs) Handles btnResend.Click
+        If lvSubs.SelectedItems.Count = 0 Then Exit Sub
+        Dim F As String = CStr(lvSubs.SelectedItems(0).Tag)
+        Dim Typ As String = lvSubs.SelectedItems(0).SubItems(1).Text
+        Try
+            Using WC As New WebClient
+                WC.Headers(HttpRequestHeader.ContentType) = "text/xml"
+                File.WriteAllText(Path.Combine(Path.GetDirectoryName(F), Path.GetFileNameWithoutExtension(F) & "_receipt.xml"),
+                                  WC.UploadString(SubServer, "POST", File.ReadAllText(F)))
+            End Using
+            If MoveReceipt IsNot Nothing Then MoveReceipt(Typ)
+            MsgBox("The submission was sent again and its receipt filed.", MsgBoxStyle.Information, Text)
+        Catch ex As Exception
+            If UpdStats IsNot Nothing Then UpdStats("", "ERROR", ex.Message)
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, Text)
+        End Try
+        RefreshList()
+    End Sub
+End Class
