@@ -6,15 +6,15 @@ Public Class EmailSetup
         Dim enc As New SettingEnc
         enc.Init()
 
-        If My.Settings.UseSMTPToSendEmail Then
+        If Properties.UseSMTPToSendEmail Then
             optSMTP.Checked = True
-            Username.Text = enc.Decrypt(My.Settings.SMTPUser)
-            Password.Text = enc.Decrypt(My.Settings.SMTPPassword)
-            Server.Text = enc.Decrypt(My.Settings.SMTPServer)
-            Port.Text = enc.Decrypt(My.Settings.SMTPPort)
-            sndrAddress.Text = enc.Decrypt(My.Settings.SenderAddress)
+            Username.Text = enc.Decrypt(Properties.SMTPUser)
+            Password.Text = enc.Decrypt(Properties.SMTPPassword)
+            Server.Text = enc.Decrypt(Properties.SMTPServer)
+            Port.Text = enc.Decrypt(Properties.SMTPPort)
+            sndrAddress.Text = enc.Decrypt(Properties.SenderAddress)
         Else
-            If My.Settings.UseOutlookToSendEmail Then
+            If Properties.UseOutlookToSendEmail Then
                 optOutlook.Checked = True
                 Username.Text = ""
                 Password.Text = ""
@@ -124,15 +124,15 @@ Public Class EmailSetup
 
                 ' MAPI has no setting of its own; it is the case where both flags are False.
                 If optSMTP.Checked <> optSMTP.Tag Or optOutlook.Checked <> optOutlook.Tag Then
-                    My.Settings.UseSMTPToSendEmail = optSMTP.Checked
-                    My.Settings.UseOutlookToSendEmail = optOutlook.Checked
+                    Properties.UseSMTPToSendEmail = optSMTP.Checked
+                    Properties.UseOutlookToSendEmail = optOutlook.Checked
                 End If
-                If Username.Text <> Username.Tag Then My.Settings.SMTPUser = enc.Encrypt(Username.Text)
-                If Password.Text <> Password.Tag Then My.Settings.SMTPPassword = enc.Encrypt(Password.Text)
-                If Server.Text <> Server.Tag Then My.Settings.SMTPServer = enc.Encrypt(Server.Text)
+                If Username.Text <> Username.Tag Then Properties.SMTPUser = enc.Encrypt(Username.Text)
+                If Password.Text <> Password.Tag Then Properties.SMTPPassword = enc.Encrypt(Password.Text)
+                If Server.Text <> Server.Tag Then Properties.SMTPServer = enc.Encrypt(Server.Text)
                 ' The port is stored as encrypted text, not as a number.
-                If Port.Text <> Port.Tag Then My.Settings.SMTPPort = enc.Encrypt(Port.Text)
-                If sndrAddress.Text <> sndrAddress.Tag Then My.Settings.SenderAddress = enc.Encrypt(sndrAddress.Text)
+                If Port.Text <> Port.Tag Then Properties.SMTPPort = enc.Encrypt(Port.Text)
+                If sndrAddress.Text <> sndrAddress.Tag Then Properties.SenderAddress = enc.Encrypt(sndrAddress.Text)
 
             End If
 

@@ -65,7 +65,7 @@ Public Class Encryptor
         End Function
     End Class
     Protected EncryptorObject As Encryption
-    Public Sub New(ByVal Pwd As String)
+    Public Sub New(Optional ByVal Pwd As String = "")
         EncryptorObject = New Encryption(Pwd)
     End Sub
 
