@@ -54,6 +54,12 @@ Friend Class cTaxRates
         End Get
     End Property
     ''' <summary>
+    ''' True when a rate set for the region is in force on Dt.
+    ''' </summary>
+    Public Function HasRates(ByVal Dt As Date, ByVal Reg As Region) As Boolean
+        Return Rates(Dt, Reg).Count > 0
+    End Function
+    ''' <summary>
     ''' If no band with code C is in force, the returned band has a blank code and zero rate and
     ''' threshold.
     ''' </summary>
