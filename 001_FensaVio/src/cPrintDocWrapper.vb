@@ -779,7 +779,7 @@ Public Class cPrintDocWrapper
         If DI.Font.Italic Then FS = "italic"
         If DI.Font.Bold Then FW = "bold"
 
-        Dim SB As New Text.StringBuilder
+        Dim SB As New System.Text.StringBuilder
         If VCentered Then
             SB.AppendFormat("vertical-align: middle;")
         End If

@@ -136,12 +136,12 @@ Partial Public Class Template
         End Get
     End Property
 
-    Default Public ReadOnly Property PageDataItem(ByVal PG As Integer) As TemplateDataItem()
+    Default Public ReadOnly Property Item(ByVal PG As Integer) As TemplateDataItem()
         Get
             Dim Pf As New Pagefinder(PG)
             ' Array.FindAll throws ArgumentNullException when DataItem is Nothing, so page
             ' lookups need at least one item to have been added.
-            PageDataItem = Array.FindAll(DataItem, AddressOf Pf.Find)
+            Item = Array.FindAll(DataItem, AddressOf Pf.Find)
         End Get
     End Property
     Public ReadOnly Property SpecPageDataItem(ByVal PG As Integer) As TemplateDataItem()
