@@ -34,6 +34,7 @@ Public Class cNESTSubmit
     End Function
 
     Private Shared Function URL(ByVal Server As String, ByVal Service As String) As String
+        If Service.Contains("://") Then Return Service
         If Server.EndsWith("/") Or Service.StartsWith("/") Or Service = "" Then Return Server & Service
         Return Server & "/" & Service
     End Function
