@@ -207,7 +207,7 @@ Partial Public Class DataConnection
 
                 If prID > 0 Then
                     ' Get records from the employee table for the given company and payroll
-                    DR = get_PayslipRecs(Connect, prID)
+                    DR = PayslipRecs(Connect, prID)
                     Dim ix As Integer = -1 ' This variable is to hold the index value of the pay slip array
                     Do While DR.Read()
                         ix += 1 ' Increment the pay slip array index variable  
@@ -267,7 +267,7 @@ Partial Public Class DataConnection
 
                 If ppID > 0 Then
                     ' Get the payment record
-                    DR = get_PayslipRec(Connect, ppID)
+                    DR = PayslipRec(Connect, ppID)
                     If DR.Read Then
                         Pslip = GetPaySlips(ConX, DR, empID)
                     End If
@@ -319,7 +319,7 @@ Partial Public Class DataConnection
                 ' Get the payment record of each given ID
                 Dim ix As Integer = -1 ' This variable is to hold the index value of the pay slip array
                 For n = 0 To UBound(etID)
-                    DR = get_PayslipRec(Connect, etID(n))
+                    DR = PayslipRec(Connect, etID(n))
                     If DR.Read Then
                         ix += 1 ' Increment the pay slip array index variable  
                         ReDim Preserve Pslips(ix)
@@ -464,7 +464,7 @@ Partial Public Class DataConnection
                                  GetText(DR, "Fore1"),
                                  GetText(DR, "Fore2"),
                                  GetText(DR, "Initials"),
-                                 GetText(DR, "Sur"))
+                                 GetText(DR, "Sur"), True)
 
         ' Find the employee's final net pay amount for the payroll and  pay frequency
         PSI.NetPay = CDecS(GetPay(DR))

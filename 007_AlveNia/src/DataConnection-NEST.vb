@@ -112,7 +112,7 @@ Partial Public Class DataConnection
             ' empty.
             lv.Items.Clear()
             If cn Is Nothing Then Exit Sub
-            oRec = get_NESTEmployerList(cn, OrgName, EmpRef)
+            oRec = NESTEmployerList(cn, OrgName, EmpRef)
             ' A closed reader means there is nothing to show; the list stays empty.
             If oRec.IsClosed = False Then
                 Dim itemsToBeAdded As New List(Of ListViewItem)
@@ -149,7 +149,7 @@ Partial Public Class DataConnection
             cn = Connection
             Lst.Items.Clear()
             If cn Is Nothing Then Exit Sub
-            oRec = get_NESTEmployerListPR(cn, OrgName, EmpRef)
+            oRec = NESTEmployerListPR(cn, OrgName, EmpRef)
             If oRec.IsClosed = False Then
                 Dim sPayrollID As String
                 Do While oRec.Read
@@ -187,7 +187,7 @@ Partial Public Class DataConnection
             cn = Connection
             If cn IsNot Nothing Then
 
-                oRec = get_NESTEmployerListPR(cn, "", "")
+                oRec = NESTEmployerListPR(cn, "", "")
                 If oRec.IsClosed = False Then
                     While oRec.Read
                         Dim empid As Long = CLongS(GetTextTest(oRec, "NESTEmployerID")),
@@ -227,7 +227,7 @@ Partial Public Class DataConnection
             If cn IsNot Nothing Then
                 ' An ID of zero or less skips the lookup and yields a new, initialised employer.
                 If empID > 0 Then
-                    oRec = get_NestEmployerRec(cn, empID)
+                    oRec = NestEmployerRec(cn, empID)
                     If oRec.Read Then
                         NestEmp.NESTEmployerID = GetTextTest(oRec, "NESTEmployerID")
                         NestEmp.NESTEmployerReferenceNumber = GetTextTest(oRec, "NESTEmployerReferenceNumber")
@@ -345,7 +345,7 @@ Partial Public Class DataConnection
             cn = Connection
             If cn IsNot Nothing Then
                 If pID > 0 Then
-                    oRec = get_AutoEnrolementRec(cn, pID)
+                    oRec = AutoEnrolementRec(cn, pID)
                     If oRec.Read Then
                         AE.ProviderName = GetTextTest(oRec, "ProviderName")
                         AE.ProviderType = GetTextTest(oRec, "ProviderType")
@@ -379,7 +379,7 @@ Partial Public Class DataConnection
 
                 ' Whether a row exists for this payroll decides insert or update; a non-numeric
                 ' PayrollID makes CLng throw, and the message is shown.
-                Dim CanInsert As Boolean = Not get_HasAutoEnrolementRec(cn, CLng(AE.PayrollID))
+                Dim CanInsert As Boolean = Not HasAutoEnrolementRec(cn, CLng(AE.PayrollID))
 
                 Dim M As New SQLBuilder
                 M.TableName = "AutoEnrolment"

@@ -135,7 +135,7 @@ Lab1:
         ' A new submission always starts unsubmitted. NESTSetSubmitted later sets the flag to 1.
         lastCmd.Parameters.AddWithValue("IsSubmitted", 0)
         lastCmd.ExecuteNonQuery()
-        CreateNESTSubmissionRec = LastID(NESTCon)
+        CreateNESTSubmissionRec = IDENTITY(NESTCon)
     End Function
     Public Function AddNESTSubmissionRec(subID As Long, Surname As String, NINO As String,
                                          PenEarn As Decimal, EmpCont As Decimal, MbrCont As Decimal, UniqueID As String) As Long
@@ -151,7 +151,7 @@ Lab1:
         lastCmd.Parameters.AddWithValue("MbrCont", MbrCont)
         lastCmd.Parameters.AddWithValue("UniqueID", UniqueID)
         lastCmd.ExecuteNonQuery()
-        AddNESTSubmissionRec = LastID(NESTCon)
+        AddNESTSubmissionRec = IDENTITY(NESTCon)
     End Function
     Public Sub NESTSetSubmitted(subID As Long)
         ' The key column is nsID. The parameter name subID has no effect because matching is by
@@ -265,7 +265,7 @@ Lab1:
                     If SB.IsInsert Then
                         ' The new ID is stored back on the record so a later save updates this row
                         ' instead of inserting another.
-                        NCS.nsID = CLongS(LastID(Con))
+                        NCS.nsID = CLongS(IDENTITY(Con))
                     End If
                 End If
                 NCS.SetOrigs()
@@ -311,7 +311,7 @@ Lab1:
                     Cmd.ExecuteNonQuery()
                     If SB.IsInsert Then
                         ' The new nrID is kept on the record so the next save becomes an update.
-                        NCS.nrID = CLongS(LastID(Con))
+                        NCS.nrID = CLongS(IDENTITY(Con))
                     End If
                 End If
                 NCS.SetOrigs()
@@ -358,7 +358,7 @@ Lab1:
                     If SB.IsInsert Then
                         ' The new ContSchedID is kept on the record so the next save becomes an
                         ' update.
-                        NCS.ID = CLongS(LastID(Con))
+                        NCS.ID = CLongS(IDENTITY(Con))
                     End If
                 End If
                 NCS.SetOrigs()

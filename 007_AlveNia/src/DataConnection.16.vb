@@ -32,14 +32,14 @@ Partial Public Class DataConnection
                     ' date can't be parsed, the current year is used.
                     If SD <= D.AddYears(-1) Then
                         ' last years data
-                        Result = get_AutoEnrolementPaymentRecs_Arc(db, pID, SD, ED)
+                        Result = AutoEnrolementPaymentRecs_Arc(db, pID, SD, ED)
                     Else
                         ' current years data
-                        Result = get_AutoEnrolementPaymentRecs(db, pID, SD, ED)
+                        Result = AutoEnrolementPaymentRecs(db, pID, SD, ED)
                     End If
                 Else
                     ' Current Yr
-                    Result = get_AutoEnrolementPaymentRecs(db, pID, SD, ED)
+                    Result = AutoEnrolementPaymentRecs(db, pID, SD, ED)
                 End If
 
                 Dim aep As AutoEnrolementPayment = Nothing
@@ -255,7 +255,7 @@ Partial Public Class DataConnection
             lv.Items.Clear()
 
             If Not db Is Nothing Then
-                Result = get_PaymentHistory(db, empID)
+                Result = PaymentHistory(db, empID)
                 If Not Result.IsClosed Then
                     ' Items are gathered first and added in one AddRange call.
                     Dim src As New List(Of ListViewItem)

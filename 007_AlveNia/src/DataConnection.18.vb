@@ -31,7 +31,7 @@ Partial Public Class DataConnection
 
                 If eID > 0 Then
 
-                    myReader = get_LastEmploymentRec(mySqlConnection, eID)
+                    myReader = LastEmploymentRec(mySqlConnection, eID)
 
                     ' Only the first row returned by get_LastEmploymentRec is used. Any further
                     ' rows are ignored.
@@ -140,7 +140,7 @@ Partial Public Class DataConnection
                                     ' paymentID above. The nested NI and statutory-payment queries
                                     ' run on connServer while myReader is still open on
                                     ' mySqlConnection.
-                                    myRead = get_NILnVForPayment(connServer, .ID)
+                                    myRead = NILnVForPayment(connServer, .ID)
 
                                     Dim nILnVCnt As Integer = 0
                                     ' nILnV stays Nothing when the payment has no NI letter rows,

@@ -29,7 +29,7 @@ Partial Public Class DataConnection
                 ' A zero or negative employee ID skips the query entirely and yields a blank
                 ' record.
                 If eID > 0 Then
-                    drGet = Me.get_LastSubEmploymentRec(conGet, eID, cetID)
+                    drGet = Me.LastSubEmploymentRec(conGet, eID, cetID)
                     ' Only the first row returned is used. Any further rows are ignored.
                     If drGet.Read = True Then
                         ' A row flagged as FPS-submitted or as refunded is not loaded, and the
@@ -118,7 +118,7 @@ Partial Public Class DataConnection
                             LastEmp.FTD_SNCPYTD = GetText(drGet, "FTD_SNCPYTD")
                             ' Keyed by the payment ID assigned above, so this must stay after
                             ' LastEmp.ID is set.
-                            nil_drGet = Me.get_NILnVForPayment(conSimple, LastEmp.ID)
+                            nil_drGet = Me.NILnVForPayment(conSimple, LastEmp.ID)
                             Dim iCnt As Integer = 0
                             ' Stays Nothing when the payment has no letter rows, so NILV is then
                             ' Nothing rather than an empty array.

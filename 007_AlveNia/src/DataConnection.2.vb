@@ -60,7 +60,7 @@ Partial Public Class DataConnection
             Dim Command As OleDbCommand = New OleDbCommand("UPDATE payrolls SET CurrTaxYrEndDate = ? WHERE (((payrolls.payrollID)=?));", DB)
             ' The date is written as the FormatXD string, the same form P32Rec uses to match
             ' TYStartDate.
-            Command.Parameters.AddWithValue("[TYSD]", GlobalProcs.FormatXD(value))
+            Command.Parameters.AddWithValue("[TYSD]", SolveTo.GlobalProcs.FormatXD(value))
             Command.Parameters.AddWithValue("[prID]", prID)
             Command.ExecuteNonQuery()
         End Set

@@ -235,7 +235,7 @@ Partial Public Class DataConnection
         Try
             Con = Connection
             If Not Con Is Nothing Then
-                ret = get_PrevDate(Con, pe, GlobalProcs.GetTaxYrStartDate(PD), PD, PP)
+                ret = PrevDate(Con, pe, SolveTo.GlobalProcs.GetTaxYrStartDate(PD), PD, PP)
                 If Not Con Is Nothing Then Con.Close()
             End If
         Catch ex As Exception
@@ -255,7 +255,7 @@ Partial Public Class DataConnection
         Try
             Con = Connection
             If Not Con Is Nothing Then
-                ret = get_HasPaymentsBeteewnDates(Con, EmpID, SD, ED)
+                ret = HasPaymentsBeteewnDates(Con, EmpID, SD, ED)
                 Con.Close()
             End If
         Catch ex As Exception
@@ -272,7 +272,7 @@ Partial Public Class DataConnection
         Try
             Con = Connection
             If Not Con Is Nothing Then
-                ret = get_HasPaymentforPayPeriod(Con, EmpID, No, Typ, PF)
+                ret = HasPaymentforPayPeriod(Con, EmpID, No, Typ, PF)
                 Con.Close()
             End If
         Catch ex As Exception
@@ -294,8 +294,8 @@ Partial Public Class DataConnection
         Try
             Con = Connection
             If Not Con Is Nothing Then
-                ct = get_NoPaymentforPayPeriod(Con, EmpID, No, Typ, PF)
-                ctR = get_NoRefundedPaymentforPayPeriod(Con, EmpID, No, Typ, PF)
+                ct = NoPaymentforPayPeriod(Con, EmpID, No, Typ, PF)
+                ctR = NoRefundedPaymentforPayPeriod(Con, EmpID, No, Typ, PF)
                 Con.Close()
             End If
         Catch ex As Exception
@@ -311,41 +311,41 @@ Partial Public Class DataConnection
     ''' </summary>
     Public Function GrossToDate(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
         ' This totals TaxablePay, not GrossPay. GrossPayTD is the one that totals GrossPay.
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "TaxablePay")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "TaxablePay")
     End Function
 
     Public Function GrossPayTD(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "GrossPay")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "GrossPay")
     End Function
 
     Public Function TaxToDate(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "TaxDeductedOrRefunded")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "TaxDeductedOrRefunded")
     End Function
 
     Public Function PGLToDate(prID As Long, empID As Long, Dt As Date, Con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(Con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "PostGradLoan")
+        Return TotalValueAmount(Con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "PostGradLoan")
     End Function
 
     Public Function SLToDate(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "StudentLoanRecovered")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "StudentLoanRecovered")
     End Function
 
     Public Function BTBPRToDate(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "BenefitsTaxedViaPayroll")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "BenefitsTaxedViaPayroll")
     End Function
 
     Public Function EPCPToDate(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "EmpeeContribnsPaid")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "EmpeeContribnsPaid")
     End Function
 
     Public Function EmpeeContribnsYTD(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
         ' This and the next method total NI columns through get_TotalNIValueAmount, not payment
         ' columns.
-        Return get_TotalNIValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "EmeConts")
+        Return TotalNIValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "EmeConts")
     End Function
 
     Public Function GrossEarningsForNICsYTD(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalNIValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "GrossForNI")
+        Return TotalNIValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "GrossForNI")
     End Function
 
     ''' <summary>
@@ -358,10 +358,10 @@ Partial Public Class DataConnection
         Try
             Con = Connection
             If Not Con Is Nothing Then
-                Gross = get__TotalNIValueAmountBetweenDates(Con, empID, Dt, Dt2, "GrossForNI")
+                Gross = _TotalNIValueAmountBetweenDates(Con, empID, Dt, Dt2, "GrossForNI")
                 ' The Arc query result is added to the main query result, so the total covers
                 ' both.
-                Gross += get__ArcTotalNIValueAmountBetweenDates(Con, empID, Dt, Dt2, "GrossForNI")
+                Gross += _ArcTotalNIValueAmountBetweenDates(Con, empID, Dt, Dt2, "GrossForNI")
                 Con.Close()
             End If
         Catch ex As Exception
@@ -372,43 +372,43 @@ Partial Public Class DataConnection
     End Function
 
     Public Function EPCNPToDate(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "EmpeeContribnsNotPaid")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "EmpeeContribnsNotPaid")
     End Function
 
     Public Function SSPToDate(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "SSPYTD")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "SSPYTD")
     End Function
 
     Public Function SAPToDate(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "SAPYTD")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "SAPYTD")
     End Function
 
     Public Function SMPToDate(prID As Long, empID As Long, Dt As Date, Con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(Con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "SMPYTD")
+        Return TotalValueAmount(Con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "SMPYTD")
     End Function
 
     Public Function ASPPToDate(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "ASPPYTD")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "ASPPYTD")
     End Function
 
     Public Function OSPPToDate(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "OSPPYTD")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "OSPPYTD")
     End Function
 
     Public Function ShPPToDate(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "ShPPYTD")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "ShPPYTD")
     End Function
 
     Public Function SPBPToDate(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "SPBPYTD")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "SPBPYTD")
     End Function
 
     Public Function SNCPToDate(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "SNCPYTD")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "SNCPYTD")
     End Function
 
     Public Function DRIncomeToDate(prID As Long, empID As Long, Dt As Date, con As OleDbConnection) As Decimal
-        Return get_TotalValueAmount(con, empID, GlobalProcs.GetTaxYrStartDate(Dt), "DRIncome")
+        Return TotalValueAmount(con, empID, SolveTo.GlobalProcs.GetTaxYrStartDate(Dt), "DRIncome")
     End Function
 
     ''' <summary>
@@ -420,7 +420,7 @@ Partial Public Class DataConnection
         Try
             Con = Connection
             If Not Con Is Nothing Then
-                ct = get_NoPaymentsNR(Con, pe, SD, ED)
+                ct = NoPaymentsNR(Con, pe, SD, ED)
                 If Not Con Is Nothing Then Con.Close()
             End If
         Catch ex As Exception
@@ -436,7 +436,7 @@ Partial Public Class DataConnection
             Con = Connection
             If Not Con Is Nothing Then
                 ' PN arrives as text and is converted with GlobalProcs.CIntS before the count.
-                ct = get_NoPaymentsNR(Con, pe, SD, ED, PF, PT, GlobalProcs.CIntS(PN))
+                ct = NoPaymentsNR(Con, pe, SD, ED, PF, PT, GlobalProcs.CIntS(PN))
                 If Not Con Is Nothing Then Con.Close()
             End If
         Catch ex As Exception
@@ -455,7 +455,7 @@ Partial Public Class DataConnection
         Try
             Con = Connection
             If Not Con Is Nothing Then
-                pCount = get_EmpNumberOfNonSubmittedRecords(Con, empID)
+                pCount = EmpNumberOfNonSubmittedRecords(Con, empID)
                 If Not Con Is Nothing Then Con.Close()
             End If
         Catch ex As Exception
@@ -471,7 +471,7 @@ Partial Public Class DataConnection
         Try
             Con = Connection
             If Not Con Is Nothing Then
-                pCount = get_EmpNumberOfNonSubmittedNonRefRecords(Con, empID)
+                pCount = EmpNumberOfNonSubmittedNonRefRecords(Con, empID)
                 If Not Con Is Nothing Then Con.Close()
             End If
         Catch ex As Exception
@@ -518,15 +518,15 @@ Partial Public Class DataConnection
                                                         GetText(rs, "ShPPYTD"))
                     ' MaxDate stays "" when no row is read. It is passed on to decide whether the
                     ' start date falls in the tax year.
-                    MaxDate = GlobalProcs.FormatXD(GetText(rs, "maxDate"))
+                    MaxDate = SolveTo.GlobalProcs.FormatXD(GetText(rs, "maxDate"))
                 End If
                 rs.Close()
-                rs = get_EmployeeRec(Con, eID)
+                rs = EmployeeRec(Con, eID)
                 If rs.Read Then
                     ' The P45 pay and tax from previous employment are added only when
                     ' get_IsStartDateInTaxYear accepts the start date, the latest payment date and
                     ' the P45 leaving date.
-                    If get_IsStartDateInTaxYear(GetDateString(rs, "StartDate"), MaxDate, GetDateString(rs, "P45LeavingDate")) Then
+                    If IsStartDateInTaxYear(GetDateString(rs, "StartDate"), MaxDate, GetDateString(rs, "P45LeavingDate")) Then
                         Dim P91 As String = GetText(rs, "P45DetailsTotalPay")
                         Dim P92 As String = GetText(rs, "P45DetailsTotalTax")
                         ret.AddP45Vals(P91, P92)

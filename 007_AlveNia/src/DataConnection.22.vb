@@ -33,7 +33,7 @@ Partial Public Class DataConnection
                 ' is zero or less, there is no upper date bound, so every payment dated on or
                 ' after the start date is read.
                 If pp > 0 Then
-                    PmtDate = get_PaymentDate(Conn, pp)
+                    PmtDate = PaymentDate(Conn, pp)
                     myCommand = New OleDbCommand("SELECT NILettersV.* " & _
                     "FROM payments INNER JOIN NILettersV ON payments.paymentID = NILettersV.paymentID " & _
                     "WHERE payments.employeeID=? AND Payments.PmtDate>=? AND Payments.PmtDate<=? AND Payments.PaymentID<>?;", Conn)
@@ -100,7 +100,7 @@ Partial Public Class DataConnection
             If Not Conn Is Nothing Then
                 Dim PmtDate As String = ""
                 If pp > 0 Then
-                    PmtDate = get_PaymentDate(Conn, pp)
+                    PmtDate = PaymentDate(Conn, pp)
                     myCommand = New OleDbCommand("SELECT NILettersV.* " & _
                     "FROM payments INNER JOIN NILettersV ON payments.paymentID = NILettersV.paymentID " & _
                     "WHERE payments.employeeID=? AND Payments.PmtDate>=? AND Payments.PmtDate<=? AND Payments.PaymentID<>?;", Conn)
@@ -157,7 +157,7 @@ Partial Public Class DataConnection
             If Not Conn Is Nothing Then
                 Dim PmtDate As String = ""
                 If pp > 0 Then
-                    PmtDate = get_PaymentDate(Conn, pp)
+                    PmtDate = PaymentDate(Conn, pp)
                     myCommand = New OleDbCommand("SELECT NILettersV.* " & _
                     "FROM payments INNER JOIN NILettersV ON payments.paymentID = NILettersV.paymentID " & _
                     "WHERE payments.employeeID=? AND Payments.PmtDate>=? AND Payments.PmtDate<=? AND Payments.PaymentID<>?;", Conn)
@@ -204,7 +204,7 @@ Partial Public Class DataConnection
             If Not Conn Is Nothing Then
                 Dim PmtDate As String = ""
                 If pp > 0 Then
-                    PmtDate = get_PaymentDate(Conn, pp)
+                    PmtDate = PaymentDate(Conn, pp)
                     myCommand = New OleDbCommand("SELECT NILettersV.* " & _
                     "FROM payments INNER JOIN NILettersV ON payments.paymentID = NILettersV.paymentID " & _
                     "WHERE payments.employeeID=? AND Payments.PmtDate>=? AND Payments.PmtDate<=? AND Payments.PaymentID<>?;", Conn)
@@ -246,7 +246,7 @@ Partial Public Class DataConnection
             If Not Conn Is Nothing Then
                 Dim PmtDate As String = ""
                 If pp > 0 Then
-                    PmtDate = get_PaymentDate(Conn, pp)
+                    PmtDate = PaymentDate(Conn, pp)
                     myCommand = New OleDbCommand("SELECT NILettersV.* " & _
                     "FROM payments INNER JOIN NILettersV ON payments.paymentID = NILettersV.paymentID " & _
                     "WHERE payments.employeeID=? AND Payments.PmtDate>=? AND Payments.PmtDate<=? AND Payments.PaymentID<>? AND NILettersV.Letter=?;", Conn)
@@ -291,7 +291,7 @@ Partial Public Class DataConnection
             If Not Conn Is Nothing Then
                 Dim PmtDate As String = ""
                 If pp > 0 Then
-                    PmtDate = get_PaymentDate(Conn, pp)
+                    PmtDate = PaymentDate(Conn, pp)
                     myCommand = New OleDbCommand("SELECT NILettersV.* " & _
                     "FROM payments INNER JOIN NILettersV ON payments.paymentID = NILettersV.paymentID " & _
                     "WHERE payments.employeeID=? AND Payments.PmtDate>=? AND Payments.PmtDate<=? AND Payments.PaymentID<>?;", Conn)
@@ -336,7 +336,7 @@ Partial Public Class DataConnection
             If Not Conn Is Nothing Then
                 Dim PmtDate As String = ""
                 If pp > 0 Then
-                    PmtDate = get_PaymentDate(Conn, pp)
+                    PmtDate = PaymentDate(Conn, pp)
                     myCommand = New OleDbCommand("SELECT NILettersV.* " & _
                     "FROM payments INNER JOIN NILettersV ON payments.paymentID = NILettersV.paymentID " & _
                     "WHERE payments.employeeID=? AND Payments.PmtDate>=? AND Payments.PmtDate<=? AND Payments.PaymentID<>?;", Conn)
@@ -386,7 +386,7 @@ Partial Public Class DataConnection
             If Not Conn Is Nothing Then
                 Dim PmtDate As String = ""
                 If pp > 0 Then
-                    PmtDate = get_PaymentDate(Conn, pp)
+                    PmtDate = PaymentDate(Conn, pp)
                     myCommand = New OleDbCommand("SELECT NILettersV.* " & _
                     "FROM payments INNER JOIN NILettersV ON payments.paymentID = NILettersV.paymentID " & _
                     "WHERE payments.employeeID=? AND Payments.PmtDate>=? AND Payments.PmtDate<=? AND Payments.PaymentID<>?;", Conn)

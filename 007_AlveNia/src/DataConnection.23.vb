@@ -406,7 +406,7 @@ Partial Public Class DataConnection
                     Dim lvItems As New List(Of ListViewItem)
 
                     ''NB returns all rec for current employee
-                    reader = get_StatRecsForEmpl(cnn, empID, "SMP")
+                    reader = StatRecsForEmpl(cnn, empID, "SMP")
 
 
                     Do While reader.Read()
@@ -444,7 +444,7 @@ Partial Public Class DataConnection
                     Dim lvItems As New List(Of ListViewItem)
 
                     ''NB returns all rec for current employee
-                    reader = get_StatRecsForEmpl(cnn, empID, "SAP")
+                    reader = StatRecsForEmpl(cnn, empID, "SAP")
 
                     Do While reader.Read()
                         Dim lvItem As New ListViewItem
@@ -479,7 +479,7 @@ Partial Public Class DataConnection
                     Dim lvItems As New List(Of ListViewItem)
 
                     ''NB returns all rec for current employee
-                    reader = get_StatRecsForEmpl(cnn, empID, "OSPP")
+                    reader = StatRecsForEmpl(cnn, empID, "OSPP")
 
                     Do While reader.Read()
                         Dim lvItem As New ListViewItem
@@ -525,7 +525,7 @@ Partial Public Class DataConnection
                     Dim lvItems As New List(Of ListViewItem)
 
                     ''NB returns all rec for current employee
-                    reader = get_StatRecsForEmpl(cnn, empID, "ASPP")
+                    reader = StatRecsForEmpl(cnn, empID, "ASPP")
 
                     Do While reader.Read()
                         Dim lvItem As New ListViewItem
@@ -571,7 +571,7 @@ Partial Public Class DataConnection
                     Dim lvItems As New List(Of ListViewItem)
 
                     ''NB returns all rec for current employee
-                    reader = get_StatRecsForEmpl(cnn, empID, "ShPP")
+                    reader = StatRecsForEmpl(cnn, empID, "ShPP")
 
                     Do While reader.Read()
                         Dim lvItem As New ListViewItem
@@ -617,7 +617,7 @@ Partial Public Class DataConnection
                     Dim lvItems As New List(Of ListViewItem)
 
                     ''NB returns all rec for current employee
-                    reader = get_StatRecsForEmpl(cnn, empID, "SSP")
+                    reader = StatRecsForEmpl(cnn, empID, "SSP")
 
                     Do While reader.Read()
                         Dim lvItem As New ListViewItem

@@ -26,7 +26,7 @@ Partial Public Class DataConnection
                 If (ID > 0) Then
                     ' SMPReader stays open on Connection1 while the two child readers below run on
                     ' Connection2.
-                    SMPReader = get_StatutoryRec(Connection1, ID, "SMP")
+                    SMPReader = StatutoryRec(Connection1, ID, "SMP")
                     If SMPReader.Read Then
                         R.SMPID = CDecI(GetText(SMPReader, "StatID"))
                         R.TotalAnnC1NICLTETH = SToB(GetText(SMPReader, "TotalAnnC1NICLTETH"))
@@ -49,7 +49,7 @@ Partial Public Class DataConnection
 
                         'get schedule recs for this stat rec too
                         R.Schedule = Nothing
-                        SchReader = get_SchedForStat(Connection2, R.SMPID)
+                        SchReader = SchedForStat(Connection2, R.SMPID)
 
                         Dim Ctr As Integer = 0
                         While SchReader.Read
@@ -74,7 +74,7 @@ Partial Public Class DataConnection
                         SchReader = Nothing
 
                         R.WorkingDays = Nothing
-                        SchReader = get_WorkingDaysForStat(Connection2, R.SMPID)
+                        SchReader = WorkingDaysForStat(Connection2, R.SMPID)
                         Ctr = 0
                         While SchReader.Read
                             ReDim Preserve R.WorkingDays(Ctr)
@@ -317,7 +317,7 @@ Partial Public Class DataConnection
             Connection2 = Connection
             If (Connection1 IsNot Nothing) Then
                 If (ID > 0) Then
-                    StatReader = get_StatutoryRec(Connection1, ID, "OSPP")
+                    StatReader = StatutoryRec(Connection1, ID, "OSPP")
                     If StatReader.Read Then
                         R.OSPPID = CDecI(GetText(StatReader, "StatID"))
                         R.CalcOSPPForBirth = SToB(GetText(StatReader, "CalcForBirth"))
@@ -345,7 +345,7 @@ Partial Public Class DataConnection
                         R.Schedule = Nothing
                         ' The schedule reader runs on Connection2 while StatReader is still open
                         ' on Connection1.
-                        SchReader = get_SchedForStat(Connection2, R.OSPPID)
+                        SchReader = SchedForStat(Connection2, R.OSPPID)
 
                         Dim Ctr As Integer = 0
                         While SchReader.Read

@@ -33,8 +33,8 @@ Partial Public Class DataConnection
                 ' Each column is sent only when it differs from the value captured by the last
                 ' SetOrigs, or on insert. If nothing changed, CanExecute is false and no statement
                 ' runs.
-                SQL.AddB("CalcForBirth", GlobalProcs.IIf(R.CalcASPPForBirth, "yes", "no"), (R.CalcASPPForBirth <> R.Old_CalcASPPForBirth) Or Ins)
-                SQL.AddB("CalcForAdpoption", GlobalProcs.IIf(R.CalcASPPForAdpoption, "yes", "no"), (R.CalcASPPForAdpoption <> R.Old_CalcASPPForAdpoption) Or Ins)
+                SQL.AddB("CalcForBirth", SolveTo.GlobalProcs.IIf(R.CalcASPPForBirth, "yes", "no"), (R.CalcASPPForBirth <> R.Old_CalcASPPForBirth) Or Ins)
+                SQL.AddB("CalcForAdpoption", SolveTo.GlobalProcs.IIf(R.CalcASPPForAdpoption, "yes", "no"), (R.CalcASPPForAdpoption <> R.Old_CalcASPPForAdpoption) Or Ins)
                 SQL.AddD("BabyDueDate", R.BabyDueDate, (R.BabyDueDate <> R.Old_BabyDueDate) Or Ins)
                 SQL.AddD("BabyBornDate", R.BabyBornDate, (R.BabyBornDate <> R.Old_BabyBornDate) Or Ins)
                 SQL.AddD("DateMatchNotified", R.DateMatchNotified, (R.DateMatchNotified <> R.Old_DateMatchNotified) Or Ins)
@@ -52,9 +52,9 @@ Partial Public Class DataConnection
                 SQL.AddD("PeriodCanRunToDt", R.PeriodCanRunToDt, (R.PeriodCanRunToDt <> R.Old_PeriodCanRunToDt) Or Ins)
                 SQL.AddD("SelectedPeriodStartDate", R.SelectedPeriodStartDate, (R.SelectedPeriodStartDate <> R.Old_SelectedPeriodStartDate) Or Ins)
                 SQL.AddD("SelectedPeriodEndDate", R.SelectedPeriodEndDate, (R.SelectedPeriodEndDate <> R.Old_SelectedPeriodEndDate) Or Ins)
-                SQL.AddB("TotalAnnC1NICLTETH", GlobalProcs.IIf(R.TotalAnnC1NICLTETH, "yes", "no"), (R.TotalAnnC1NICLTETH <> R.Old_TotalAnnC1NICLTETH) Or Ins)
-                SQL.AddB("TotalAnnC1NICGTTH", GlobalProcs.IIf(R.TotalAnnC1NICGTTH, "yes", "no"), (R.TotalAnnC1NICGTTH <> R.Old_TotalAnnC1NICGTTH) Or Ins)
-                SQL.AddN("EarningRate", GlobalProcs.FormatN(R.EarningRate, 2), (R.EarningRate <> R.Old_EarningRate) Or Ins)
+                SQL.AddB("TotalAnnC1NICLTETH", SolveTo.GlobalProcs.IIf(R.TotalAnnC1NICLTETH, "yes", "no"), (R.TotalAnnC1NICLTETH <> R.Old_TotalAnnC1NICLTETH) Or Ins)
+                SQL.AddB("TotalAnnC1NICGTTH", SolveTo.GlobalProcs.IIf(R.TotalAnnC1NICGTTH, "yes", "no"), (R.TotalAnnC1NICGTTH <> R.Old_TotalAnnC1NICGTTH) Or Ins)
+                SQL.AddN("EarningRate", SolveTo.GlobalProcs.FormatN(R.EarningRate, 2), (R.EarningRate <> R.Old_EarningRate) Or Ins)
                 If SQL.CanExecute Then
                     Dim CMis As New OleDbCommand(SQL.BuildStatements(), Con)
                     SQL.SetParameters(CMis)
@@ -94,10 +94,10 @@ Partial Public Class DataConnection
                         ' Schedule rows have no change tracking, so every column is always
                         ' written.
                         SchedSQL.AddN("WeekNo", CStr(R.Schedule(i).WeekNo), True)
-                        SchedSQL.AddD("StartDate", GlobalProcs.FormatXD(R.Schedule(i).StartDate), True)
-                        SchedSQL.AddD("EndDate", GlobalProcs.FormatXD(R.Schedule(i).EndDate), True)
-                        SchedSQL.AddN("Amount", GlobalProcs.FormatN(R.Schedule(i).Amount, 2), True)
-                        SchedSQL.AddB("IsPaid", GlobalProcs.IIf(R.Schedule(i).IsPaid, "yes", "no"), True)
+                        SchedSQL.AddD("StartDate", SolveTo.GlobalProcs.FormatXD(R.Schedule(i).StartDate), True)
+                        SchedSQL.AddD("EndDate", SolveTo.GlobalProcs.FormatXD(R.Schedule(i).EndDate), True)
+                        SchedSQL.AddN("Amount", SolveTo.GlobalProcs.FormatN(R.Schedule(i).Amount, 2), True)
+                        SchedSQL.AddB("IsPaid", SolveTo.GlobalProcs.IIf(R.Schedule(i).IsPaid, "yes", "no"), True)
                         If SchedSQL.CanExecute Then
                             Dim CMis As New OleDbCommand(SchedSQL.BuildStatements(), Con)
                             SchedSQL.SetParameters(CMis)
@@ -118,8 +118,8 @@ Partial Public Class DataConnection
                                 WDSQL.IDValue = 0
                                 WDSQL.IsInsert = True
                                 WDSQL.Add("statID", R.ASPPID, True)
-                                WDSQL.AddD("DateWorked", GlobalProcs.FormatXD(R.WorkingDays(i).DateWorked), True)
-                                WDSQL.AddB("KITDay", GlobalProcs.IIf(R.WorkingDays(i).KITDay, "yes", "no"), True)
+                                WDSQL.AddD("DateWorked", SolveTo.GlobalProcs.FormatXD(R.WorkingDays(i).DateWorked), True)
+                                WDSQL.AddB("KITDay", SolveTo.GlobalProcs.IIf(R.WorkingDays(i).KITDay, "yes", "no"), True)
                                 If WDSQL.CanExecute Then
                                     Dim CMis As New OleDbCommand(WDSQL.BuildStatements(), Con)
                                     WDSQL.SetParameters(CMis)
@@ -162,29 +162,29 @@ Partial Public Class DataConnection
                 SDR = StatutoryRec(C1, ID, "ASPP")
                 If SDR.Read Then
                     Dim tCount As Integer
-                    R.ASPPID = GlobalProcs.CDecI(GetText(SDR, "StatID"))
-                    R.CalcASPPForBirth = GlobalProcs.SToB(GetText(SDR, "CalcForBirth"))
-                    R.CalcASPPForAdpoption = GlobalProcs.SToB(GetText(SDR, "CalcForAdpoption"))
-                    R.BabyDueDate = GlobalProcs.FormatD(GetText(SDR, "BabyDueDate"))
-                    R.BabyBornDate = GlobalProcs.FormatD(GetText(SDR, "BabyBornDate"))
-                    R.DateMatchNotified = GlobalProcs.FormatD(GetText(SDR, "DateMatchNotified"))
-                    R.DateChildPlaced = GlobalProcs.FormatD(GetText(SDR, "DateChildPlaced"))
-                    R.BDW_SUN = GlobalProcs.FormatD(GetText(SDR, "BDW_SUN"))
-                    R.BDW_SAT = GlobalProcs.FormatD(GetText(SDR, "BDW_SAT"))
-                    R.QW_SUN = GlobalProcs.FormatD(GetText(SDR, "QW_SUN"))
-                    R.QW_SAT = GlobalProcs.FormatD(GetText(SDR, "QW_SAT"))
-                    R.AWE = GlobalProcs.FormatC5(GetText(SDR, "AWE"))
-                    R.SC7_SMPorMAPeriodFromDt = GlobalProcs.FormatD(GetText(SDR, "SC7_SMPorMAPeriodFromDt"))
-                    R.SC7_SMPorMAPeriodToDt = GlobalProcs.FormatD(GetText(SDR, "SC7_SMPorMAPeriodToDt"))
-                    R.SC7_MotherReturnedToWorkDt = GlobalProcs.FormatD(GetText(SDR, "SC7_MotherReturnedToWorkDt"))
+                    R.ASPPID = SolveTo.GlobalProcs.CDecI(GetText(SDR, "StatID"))
+                    R.CalcASPPForBirth = SolveTo.GlobalProcs.SToB(GetText(SDR, "CalcForBirth"))
+                    R.CalcASPPForAdpoption = SolveTo.GlobalProcs.SToB(GetText(SDR, "CalcForAdpoption"))
+                    R.BabyDueDate = SolveTo.GlobalProcs.FormatD(GetText(SDR, "BabyDueDate"))
+                    R.BabyBornDate = SolveTo.GlobalProcs.FormatD(GetText(SDR, "BabyBornDate"))
+                    R.DateMatchNotified = SolveTo.GlobalProcs.FormatD(GetText(SDR, "DateMatchNotified"))
+                    R.DateChildPlaced = SolveTo.GlobalProcs.FormatD(GetText(SDR, "DateChildPlaced"))
+                    R.BDW_SUN = SolveTo.GlobalProcs.FormatD(GetText(SDR, "BDW_SUN"))
+                    R.BDW_SAT = SolveTo.GlobalProcs.FormatD(GetText(SDR, "BDW_SAT"))
+                    R.QW_SUN = SolveTo.GlobalProcs.FormatD(GetText(SDR, "QW_SUN"))
+                    R.QW_SAT = SolveTo.GlobalProcs.FormatD(GetText(SDR, "QW_SAT"))
+                    R.AWE = SolveTo.GlobalProcs.FormatC5(GetText(SDR, "AWE"))
+                    R.SC7_SMPorMAPeriodFromDt = SolveTo.GlobalProcs.FormatD(GetText(SDR, "SC7_SMPorMAPeriodFromDt"))
+                    R.SC7_SMPorMAPeriodToDt = SolveTo.GlobalProcs.FormatD(GetText(SDR, "SC7_SMPorMAPeriodToDt"))
+                    R.SC7_MotherReturnedToWorkDt = SolveTo.GlobalProcs.FormatD(GetText(SDR, "SC7_MotherReturnedToWorkDt"))
                     R.CondMet = GetTextB(SDR, "CondMet")
-                    R.PeriodCanRunFromDt = GlobalProcs.FormatD(GetText(SDR, "PeriodCanRunFromDt"))
-                    R.PeriodCanRunToDt = GlobalProcs.FormatD(GetText(SDR, "PeriodCanRunToDt"))
-                    R.SelectedPeriodStartDate = GlobalProcs.FormatD(GetText(SDR, "SelectedPeriodStartDate"))
-                    R.SelectedPeriodEndDate = GlobalProcs.FormatD(GetText(SDR, "SelectedPeriodEndDate"))
-                    R.TotalAnnC1NICLTETH = GlobalProcs.SToB(GetText(SDR, "TotalAnnC1NICLTETH"))
-                    R.TotalAnnC1NICGTTH = GlobalProcs.SToB(GetText(SDR, "TotalAnnC1NICGTTH"))
-                    R.EarningRate = GlobalProcs.CDecS(GetText(SDR, "EarningRate"))
+                    R.PeriodCanRunFromDt = SolveTo.GlobalProcs.FormatD(GetText(SDR, "PeriodCanRunFromDt"))
+                    R.PeriodCanRunToDt = SolveTo.GlobalProcs.FormatD(GetText(SDR, "PeriodCanRunToDt"))
+                    R.SelectedPeriodStartDate = SolveTo.GlobalProcs.FormatD(GetText(SDR, "SelectedPeriodStartDate"))
+                    R.SelectedPeriodEndDate = SolveTo.GlobalProcs.FormatD(GetText(SDR, "SelectedPeriodEndDate"))
+                    R.TotalAnnC1NICLTETH = SolveTo.GlobalProcs.SToB(GetText(SDR, "TotalAnnC1NICLTETH"))
+                    R.TotalAnnC1NICGTTH = SolveTo.GlobalProcs.SToB(GetText(SDR, "TotalAnnC1NICGTTH"))
+                    R.EarningRate = SolveTo.GlobalProcs.CDecS(GetText(SDR, "EarningRate"))
                     ' Schedule and WorkingDays stay Nothing when there are no child rows. The save
                     ' code treats Nothing as "delete all", so an empty array must not be used
                     ' here.
@@ -196,12 +196,12 @@ Partial Public Class DataConnection
                         ' 0 to 2.
                         ReDim Preserve R.Schedule(tCount)
                         R.Schedule(tCount) = New SchedRec
-                        R.Schedule(tCount).ID = GlobalProcs.CDecI(GetText(WDR, "schRecID"))
-                        R.Schedule(tCount).WeekNo = GlobalProcs.CDecI(GetText(WDR, "WeekNo"))
-                        R.Schedule(tCount).StartDate = GlobalProcs.CDateS(GetText(WDR, "StartDate"))
-                        R.Schedule(tCount).EndDate = GlobalProcs.CDateS(GetText(WDR, "EndDate"))
-                        R.Schedule(tCount).Amount = GlobalProcs.CDecS(GetText(WDR, "Amount"), 2)
-                        R.Schedule(tCount).IsPaid = GlobalProcs.SToB(GetText(WDR, "IsPaid"))
+                        R.Schedule(tCount).ID = SolveTo.GlobalProcs.CDecI(GetText(WDR, "schRecID"))
+                        R.Schedule(tCount).WeekNo = SolveTo.GlobalProcs.CDecI(GetText(WDR, "WeekNo"))
+                        R.Schedule(tCount).StartDate = SolveTo.GlobalProcs.CDateS(GetText(WDR, "StartDate"))
+                        R.Schedule(tCount).EndDate = SolveTo.GlobalProcs.CDateS(GetText(WDR, "EndDate"))
+                        R.Schedule(tCount).Amount = SolveTo.GlobalProcs.CDecS(GetText(WDR, "Amount"), 2)
+                        R.Schedule(tCount).IsPaid = SolveTo.GlobalProcs.SToB(GetText(WDR, "IsPaid"))
                         tCount += 1
                     Loop
                     ' Both child readers share C2, so the schedule reader is closed before the
@@ -215,8 +215,8 @@ Partial Public Class DataConnection
                         R.WorkingDays(tCount) = New WorkingDaysDets
                         ' Key is the position in the array as loaded, not a database ID.
                         R.WorkingDays(tCount).Key = tCount
-                        R.WorkingDays(tCount).DateWorked = GlobalProcs.CDateS(GetText(WDR, "DateWorked"))
-                        R.WorkingDays(tCount).KITDay = GlobalProcs.SToB(GetText(WDR, "KITDay"))
+                        R.WorkingDays(tCount).DateWorked = SolveTo.GlobalProcs.CDateS(GetText(WDR, "DateWorked"))
+                        R.WorkingDays(tCount).KITDay = SolveTo.GlobalProcs.SToB(GetText(WDR, "KITDay"))
                         tCount += 1
                     Loop
                     WDR.Close() : WDR = Nothing
@@ -263,8 +263,8 @@ Partial Public Class DataConnection
                             SQL.IDValue = 0
                             SQL.IsInsert = True
                             SQL.Add("statID", R.ASPPID, True)
-                            SQL.AddD("DateWorked", GlobalProcs.FormatXD(R.WorkingDays(i).DateWorked), True)
-                            SQL.AddB("KITDay", GlobalProcs.IIf(R.WorkingDays(i).KITDay, "yes", "no"), True)
+                            SQL.AddD("DateWorked", SolveTo.GlobalProcs.FormatXD(R.WorkingDays(i).DateWorked), True)
+                            SQL.AddB("KITDay", SolveTo.GlobalProcs.IIf(R.WorkingDays(i).KITDay, "yes", "no"), True)
                             If SQL.CanExecute Then
                                 Dim CMis As New OleDbCommand(SQL.BuildStatements(), Con)
                                 SQL.SetParameters(CMis)
@@ -317,9 +317,9 @@ Partial Public Class DataConnection
                 ' SAP keeps its selected start in the same SelectedPeriodStartDate column as ASPP,
                 ' so both types read back from one column.
                 SQL.AddD("SelectedPeriodStartDate", R.SelectedStartDate, (R.SelectedStartDate <> R.Old_SelectedStartDate) Or Ins)
-                SQL.AddB("TotalAnnC1NICLTETH", GlobalProcs.IIf(R.TotalAnnC1NICLTETH, "yes", "no"), (R.TotalAnnC1NICLTETH <> R.Old_TotalAnnC1NICLTETH) Or Ins)
-                SQL.AddB("TotalAnnC1NICGTTH", GlobalProcs.IIf(R.TotalAnnC1NICGTTH, "yes", "no"), (R.TotalAnnC1NICGTTH <> R.Old_TotalAnnC1NICGTTH) Or Ins)
-                SQL.AddN("EarningRate", GlobalProcs.FormatN(R.EarningRate, 2), (R.EarningRate <> R.Old_EarningRate) Or Ins)
+                SQL.AddB("TotalAnnC1NICLTETH", SolveTo.GlobalProcs.IIf(R.TotalAnnC1NICLTETH, "yes", "no"), (R.TotalAnnC1NICLTETH <> R.Old_TotalAnnC1NICLTETH) Or Ins)
+                SQL.AddB("TotalAnnC1NICGTTH", SolveTo.GlobalProcs.IIf(R.TotalAnnC1NICGTTH, "yes", "no"), (R.TotalAnnC1NICGTTH <> R.Old_TotalAnnC1NICGTTH) Or Ins)
+                SQL.AddN("EarningRate", SolveTo.GlobalProcs.FormatN(R.EarningRate, 2), (R.EarningRate <> R.Old_EarningRate) Or Ins)
                 If SQL.CanExecute Then
                     Dim CMis As New OleDbCommand(SQL.BuildStatements(), Con)
                     SQL.SetParameters(CMis)
@@ -355,10 +355,10 @@ Partial Public Class DataConnection
                             SchedSQL.Add("statID", R.SAPID, True)
                         End If
                         SchedSQL.AddN("WeekNo", CStr(R.Schedule(i).WeekNo), True)
-                        SchedSQL.AddD("StartDate", GlobalProcs.FormatXD(R.Schedule(i).StartDate), True)
-                        SchedSQL.AddD("EndDate", GlobalProcs.FormatXD(R.Schedule(i).EndDate), True)
-                        SchedSQL.AddN("Amount", GlobalProcs.FormatN(R.Schedule(i).Amount, 2), True)
-                        SchedSQL.AddB("IsPaid", GlobalProcs.IIf(R.Schedule(i).IsPaid, "yes", "no"), True)
+                        SchedSQL.AddD("StartDate", SolveTo.GlobalProcs.FormatXD(R.Schedule(i).StartDate), True)
+                        SchedSQL.AddD("EndDate", SolveTo.GlobalProcs.FormatXD(R.Schedule(i).EndDate), True)
+                        SchedSQL.AddN("Amount", SolveTo.GlobalProcs.FormatN(R.Schedule(i).Amount, 2), True)
+                        SchedSQL.AddB("IsPaid", SolveTo.GlobalProcs.IIf(R.Schedule(i).IsPaid, "yes", "no"), True)
                         If SchedSQL.CanExecute Then
                             Dim CMis As New OleDbCommand(SchedSQL.BuildStatements(), Con)
                             SchedSQL.SetParameters(CMis)
@@ -378,8 +378,8 @@ Partial Public Class DataConnection
                                 WDSQL.IDValue = 0
                                 WDSQL.IsInsert = True
                                 WDSQL.Add("statID", R.SAPID, True)
-                                WDSQL.AddD("DateWorked", GlobalProcs.FormatXD(R.WorkingDays(i).DateWorked), True)
-                                WDSQL.AddB("KITDay", GlobalProcs.IIf(R.WorkingDays(i).KITDay, "yes", "no"), True)
+                                WDSQL.AddD("DateWorked", SolveTo.GlobalProcs.FormatXD(R.WorkingDays(i).DateWorked), True)
+                                WDSQL.AddB("KITDay", SolveTo.GlobalProcs.IIf(R.WorkingDays(i).KITDay, "yes", "no"), True)
                                 If WDSQL.CanExecute Then
                                     Dim CMis As New OleDbCommand(WDSQL.BuildStatements(), Con)
                                     WDSQL.SetParameters(CMis)

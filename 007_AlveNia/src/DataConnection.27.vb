@@ -28,7 +28,7 @@ Partial Public Class DataConnection
             ' An ID of zero or less skips every read, so the caller gets a new SAPRec with no
             ' schedule and no working days.
             If Not Connection1 Is Nothing AndAlso ID > 0 Then
-                dr = get_StatutoryRec(Connection1, ID, "SAP")
+                dr = StatutoryRec(Connection1, ID, "SAP")
 
                 If dr.Read Then
                     With R
@@ -52,7 +52,7 @@ Partial Public Class DataConnection
                         ' Schedule rows keep reader order; the array grows by one per row and
                         ' stays Nothing when the record has none, so callers test for Nothing
                         ' rather than for a zero length.
-                        dr2 = get_SchedForStat(Connection2, .SAPID)
+                        dr2 = SchedForStat(Connection2, .SAPID)
                         Dim i As Integer = 0
                         Do While dr2.Read
                             ReDim Preserve .Schedule(i)
@@ -71,7 +71,7 @@ Partial Public Class DataConnection
 
                         ' working days
                         .WorkingDays = Nothing
-                        dr2 = get_WorkingDaysForStat(Connection2, .SAPID)
+                        dr2 = WorkingDaysForStat(Connection2, .SAPID)
                         i = 0
                         Do While dr2.Read
                             ReDim Preserve .WorkingDays(i)
@@ -339,7 +339,7 @@ Partial Public Class DataConnection
             If Not Connection1 Is Nothing AndAlso ID > 0 Then
                 ' The type "ShPP" goes with the ID because SAP and ShPP rows share the Statutory
                 ' table.
-                dr = get_StatutoryRec(Connection1, ID, "ShPP")
+                dr = StatutoryRec(Connection1, ID, "ShPP")
 
                 If dr.Read Then
                     With R
@@ -371,7 +371,7 @@ Partial Public Class DataConnection
 
                         ' schedule recs
                         .Schedule = Nothing
-                        dr2 = get_SchedForStat(Connection2, .ShPPID)
+                        dr2 = SchedForStat(Connection2, .ShPPID)
                         Dim i As Integer = 0
                         Do While dr2.Read
                             ReDim Preserve .Schedule(i)
@@ -391,7 +391,7 @@ Partial Public Class DataConnection
 
                         ' working days
                         .WorkingDays = Nothing
-                        dr2 = get_WorkingDaysForStat(Connection2, .ShPPID)
+                        dr2 = WorkingDaysForStat(Connection2, .ShPPID)
                         i = 0
                         Do While dr2.Read
                             ReDim Preserve .WorkingDays(i)

@@ -78,7 +78,7 @@ Partial Public Class DataConnection
                             ExcludeS &= R.Schedule(i).ID
                         End If
                     Next
-                    Dim Del As Integer = DeleteSchedRecs(Conn, CLng(R.RecID), ExcludeS)
+                    DeleteSchedRecs(Conn, CLng(R.RecID), ExcludeS)
                     For i As Integer = 0 To UBound(R.Schedule)
                         Dim SB1 As New SQLBuilder
                         SB1.TableName = "SchedRec"

@@ -18,7 +18,7 @@ Partial Public Class DataConnection
             If prIDS IsNot Nothing AndAlso CN IsNot Nothing Then
                 For n As Integer = 0 To UBound(prIDS)
                     ' The tax-year end date is passed as text in yyyy-MM-dd form.
-                    dr = get_P60List(CN, prIDS(n), Format$(TYED, "yyyy-MM-dd"))
+                    dr = P60List(CN, prIDS(n), Format$(TYED, "yyyy-MM-dd"))
                     If Not dr.IsClosed Then
                         Dim index As Integer = 0
                         Do While dr.Read()
@@ -72,7 +72,7 @@ Partial Public Class DataConnection
         Try
             CN = Connection
             If CN IsNot Nothing Then
-                dr = get_P60Rec(CN, p60ID)
+                dr = P60Rec(CN, p60ID)
                 If dr.Read() Then
                     GetP60Rec = New P60Rec
                     With GetP60Rec
@@ -115,7 +115,7 @@ Partial Public Class DataConnection
                 dr.Close()
                 ' NI rows are loaded only when the P60 record itself was found.
                 If GetP60Rec IsNot Nothing Then
-                    dr = get_P60NILnV(CN, p60ID)
+                    dr = P60NILnV(CN, p60ID)
                     Do While dr.Read
                         GetP60Rec.AddNILL(GetTextTest(dr, "NILetter"), GetTextTest(dr, "LEL"), GetTextTest(dr, "LELtoPT"),
                                           GetTextTest(dr, "PTtoUAP"), GetTextTest(dr, "UAPtoUEL"), GetTextTest(dr, "EmployeeNIC"))
@@ -137,7 +137,7 @@ Partial Public Class DataConnection
     ''' was built so far is returned.
     ''' </summary>
     Public Function PrepareP60Recs(ByVal prID As Long, ByVal Dt As Date, Optional ByVal PB As ProgressBar = Nothing) As P60Rec()
-        PrepareP60Recs = Nothing
+        Dim Recs() As P60Rec = Nothing
         Dim n As Integer = 0
         Dim CN As OleDbConnection = Nothing
         Dim CN2 As OleDbConnection = Nothing
@@ -150,50 +150,50 @@ Partial Public Class DataConnection
             If CN IsNot Nothing And CN2 IsNot Nothing Then
                 Dim TYSt As Date = GetTaxYrStartDate(Dt)
                 Dim TYEn As Date = GetTaxYrEndDate(Dt)
-                dr = get_EmpsForP60(CN, prID, TYSt, TYEn)
+                dr = EmpsForP60(CN, prID, TYSt, TYEn)
                 Do While dr.Read()
                     Dim emID As Long = CDecL(GetText(dr, "employeeID"))
                     ' The array grows by one per employee row, so after the loop n equals the
                     ' number of records.
-                    ReDim Preserve PrepareP60Recs(0 To n)
-                    PrepareP60Recs(n) = New P60Rec
-                    PrepareP60Recs(n).EmployeeID = emID
-                    PrepareP60Recs(n).NINO = GetText(dr, "NINO")
+                    ReDim Preserve Recs(0 To n)
+                    Recs(n) = New P60Rec
+                    Recs(n).EmployeeID = emID
+                    Recs(n).NINO = GetText(dr, "NINO")
                     Dim f As String = AddStrings(GetText(dr, "Fore1"), GetText(dr, "Fore2"), " ")
                     ' Initials are used only when Fore1 and Fore2 together give an empty string.
                     If f = "" Then f = GetText(dr, "Initials")
-                    PrepareP60Recs(n).ForenamesOrInitials = f
-                    PrepareP60Recs(n).Surname = GetText(dr, "Sur")
-                    PrepareP60Recs(n).PayID = GetText(dr, "PayId")
-                    PrepareP60Recs(n).Line1 = GetText(dr, "Address1")
-                    PrepareP60Recs(n).Line2 = GetText(dr, "Address2")
-                    PrepareP60Recs(n).Line3 = GetText(dr, "Address3")
-                    PrepareP60Recs(n).Line4 = GetText(dr, "Address4")
-                    PrepareP60Recs(n).UKPostcode = GetText(dr, "UKPostcode")
-                    PrepareP60Recs(n).ForeignCountry = GetText(dr, "ForeignCountry")
+                    Recs(n).ForenamesOrInitials = f
+                    Recs(n).Surname = GetText(dr, "Sur")
+                    Recs(n).PayID = GetText(dr, "PayId")
+                    Recs(n).Line1 = GetText(dr, "Address1")
+                    Recs(n).Line2 = GetText(dr, "Address2")
+                    Recs(n).Line3 = GetText(dr, "Address3")
+                    Recs(n).Line4 = GetText(dr, "Address4")
+                    Recs(n).UKPostcode = GetText(dr, "UKPostcode")
+                    Recs(n).ForeignCountry = GetText(dr, "ForeignCountry")
                     Dim ds As String = GetText(dr, "P45LeavingDate")
                     ' P45 previous-employment pay and tax are used only when the leaving date lies
                     ' inside this tax year. Otherwise they are blanked so they cannot feed the
                     ' year totals.
                     If ds <> "" AndAlso CDate(ds) >= TYSt AndAlso CDate(ds) <= TYEn Then
-                        PrepareP60Recs(n).PayinPrevEmployment = GetText(dr, "P45TotalPay")
-                        PrepareP60Recs(n).TaxInPrevEmployment = GetText(dr, "P45TotalTax")
+                        Recs(n).PayinPrevEmployment = GetText(dr, "P45TotalPay")
+                        Recs(n).TaxInPrevEmployment = GetText(dr, "P45TotalTax")
                     Else
-                        PrepareP60Recs(n).PayinPrevEmployment = ""
-                        PrepareP60Recs(n).TaxInPrevEmployment = ""
+                        Recs(n).PayinPrevEmployment = ""
+                        Recs(n).TaxInPrevEmployment = ""
                     End If
-                    PrepareP60Recs(n).FinalTaxCode = GetText(dr, "TaxCode")
+                    Recs(n).FinalTaxCode = GetText(dr, "TaxCode")
                     ' On a non-cumulative basis, weekly frequencies W1, W2 and W4 set Week1 and
                     ' clear Month1, and any other frequency does the reverse. On a cumulative
                     ' basis neither flag is set.
                     If SToB(GetText(dr, "BasisNonCumulative")) Then
                         Select Case UCase$(GetText(dr, "PayFreq"))
                             Case "W1", "W2", "W4"
-                                PrepareP60Recs(n).Week1 = True
-                                PrepareP60Recs(n).Month1 = ""
+                                Recs(n).Week1 = True
+                                Recs(n).Month1 = ""
                             Case Else
-                                PrepareP60Recs(n).Week1 = ""
-                                PrepareP60Recs(n).Month1 = True
+                                Recs(n).Week1 = ""
+                                Recs(n).Month1 = True
                         End Select
                     End If
                     'Tax Date End of YrDet
@@ -251,33 +251,33 @@ Partial Public Class DataConnection
                     ' Payments and NI bands are read on CN2 because dr is still open on CN. An
                     ' OleDb connection cannot run a second command while one of its readers is
                     ' open.
-                    dr2 = get_PaymentsForP60(CN2, emID, TYSt, TYEn)
+                    dr2 = PaymentsForP60(CN2, emID, TYSt, TYEn)
                     If dr2.Read() Then
-                        PrepareP60Recs(n).PayInThisEmployment = FormatC2(GetText(dr2, "SumOfTaxablePay"))
-                        PrepareP60Recs(n).TaxinThisEmployment = FormatC2(GetText(dr2, "SumOfTaxDeductedOrRefunded"))
+                        Recs(n).PayInThisEmployment = FormatC2(GetText(dr2, "SumOfTaxablePay"))
+                        Recs(n).TaxinThisEmployment = FormatC2(GetText(dr2, "SumOfTaxDeductedOrRefunded"))
                         ' Pay and tax for this employment combine the payments sums with the PFTD
                         ' totals. The totals stay "" when the PFTD date was outside the year.
-                        PrepareP60Recs(n).PayInThisEmployment = FormatC2(AddVString(TotalGross, PrepareP60Recs(n).PayInThisEmployment))
-                        PrepareP60Recs(n).TaxinThisEmployment = FormatC2(AddVString(TotalTax, PrepareP60Recs(n).TaxinThisEmployment))
+                        Recs(n).PayInThisEmployment = FormatC2(AddVString(TotalGross, Recs(n).PayInThisEmployment))
+                        Recs(n).TaxinThisEmployment = FormatC2(AddVString(TotalTax, Recs(n).TaxinThisEmployment))
                         ' This must run after the two lines above, because year totals are built
                         ' from the already combined this-employment figures plus any
                         ' previous-employment figures.
-                        PrepareP60Recs(n).TotalPayForYear = FormatC2(AddVString(PrepareP60Recs(n).PayinPrevEmployment, PrepareP60Recs(n).PayInThisEmployment))
-                        PrepareP60Recs(n).TotalTaxForYear = FormatC2(AddVString(PrepareP60Recs(n).TaxInPrevEmployment, PrepareP60Recs(n).TaxinThisEmployment))
-                        PrepareP60Recs(n).StudentLoanDeductions = FormatC2(GetTextTest(dr2, "SumOfStudentLoanRecovered"))
-                        PrepareP60Recs(n).PGLoanDeductions = FormatC2(GetTextTest(dr2, "SumOfPostGradLoan"))
-                        PrepareP60Recs(n).SSPYTD = FormatC2(GetTextTest(dr2, "SumOfSSPYTD"))
-                        PrepareP60Recs(n).SMPYTD = FormatC2(GetTextTest(dr2, "SumOfSMPYTD"))
-                        PrepareP60Recs(n).OSPPYTD = FormatC2(GetTextTest(dr2, "SumOfOSPPYTD"))
-                        PrepareP60Recs(n).SAPYTD = FormatC2(GetTextTest(dr2, "SumOfSAPYTD"))
-                        PrepareP60Recs(n).ASPPYTD = FormatC2(GetTextTest(dr2, "SumOfASPPYTD"))
-                        PrepareP60Recs(n).ShPPYTD = FormatC2(GetTextTest(dr2, "SumOfShPPYTD"))
-                        PrepareP60Recs(n).SPBPYTD = FormatC2(GetTextTest(dr2, "SumOfSPBPYTD"))
-                        PrepareP60Recs(n).SNCPYTD = FormatC2(GetTextTest(dr2, "SumOfSNCPYTD"))
+                        Recs(n).TotalPayForYear = FormatC2(AddVString(Recs(n).PayinPrevEmployment, Recs(n).PayInThisEmployment))
+                        Recs(n).TotalTaxForYear = FormatC2(AddVString(Recs(n).TaxInPrevEmployment, Recs(n).TaxinThisEmployment))
+                        Recs(n).StudentLoanDeductions = FormatC2(GetTextTest(dr2, "SumOfStudentLoanRecovered"))
+                        Recs(n).PGLoanDeductions = FormatC2(GetTextTest(dr2, "SumOfPostGradLoan"))
+                        Recs(n).SSPYTD = FormatC2(GetTextTest(dr2, "SumOfSSPYTD"))
+                        Recs(n).SMPYTD = FormatC2(GetTextTest(dr2, "SumOfSMPYTD"))
+                        Recs(n).OSPPYTD = FormatC2(GetTextTest(dr2, "SumOfOSPPYTD"))
+                        Recs(n).SAPYTD = FormatC2(GetTextTest(dr2, "SumOfSAPYTD"))
+                        Recs(n).ASPPYTD = FormatC2(GetTextTest(dr2, "SumOfASPPYTD"))
+                        Recs(n).ShPPYTD = FormatC2(GetTextTest(dr2, "SumOfShPPYTD"))
+                        Recs(n).SPBPYTD = FormatC2(GetTextTest(dr2, "SumOfSPBPYTD"))
+                        Recs(n).SNCPYTD = FormatC2(GetTextTest(dr2, "SumOfSNCPYTD"))
                     End If
                     ' dr2 must be closed before dr3 opens on the same CN2.
                     dr2.Close()
-                    dr3 = get_NILForForP60(CN2, emID, TYSt, TYEn)
+                    dr3 = NILForForP60(CN2, emID, TYSt, TYEn)
                     Do While dr3.Read
                         Dim src As String = ""
                         Dim srcTo As String = ""
@@ -292,22 +292,22 @@ Partial Public Class DataConnection
                             src = GetText(dr3, "SumOfPTtoUAP")
                             src = AddVString(src, GetText(dr3, "SumOfLELtoST"))
                         End If
-                        PrepareP60Recs(n).AddNILL(GetText(dr3, "Letter"), GetText(dr3, "SumOfLEL"), srcTo, src, GetText(dr3, "SumOfUAPtoUEL"), GetText(dr3, "SumOfEmeConts"))
+                        Recs(n).AddNILL(GetText(dr3, "Letter"), GetText(dr3, "SumOfLEL"), srcTo, src, GetText(dr3, "SumOfUAPtoUEL"), GetText(dr3, "SumOfEmeConts"))
                     Loop
                     If dr3 IsNot Nothing Then dr3.Close()
                     ' The PFTD NI row is added after the rows from dr3, so it always comes last in
                     ' the NI list. It is skipped when there is no PFTD NI letter.
                     If WasDate Then
-                        PrepareP60Recs(n).SMPYTD = FormatC2(AddVString(SMP, PrepareP60Recs(n).SMPYTD))
-                        PrepareP60Recs(n).OSPPYTD = FormatC2(AddVString(SPP, PrepareP60Recs(n).OSPPYTD))
-                        PrepareP60Recs(n).SAPYTD = FormatC2(AddVString(SAP, PrepareP60Recs(n).SAPYTD))
-                        PrepareP60Recs(n).ShPPYTD = FormatC2(AddVString(ShPP, PrepareP60Recs(n).ShPPYTD))
-                        PrepareP60Recs(n).SNCPYTD = FormatC2(AddVString(SNCP, PrepareP60Recs(n).SNCPYTD))
-                        PrepareP60Recs(n).SPBPYTD = FormatC2(AddVString(SPBP, PrepareP60Recs(n).SPBPYTD))
-                        PrepareP60Recs(n).StudentLoanDeductions = FormatC2(AddVString(SL, PrepareP60Recs(n).StudentLoanDeductions))
-                        PrepareP60Recs(n).PGLoanDeductions = FormatC2(AddVString(PGL, PrepareP60Recs(n).PGLoanDeductions))
+                        Recs(n).SMPYTD = FormatC2(AddVString(SMP, Recs(n).SMPYTD))
+                        Recs(n).OSPPYTD = FormatC2(AddVString(SPP, Recs(n).OSPPYTD))
+                        Recs(n).SAPYTD = FormatC2(AddVString(SAP, Recs(n).SAPYTD))
+                        Recs(n).ShPPYTD = FormatC2(AddVString(ShPP, Recs(n).ShPPYTD))
+                        Recs(n).SNCPYTD = FormatC2(AddVString(SNCP, Recs(n).SNCPYTD))
+                        Recs(n).SPBPYTD = FormatC2(AddVString(SPBP, Recs(n).SPBPYTD))
+                        Recs(n).StudentLoanDeductions = FormatC2(AddVString(SL, Recs(n).StudentLoanDeductions))
+                        Recs(n).PGLoanDeductions = FormatC2(AddVString(PGL, Recs(n).PGLoanDeductions))
                         If NILetter <> "" Then
-                            PrepareP60Recs(n).AddNILL(NILetter, LEL, LELtoPT, PTtoUAP, UAPtoUEL, EmployeeNI)
+                            Recs(n).AddNILL(NILetter, LEL, LELtoPT, PTtoUAP, UAPtoUEL, EmployeeNI)
                         End If
                     End If
                     n += 1
@@ -328,6 +328,7 @@ Partial Public Class DataConnection
             If CN IsNot Nothing Then CN.Close()
             MsgBox(ex.Message)
         End Try
+        Return Recs
     End Function
 
 End Class

@@ -27,7 +27,7 @@ Partial Public Class DataConnection
                 yCmd.ExecuteNonQuery()
                 ' Read straight after the yearEnds insert and before any other insert on Conn, so
                 ' every P60 below is keyed to this year end.
-                Dim YeID As String = DBIdentity(Conn)
+                Dim YeID As String = IDENTITY(Conn)
                 'Then add the p60's
                 For i = 0 To UBound(R)
                     NewRec = New SQLBuilder
@@ -72,7 +72,7 @@ Partial Public Class DataConnection
                         ' Taken before the NI inserts, which all carry this ID as their P60ID. If
                         ' CanExecute is False, P60id stays 0 and this employee gets no NI rows
                         ' while the loop moves on to the next one.
-                        P60id = CLng(DBIdentity(Conn))
+                        P60id = CLng(IDENTITY(Conn))
                     End If
                     If P60id > 0 Then
                         'and now add the NILetters and Values for this P60
@@ -128,7 +128,7 @@ Partial Public Class DataConnection
                 Dim yCmd As New OleDbCommand(NewRec.BuildStatements, Conn)
                 NewRec.SetParameters(yCmd)
                 yCmd.ExecuteNonQuery()
-                Dim YeID As String = DBIdentity(Conn)
+                Dim YeID As String = IDENTITY(Conn)
                 IDV = YeID
                 'Then add the p60's
                 For i = 0 To UBound(R)
@@ -176,7 +176,7 @@ Partial Public Class DataConnection
                         yCmd = New OleDbCommand(NewRec.BuildStatements, Conn)
                         NewRec.SetParameters(yCmd)
                         yCmd.ExecuteNonQuery()
-                        P60id = CLng(DBIdentity(Conn))
+                        P60id = CLng(IDENTITY(Conn))
                     End If
                     If P60id > 0 Then
                         'and now add the NILetters and Values for this P60
@@ -231,7 +231,7 @@ Partial Public Class DataConnection
                 Dim yCmd As New OleDbCommand(NewRec.BuildStatements, Conn)
                 NewRec.SetParameters(yCmd)
                 yCmd.ExecuteNonQuery()
-                RetVal = CDecL(DBIdentity(Conn))
+                RetVal = CDecL(IDENTITY(Conn))
                 Conn.Close()
             End If
         Catch ex As Exception
@@ -294,7 +294,7 @@ Partial Public Class DataConnection
                     Dim yCmd As New OleDbCommand(NewRec.BuildStatements, Conn)
                     NewRec.SetParameters(yCmd)
                     yCmd.ExecuteNonQuery()
-                    P60id = CLng(DBIdentity(Conn))
+                    P60id = CLng(IDENTITY(Conn))
                 End If
                 If P60id > 0 Then
                     'and now add the NILetters and Values for this P60

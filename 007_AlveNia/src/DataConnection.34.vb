@@ -17,7 +17,7 @@ Partial Public Class DataConnection
 
             If DB Is Nothing Then
             Else
-                DR = get_PaymentsToExport(DB, PRID)
+                DR = PaymentsToExport(DB, PRID)
 
                 If DR.IsClosed Then
                 Else
@@ -139,7 +139,7 @@ Partial Public Class DataConnection
 
             If DB Is Nothing Then
             Else
-                DR = get_YTDsToExport(DB, PRID)
+                DR = YTDsToExport(DB, PRID)
 
                 If DR.IsClosed Then
                 Else
@@ -219,7 +219,7 @@ Partial Public Class DataConnection
             If con Is Nothing Then
             Else
                 Dim PPL As New SolveTo.PayPeriodList
-                DR = get_DistinctPeriods(con.Con, PRID)
+                DR = DistinctPeriods(con.Con, PRID)
 
                 If DR.IsClosed Then
                 Else
@@ -271,7 +271,7 @@ Partial Public Class DataConnection
                 Dim PPL As New SolveTo.PayPeriodList
                 ' PF and NonIssued are passed to the query. This method applies no further
                 ' filtering of its own.
-                DR = get_PayslipsToPrint(con.Con, PRID, PF, NonIssued)
+                DR = PayslipsToPrint(con.Con, PRID, PF, NonIssued)
 
                 Dim Itms As New List(Of ListViewItem)
 

@@ -156,7 +156,7 @@ Partial Public Class DataConnection
         Try
             ' The amounts were reset to zero above, so a missing employee record, an empty date or
             ' a date outside the year returns 0 for both.
-            DR = GetEmployeeRec(Con, peID)
+            DR = EmployeeRec(Con, peID)
             If DR.Read() Then
                 Dim DtS, DtE As String : Dim P45OK As Boolean
                 DtS = GetText(DR, "StartDate") : DtE = GetText(DR, "P45LeavingDate")

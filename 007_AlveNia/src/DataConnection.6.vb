@@ -557,7 +557,7 @@ Partial Public Class DataConnection
                 ' DoNotSubmit is always written, whatever its change flag says. True is stored as
                 ' the literal text "DoNotSubmit" and False as an empty string, which matches how
                 ' GetPayroll reads it back.
-                sqlB.Add("DoNotSubmit", GlobalProcs.IIf(PR.DoNotSubmit, "DoNotSubmit", ""), True)
+                sqlB.Add("DoNotSubmit", SolveTo.GlobalProcs.IIf(PR.DoNotSubmit, "DoNotSubmit", ""), True)
 
                 sqlB.AddD("CurrTaxYrEndDate", PR.CurrTaxYrEndDate, PR.Touched_CurrTaxYrEndDate)
                 ' Ceased holds "yes" or "no" here, as set in GetPayroll.

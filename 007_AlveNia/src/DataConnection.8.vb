@@ -13,7 +13,7 @@ Partial Public Class DataConnection
                 If pID > 0 Then
                     ' CDate throws if DT is not a valid date. The catch block then shows the
                     ' message and the record is returned as it stood.
-                    dr = get_P32Rec(cn, pID, CDate(DT), MN)
+                    dr = P32Rec(cn, pID, CDate(DT), MN)
                     If dr.Read Then
                         P32.NewRec = False
                         P32.PayrollID = GetTextTest(dr, "payrollID")
@@ -124,7 +124,7 @@ Partial Public Class DataConnection
                     If SQL.IsInsert Then
                         ' The new identity is read on the same connection, straight after the
                         ' insert and before the connection is closed.
-                        P32.P32ID = GetIdentity(CN)
+                        P32.P32ID = IDENTITY(CN)
                     End If
                 End If
                 ' These two lines run even when CanExecute is false, so the record is then treated

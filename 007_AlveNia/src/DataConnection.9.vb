@@ -16,7 +16,7 @@ Partial Public Class DataConnection
                     If pID > 0 Then
                         ' CDate parses DT using the current culture. A string it cannot parse is
                         ' caught below, and the user sees only the message.
-                        DR = get_P32Rec(DC.Con, pID, CDate(DT), MN)
+                        DR = P32Rec(DC.Con, pID, CDate(DT), MN)
                         If DR.Read Then
                             RV.NewRec = False
                             RV.PayrollID = GetTextTest(DR, "payrollID")
@@ -95,7 +95,7 @@ Partial Public Class DataConnection
         Dim DR As OleDbDataReader = Nothing
         Try
             If pID > 0 Then
-                DR = get_P32Rec(Con, pID, CDate(DT), MN)
+                DR = P32Rec(Con, pID, CDate(DT), MN)
                 If DR.Read Then
                     RV.NewRec = False
                     RV.PayrollID = GetTextTest(DR, "payrollID")

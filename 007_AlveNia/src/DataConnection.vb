@@ -79,13 +79,6 @@ Partial Public Class DataConnection
 
     End Sub
 
-    Public Class ConnectionObj
-
-        Public Con As OleDb.OleDbConnection
-
-
-    End Class
-
     Public Function Opencon() As ConnectionObj
         Dim tc As New ConnectionObj
 
@@ -94,7 +87,7 @@ Partial Public Class DataConnection
         tc.Con = Me.Connection
         Return tc
     End Function
-    Private ReadOnly Property IDENTITY(ByVal DB As OleDb.OleDbConnection) As String
+    Default Friend ReadOnly Property IDENTITY(ByVal DB As OleDb.OleDbConnection) As String
         Get
             Dim ID As String = ""
 
