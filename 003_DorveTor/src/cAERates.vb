@@ -3,10 +3,10 @@ Option Explicit On
 Imports System.Xml
 
 ''' <summary>
-''' Same loading rules as CNIRates: LoadData returns False on any failure, and the properties need a
+''' Same loading rules as CNICalcs: LoadData returns False on any failure, and the properties need a
 ''' successful load first.
 ''' </summary>
-Friend Class cAERates
+Partial Public Class cAECalc
 
     Private m_Doc As XmlDocument
 
@@ -44,7 +44,7 @@ Friend Class cAERates
 
     ''' <summary>
     ''' The pay frequency is chosen by the Freq attribute on Rate rather than by proration, so each
-    ''' frequency needs its own Rate entry in the period. ProRata in CNIRates has no effect on these
+    ''' frequency needs its own Rate entry in the period. ProRata in CNICalcs has no effect on these
     ''' values.
     ''' </summary>
     Public ReadOnly Property AELowerLevel(ByVal Dt As Date, ByVal Freq As String) As Decimal

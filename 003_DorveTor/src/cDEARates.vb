@@ -3,10 +3,10 @@ Option Explicit On
 Imports System.Xml
 
 ''' <summary>
-''' Same loading rules as CNIRates: LoadData returns False on any failure, and the properties need a
+''' Same loading rules as CNICalcs: LoadData returns False on any failure, and the properties need a
 ''' successful load first.
 ''' </summary>
-Friend Class cDEARates
+Partial Public Class cDEACalc
 
     Private m_Doc As XmlDocument
 

@@ -7,7 +7,7 @@ Imports System.Xml
 ''' given date and returns one value from it. LoadData must succeed before any property is read,
 ''' because every lookup goes through m_Doc and nms.
 ''' </summary>
-Friend Class CNIRates
+Partial Public Class CNICalcs
 
     Private m_Doc As XmlDocument
 
