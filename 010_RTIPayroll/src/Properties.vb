@@ -422,7 +422,7 @@ Module Properties
         Get
             Dim P As String = UserSettings("HSDRTI/Locations/Templates")
             If P <> "" Then
-                Return P & AlveNia.GlobalProcs.IIf(P <> "", AlveNia.GlobalProcs.IIf(Right(P, 1) = "\", "", "\"), "")
+                Return P & SolveTo.GlobalProcs.IIf(P <> "", SolveTo.GlobalProcs.IIf(Right(P, 1) = "\", "", "\"), "")
             Else
                 Return ""
             End If

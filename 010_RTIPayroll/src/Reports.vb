@@ -253,7 +253,7 @@ Public Class Reports
             ' starting on the 6th ends on the 5th of the following month.
             Dim TMEnd As Date = TMStart.AddMonths(1).AddDays(-1)
             Dim TMNo As Integer = LI.ID
-            Dim TYStartStr As String = SolveTo.GlobalProcs.FormatXD(AlveNia.GlobalProcs.GetTaxYrStartDate(TMStart))
+            Dim TYStartStr As String = SolveTo.GlobalProcs.FormatXD(SolveTo.GlobalProcs.GetTaxYrStartDate(TMStart))
             'Now recalc for the tax year
             P32Calc.Recalc(PayID, TYStartStr)
             Dim Rpt As EmpPaytSchedRpt = My.Application.DataCon.EmpPaymentSchedReport(PayID, SolveTo.GlobalProcs.FormatXD(TMStart), SolveTo.GlobalProcs.FormatXD(TMEnd), TYStartStr, TMNo)
