@@ -109,7 +109,7 @@ Public Class Payrolls
     ''' </summary>
     Public Sub MoveCeasedDown()
         For Each P As String In {"Ceased", "DateCeased"}
-            Dim I As Integer = Fields.FindIndex(Function(F) F(1) = P)
+            Dim I As Integer = Fields.FindIndex(Function(X) X(1) = P)
             Dim F As String() = Fields(I)
             Fields.RemoveAt(I)
             Fields.Add(F)
