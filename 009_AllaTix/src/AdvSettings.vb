@@ -68,8 +68,7 @@ Namespace Global.VELROLIXAdvancedSettings
 
         Public ReadOnly Property AllowSubmission() As Boolean
             Get
-                AllowSubmission = Flag("AllowSubmission", True)
-                If Not AllowSubmission Then MsgBox("Submissions are switched off in the advanced settings.", MsgBoxStyle.Information, "   Advanced Settings")
+                Return Flag("AllowSubmission", True)
             End Get
         End Property
 
@@ -79,8 +78,7 @@ Namespace Global.VELROLIXAdvancedSettings
 
         Public ReadOnly Property AllowAdminAccess() As Boolean
             Get
-                AllowAdminAccess = Flag("AllowAdminAccess", True)
-                If Not AllowAdminAccess Then MsgBox("Access to the settings is switched off in the advanced settings.", MsgBoxStyle.Information, "   Advanced Settings")
+                Return Flag("AllowAdminAccess", True)
             End Get
         End Property
 

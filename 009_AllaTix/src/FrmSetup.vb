@@ -186,7 +186,7 @@ Public Class frmSetup
         BLocT = Mid(BLoc, 1, Len(BLoc) - IIf(Microsoft.VisualBasic.Right(BLoc, 1) = "\", 1, 0))
 
         For Each FV As String In Fldrs
-            TheNewF = Replace(FV, UDT, BLocT)
+            TheNewF = BLocT & Mid(FV, Len(UDT) + 1)
             If My.Computer.FileSystem.DirectoryExists(TheNewF) = False Then
                 My.Computer.FileSystem.CreateDirectory(TheNewF)
             End If
@@ -203,7 +203,7 @@ Public Class frmSetup
 
         For Each FV As String In Files
             My.Computer.FileSystem.GetFileInfo(FV)
-            TheNewF = Replace(FV, UDT, BLocT)
+            TheNewF = BLocT & Mid(FV, Len(UDT) + 1)
             If My.Computer.FileSystem.FileExists(TheNewF) = False Then
                 My.Computer.FileSystem.CopyFile(FV, TheNewF, True)
             End If
