@@ -9,7 +9,7 @@ Namespace My
     Partial Friend Class MyApplication
 
         Public DataCon As AlveNia.DataConnection
-        Public AdvSetting As HSDAdvancedSettings.AdvSettings
+        Public AdvSetting As VELROLIXAdvancedSettings.AdvSettings
         Public AllowXML As Boolean = False
 
         ''' <summary>
@@ -117,7 +117,7 @@ Namespace My
                 SetDefaults()
 
 
-                AdvSetting = New HSDAdvancedSettings.AdvSettings(AppRef(), UserSettingsFile, PayrollsFile, TestMode)
+                AdvSetting = New VELROLIXAdvancedSettings.AdvSettings(AppRef(), UserSettingsFile, PayrollsFile, TestMode)
 
                 'The Create or Upgrade of database has been done.
                 If AdvSetting.EncrpytPayrollsFile() Then
