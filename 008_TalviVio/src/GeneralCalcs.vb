@@ -452,4 +452,35 @@ Public Module GeneralCalcs
         ' count is never negative.
         CalcTaxWk = CUShort(DateDiff(DateInterval.Day, StartDate, Dt)) \ 7 + 1
     End Function
+    ''' <summary>
+    ''' Money as text with two decimals, e.g. 7.5 gives "7.50"; text is read through CDecS.
+    ''' </summary>
+    Public Function FormatCS(D As Decimal) As String
+        Return Format(D, "0.00")
+    End Function
+    Public Function FormatCS(D As String) As String
+        Return Format(CDecS(D), "0.00")
+    End Function
+    ''' <summary>
+    ''' Up to four decimals without trailing zeros: 1.25000 gives "1.25", 5 gives "5". Blank stays blank.
+    ''' </summary>
+    Public Function FormatCP(D As Decimal) As String
+        Dim R As String = Format(D, "0.####")
+        If R.EndsWith(".") Then R = Mid(R, 1, R.Length - 1)
+        Return R
+    End Function
+    Public Function FormatCP(D As String) As String
+        If D = "" Then Return ""
+        Return FormatCP(CDecS(D))
+    End Function
+    ''' <summary>
+    ''' A date as the database stores it, yyyy-MM-dd; blank or unreadable text gives "".
+    ''' </summary>
+    Public Function toDBDt(D As Date) As String
+        Return Format(D, "yyyy-MM-dd")
+    End Function
+    Public Function toDBDt(D As String) As String
+        If D = "" OrElse Not IsDate(D) Then Return ""
+        Return toDBDt(CDate(D))
+    End Function
 End Module

@@ -120,17 +120,17 @@ Public Class Payments
             ' are filled.
             If IsRHW Then
                 .IsHours = "yes"
-                .NoHours = Convertors.FormatCS(RHW)
+                .NoHours = FormatCS(RHW)
                 .HourRate = Convertors.FormatC(GPH)
             ElseIf IsRDW Then
                 .IsDays = "yes"
-                .NoDays = Convertors.FormatCS(RDW)
+                .NoDays = FormatCS(RDW)
                 .DayRate = Convertors.FormatC(GPD)
             End If
-            .OHours = Convertors.FormatCP(OHW)
-            .OGrossPH = Convertors.FormatCS(OHR)
-            .OHoursAlt = Convertors.FormatCP(AOHW)
-            .OGrossPHAlt = Convertors.FormatCS(AOHR)
+            .OHours = FormatCP(OHW)
+            .OGrossPH = FormatCS(OHR)
+            .OHoursAlt = FormatCP(AOHW)
+            .OGrossPHAlt = FormatCS(AOHR)
             .PostGradLoan = Convertors.FormatC2(PGLoan)
             .GrossPay = Convertors.FormatC2(GrossPay)
             .NonNICTermPayt = Convertors.FormatC2(NonNICTermPayt)
@@ -180,11 +180,11 @@ Public Class Payments
             .AEEnrolementDate = AEEnroleDate
             .AEOptOutDate = AEOptOutDate
             .AECalcBasis = AECalcBasis
-            .AEEmployeeCont = Convertors.FormatCP(AEEmployeeCont)
+            .AEEmployeeCont = FormatCP(AEEmployeeCont)
             .AEEmployeeContAmt = Convertors.FormatC2(AEEmployeeContAmt)
             .AETaxRelief = AETaxRelief
             .AECalcBasisEmp = AECalcBasisEmp
-            .AEEmployerCont = Convertors.FormatCP(AEEmployerCont)
+            .AEEmployerCont = FormatCP(AEEmployerCont)
             .AEEmployerContAmt = Convertors.FormatC2(AEEmployerContAmt)
             .BasicPay = Convertors.FormatC2(BasicPay)
             .Overtime = Convertors.FormatC2(Overtime)
@@ -195,7 +195,7 @@ Public Class Payments
             .AEGrosPenEarn = Convertors.FormatC2(AEGrosPenEarn)
             .AEEmployeeContDed = Convertors.FormatC2(AEEmployeeContDed)
             .AEEmployerContDed = Convertors.FormatC2(AEEmployerContDed)
-            .AEDatePaid = Convertors.toDBDt(AEDatePaid)
+            .AEDatePaid = toDBDt(AEDatePaid)
             .AEPensionable = Convertors.FormatC2(AEPensionable)
             ' An employee with AE status IN whose stored pensionable amount is not numeric or is
             ' zero gets the non-payment reason INSEARN.
@@ -281,7 +281,7 @@ Public Class Payments
                 End If
             End If
             .PayFreq = PayPeriod
-            .PmtDate = Convertors.toDBDt(PaymentDate)
+            .PmtDate = toDBDt(PaymentDate)
             Select Case PerTyp
                 Case "MonthNo"
                     .MonthNo = PerNo
