@@ -14,9 +14,10 @@ Public Class cPrintSettings
 
     Protected m_Prog As frmProgress = Nothing
     ''' <summary>
-    ''' The folder chosen for the first PDF of the job; the job's further PDFs go there too.
+    ''' The folder the job's PDFs go to. When empty, the first PDF asks where to save it, and the
+    ''' job's further PDFs go to that folder.
     ''' </summary>
-    Protected m_PDFFolder As String = ""
+    Public PDFFolder As String = ""
 
     ''' <summary>
     ''' Shows the progress window, counting NoDocs documents.
@@ -58,13 +59,13 @@ Public Class cPrintSettings
     ''' </summary>
     Public Function GetNextPath(ByVal DocName As String, ByVal Ext As String, ByVal Pth As String) As String
         If Pth <> "" Then Return GetFreePath(Pth, DocName, Ext)
-        If m_PDFFolder <> "" Then Return GetFreePath(m_PDFFolder, DocName, Ext)
+        If PDFFolder <> "" Then Return GetFreePath(PDFFolder, DocName, Ext)
         Using SFD As New SaveFileDialog
             SFD.FileName = DocName & Ext
             SFD.DefaultExt = Ext
             SFD.Filter = "PDF files (*" & Ext & ")|*" & Ext
             If SFD.ShowDialog() <> DialogResult.OK Then Return ""
-            m_PDFFolder = Path.GetDirectoryName(SFD.FileName)
+            PDFFolder = Path.GetDirectoryName(SFD.FileName)
             Return SFD.FileName
         End Using
     End Function

@@ -1,0 +1,103 @@
+Imports FensaVio
+Imports SolveTo
+Imports UglyToad.PdfPig
+
+''' <summary>
+''' Prints through TemplatePrinter to PDF as the program does (PrepPrinter, LoadTemplate, print)
+''' with the shipped templates, and reads the PDF's text back.
+''' </summary>
+Public Class PrintToPdfTests
+
+    ''' <summary>
+    ''' A data folder whose Settings\templates holds the templates the build ships.
+    ''' </summary>
+    Friend Shared Function NewAppData() As String
+        Dim D As String = Path.Combine(Path.GetTempPath(), "FensaVioTests", Guid.NewGuid().ToString("N"))
+        Dim T As String = Path.Combine(D, "Settings", "templates")
+        Directory.CreateDirectory(T)
+        For Each F As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "templates"))
+            File.Copy(F, Path.Combine(T, Path.GetFileName(F)))
+        Next
+        Return D
+    End Function
+
+    Private Shared Function PdfText(F As String) As String
+        Using Doc = PdfDocument.Open(F)
+            Return String.Join(" ", Doc.GetPages().Select(Function(P) P.Text))
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub EmailedPayslipIsAPdfShowingNameAndNetPay()
+        Dim P As New PayslipData With {.Name = "Jane Q Example", .PRName = "Acme Monthly", .NINO = "AB123456C", .TaxCode = "1257L",
+            .PayId = "E7", .PerNo = "9", .PmtDate = "2026-12-14", .GPDesc = "Monthly", .GPAmt = 2500D, .Basic = 2500D, .Bonus = 150D,
+            .TaxDeductedOrRefunded = 300D, .EmpeeContribnsInPd = 120D, .StudentLoanRecovered = 40D, .NetPay = 2190.55D, .EmailPayslip = True}
+        Dim TP As New TemplatePrinter With {.AppDataPathString = NewAppData()}
+        Assert.True(TP.PrepPrinter(False, 1, False))
+        Assert.True(TP.LoadTemplate("PAYSLIP2023", 0D, 0D))
+        TP.EmailPaySlip(TP.PSettings, P)
+        TP.ResetProg()
+
+        ' E-mailed payslips go to the temporary folder, named by employee and payment date.
+        Assert.StartsWith(Path.Combine(Path.GetTempPath(), "Payslip - Jane Q Example 2026-12-14"), TP.LastPDFFile)
+        Dim Txt As String = PdfText(TP.LastPDFFile)
+        File.Delete(TP.LastPDFFile)
+        Directory.Delete(TP.AppDataPathString, True)
+        Assert.Contains("Jane Q Example", Txt)
+        Assert.Contains("2,190.55", Txt)
+        Assert.Contains("Bonus Pay", Txt)
+        Assert.Contains("Student Loan", Txt)
+        Assert.DoesNotContain("[", Txt)
+    End Sub
+
+    <Fact>
+    Public Sub P60PrintsToItsFolderAndANewFileEachTime()
+        Dim TP As New TemplatePrinter With {.AppDataPathString = NewAppData()}
+        TP.P60Fldr = Path.Combine(TP.AppDataPathString, "P60s")
+        Assert.True(TP.PrepPrinter(False, 2, False))
+        Assert.True(TP.LoadTemplate("P60 25-26", 0D, 0D))
+        Dim Files As New List(Of String)
+        For i As Integer = 1 To 2
+            TP.PrintP60("2026", "Example", "Jane", "ab123456c", "E7", "0", "0", "30000", "4486.2", "30000", "4486.2", "", "1257L",
+                        "A", "6396", "6174", "37430", "0", "43604", "2994", "", "", "", "", "", "", "", "", "", "", "", "", "", "", "", "", "", "", "", "", "",
+                        "0", "0", "0", "0", "0", "450", "1 High Street", "Acme Ltd", "123/AB456", "", False, False, "0", "0", "0")
+            Files.Add(TP.LastPDFFile)
+        Next
+        TP.ResetProg()
+
+        Assert.Equal(Path.Combine(TP.P60Fldr, "P60 - Jane Example.pdf"), Files(0))
+        Assert.Equal(Path.Combine(TP.P60Fldr, "P60 - Jane Example (2).pdf"), Files(1))
+        Dim Txt As String = PdfText(Files(1))
+        Directory.Delete(TP.AppDataPathString, True)
+        Assert.Contains("Example", Txt)
+        Assert.Contains("AB123456C", Txt)
+        Assert.Contains("2025-26", Txt)
+        Assert.Contains("4,486", Txt)
+        Assert.DoesNotContain("[", Txt)
+    End Sub
+    <Fact>
+    Public Sub P11SpreadsItsPaymentsOverTheNIAndTaxPages()
+        Dim Rec As New P11HdrData With {.TAXYR = "2025-26", .EMPNAME = "Acme Ltd", .SUR = "Example", .FORES = "Jane", .NINO = "AB123456C", .PAYID = "E7"}
+        ' Added out of order: SortData puts them in payment-date order.
+        For Each M As Integer In {2, 1, 3}
+            Rec.SetData("2025-0" & (M + 3) & "-25", "", CStr(M), 2500, 542, 0, 0, 506, 1452, 0, 300, 116, 200, 0, 0, 0, 0, 0, 0, 2500, 2500 * M, 100 * M + 0.5D, 0)
+        Next
+        Rec.SortData()
+        Dim TP As New TemplatePrinter With {.AppDataPathString = NewAppData()}
+        Assert.True(TP.PrepPrinter(False, 1, False))
+        CType(TP.PSettings, cPrintSettings).PDFFolder = TP.AppDataPathString
+        Assert.True(TP.LoadTemplate("P11", 0D, 0D))
+        TP.PrintP11(Rec, False, "E7", "AB123456C", "Ms", "Example", "Jane", "J", False)
+        TP.ResetProg()
+
+        Assert.Equal(Path.Combine(TP.AppDataPathString, "P11 - Jane Example " & Format(Now, "yyyyMMdd") & ".pdf"), TP.LastPDFFile)
+        Using Doc = PdfDocument.Open(TP.LastPDFFile)
+            Assert.Equal(2, Doc.NumberOfPages)
+            Assert.Contains("1,452.00", Doc.GetPage(1).Text)
+            Dim Tax As String = Doc.GetPage(2).Text
+            Assert.True(Tax.IndexOf("100.50") < Tax.IndexOf("200.50") AndAlso Tax.IndexOf("200.50") < Tax.IndexOf("300.50"))
+            Assert.Contains("Example, Jane", Tax)
+        End Using
+        Directory.Delete(TP.AppDataPathString, True)
+    End Sub
+End Class
