@@ -3,7 +3,7 @@
 ' Each construct translated:
 '  1. PARAMETERS a TYPE, b TYPE; ...  the clause is dropped; each use of a declared name becomes a ?
 '     bound to the value at the name's place in the clause.
-'  2. ? marks and names that SQLite finds in no table (Jet asks for a value for them) are bound by
+'  2. ? marks, [?], and names that SQLite finds in no table (Jet asks for a value for them) are bound by
 '     position, in the order they first appear; one name used twice takes one value.
 '  3. [table]![column]               -> [table].[column]
 '  4. a & b                          -> a || b (Jet's text concatenation)
@@ -15,12 +15,14 @@
 ' 10. @@IDENTITY                     -> last_insert_rowid()
 ' 11. SELECT [DISTINCT] TOP n ...    -> SELECT [DISTINCT] ... LIMIT n
 ' 12. DELETE * FROM / DELETE t.* FROM -> DELETE FROM
-' 13. UPDATE a INNER JOIN b ON c SET ... [WHERE w] -> UPDATE a SET ... FROM b WHERE c [AND (w)]
+' 13. UPDATE a INNER JOIN b ON c SET a.x = ... [WHERE w] -> UPDATE a SET x = ... FROM (SELECT rowid AS J_rowid,
+'     * FROM a) AS J_ INNER JOIN b ON c WHERE a.rowid = J_.J_rowid [AND (w)] (the table updated is the one the first SET names)
 ' 14. UPDATE ... SET t.col = ...     -> SET col = ... (SQLite names the column alone)
 ' 15. CREATE PROCEDURE q AS SELECT   -> CREATE VIEW q AS SELECT (a saved query)
 ' 16. ALTER TABLE t ALTER COLUMN ... -> nothing (SQLite columns take any type)
 ' 17. TEXT/MEMO/CHAR columns in CREATE TABLE and ALTER TABLE ADD COLUMN get COLLATE NOCASE: Jet
 '     compares text without regard to case. COUNTER becomes INTEGER PRIMARY KEY AUTOINCREMENT.
+' 18. ... UNION ... ORDER BY name   -> ORDER BY n, the place of the first SELECT's column of that name
 Imports System.Text
 Imports System.Text.RegularExpressions
 
@@ -212,7 +214,7 @@ Friend Class JetSql
                 Case K.Word, K.Brk
                     Dim nm As String = NameOf_(t)
                     Dim qualified As Boolean = At(L, p) IsNot Nothing AndAlso (At(L, p).Text = "." OrElse At(L, p).Text = "!")
-                    If Not qualified AndAlso (At(L, n) Is Nothing OrElse (At(L, n).Text <> "." AndAlso At(L, n).Text <> "!" AndAlso At(L, n).Text <> "(")) AndAlso (Named.ContainsKey(nm) OrElse Extra.Contains(nm)) Then
+                    If Not qualified AndAlso (At(L, n) Is Nothing OrElse (At(L, n).Text <> "." AndAlso At(L, n).Text <> "!" AndAlso At(L, n).Text <> "(")) AndAlso (Named.ContainsKey(nm) OrElse Extra.Contains(nm) OrElse t.Text = "[?]") Then
                         ' 1, 2. A parameter by name.
                         If Not Named.ContainsKey(nm) Then Named(nm) = nextSlot : nextSlot += 1
                         L(i) = New Tok(K.Par, "?") With {.Slot = Named(nm)}
@@ -262,6 +264,33 @@ Friend Class JetSql
                 L.Add(New Tok(K.Ws, " LIMIT " & lim))
             End If
         End If
+        ' 18. ORDER BY after UNION: a name is given as the place of the first SELECT's column of that name.
+        If Is_(At(L, f), "SELECT") AndAlso FindTop(L, f, "UNION") > 0 Then
+            Dim fr As Integer = FindTop(L, f, "FROM")
+            Dim ob As Integer = -1, x As Integer = f
+            Do
+                x = FindTop(L, x + 1, "ORDER")
+                If x > 0 Then ob = x
+            Loop While x > 0
+            If fr > 0 AndAlso ob > 0 Then
+                Dim ColNames As New List(Of String)
+                Dim d As Integer = 0, last As String = Nothing
+                For x = f + 1 To fr
+                    If L(x).Text = "(" Then d += 1
+                    If L(x).Text = ")" Then d -= 1
+                    If x = fr OrElse (d = 0 AndAlso L(x).Text = ",") Then ColNames.Add(last) : last = Nothing
+                    If NameOf_(L(x)) IsNot Nothing Then last = NameOf_(L(x))
+                Next
+                For x = NextI(L, ob) + 1 To L.Count - 1
+                    Dim nm As String = NameOf_(L(x))
+                    Dim pr As Tok = At(L, PrevI(L, x))
+                    If nm IsNot Nothing AndAlso (pr.Text = "," OrElse Is_(pr, "BY")) AndAlso At(L, NextI(L, x))?.Text <> "." Then
+                        Dim ix As Integer = ColNames.FindIndex(Function(c) String.Equals(c, nm, StringComparison.OrdinalIgnoreCase))
+                        If ix >= 0 Then L(x) = New Tok(K.Num, CStr(ix + 1))
+                    End If
+                Next
+            End If
+        End If
         ' 12. DELETE * FROM.
         If Is_(At(L, f), "DELETE") Then
             Dim fr As Integer = FindTop(L, f + 1, "FROM")
@@ -269,11 +298,12 @@ Friend Class JetSql
         End If
         If Is_(At(L, f), "UPDATE") Then
             Dim st As Integer = FindTop(L, f + 1, "SET")
-            Dim jn As Integer = FindTop(L, f + 1, "JOIN")
             If st > 0 Then
-                ' 14. SET t.col = ...: each assignment's target loses its table.
                 Dim wh As Integer = FindTop(L, st, "WHERE")
                 Dim stop_ As Integer = If(wh < 0, L.Count, wh)
+                Dim Target As String = Nothing
+                ' 14. SET t.col = ...: each assignment's target loses its table; the first names the
+                ' table that is updated.
                 Dim d As Integer = 0
                 Dim x As Integer = st
                 While x < stop_
@@ -282,32 +312,47 @@ Friend Class JetSql
                     If x = st OrElse (d = 0 AndAlso L(x).Text = ",") Then
                         Dim a As Integer = NextI(L, x), b As Integer = NextI(L, a)
                         If a > 0 AndAlso b > 0 AndAlso L(b).Text = "." AndAlso NameOf_(L(a)) IsNot Nothing Then
+                            If Target Is Nothing Then Target = NameOf_(L(a))
                             L.RemoveRange(a, b - a + 1)
                             stop_ -= b - a + 1
                         End If
                     End If
                     x += 1
                 End While
-                ' 13. UPDATE a INNER JOIN b ON c SET ...
-                If jn > 0 AndAlso jn < st Then
-                    Dim jt As Integer = jn
-                    If Is_(At(L, PrevI(L, jn)), "INNER", "LEFT", "RIGHT") Then jt = PrevI(L, jn)
-                    Dim onI As Integer = FindTop(L, jn, "ON")
-                    Dim st2 As Integer = FindTop(L, f + 1, "SET")
-                    Dim wh2 As Integer = FindTop(L, st2, "WHERE")
+                ' 13. UPDATE over a join: the updated table's rows are those the join gives.
+                Dim jn As Integer = FindTop(L, f + 1, "JOIN")
+                st = FindTop(L, f + 1, "SET")
+                If jn < 0 OrElse jn > st Then jn = -1
+                For x = f + 1 To st - 1
+                    If Is_(L(x), "JOIN") Then jn = x
+                Next
+                If jn > 0 Then
+                    If Target Is Nothing Then
+                        For x = f + 1 To st - 1
+                            If NameOf_(L(x)) IsNot Nothing Then Target = NameOf_(L(x)) : Exit For
+                        Next
+                    End If
+                    ' The join keeps its text with the updated table as J_, matched to it by rowid.
+                    Dim NL As New List(Of Tok)
+                    NL.Add(New Tok(K.Word, "UPDATE [" & Target & "] "))
+                    wh = FindTop(L, st, "WHERE")
                     Dim endI As Integer = L.Count - 1
                     If L(PrevI(L, L.Count)).Text = ";" Then endI = PrevI(L, L.Count) - 1
-                    Dim A As String = Join(L, f + 1, jt - 1).Trim
-                    Dim B As String = Join(L, jn + 1, onI - 1).Trim
-                    ' Each ? keeps its slot, so the values still follow the order of the Jet text.
-                    Dim NL As New List(Of Tok)
-                    NL.Add(New Tok(K.Word, "UPDATE " & A & " "))
-                    NL.AddRange(L.GetRange(st2, If(wh2 < 0, endI, wh2 - 1) - st2 + 1))
-                    NL.Add(New Tok(K.Word, " FROM " & B & " WHERE "))
-                    NL.AddRange(L.GetRange(onI + 1, st2 - onI - 1))
-                    If wh2 > 0 Then
+                    NL.AddRange(L.GetRange(st, If(wh < 0, endI, wh - 1) - st + 1))
+                    NL.Add(New Tok(K.Word, " FROM "))
+                    For x = f + 1 To st - 1
+                        Dim t As Tok = L(x)
+                        If String.Equals(NameOf_(t), Target, StringComparison.OrdinalIgnoreCase) Then
+                            Dim q As Boolean = At(L, NextI(L, x)) IsNot Nothing AndAlso At(L, NextI(L, x)).Text = "."
+                            NL.Add(New Tok(K.Word, If(q, "J_", "(SELECT rowid AS J_rowid, * FROM [" & Target & "]) AS J_")))
+                        Else
+                            NL.Add(t)
+                        End If
+                    Next
+                    NL.Add(New Tok(K.Word, " WHERE [" & Target & "].rowid = J_.J_rowid"))
+                    If wh > 0 Then
                         NL.Add(New Tok(K.Word, " AND ("))
-                        NL.AddRange(L.GetRange(wh2 + 1, endI - wh2))
+                        NL.AddRange(L.GetRange(wh + 1, endI - wh))
                         NL.Add(New Tok(K.Sym, ")"))
                     End If
                     L = NL

@@ -1,0 +1,315 @@
+-- The blank payroll database (Settings\Database\Blank Payrolls.mdb), which the Converter copies when
+-- there is no payroll file and then upgrades by its Version number. The build makes the file from
+-- this script with sqlite3: the Jet OLE DB stand-in (stubs/JetOleDb) keeps a .mdb as a SQLite file.
+-- Tables and columns are those the program's SQL reads and writes, at version 0: the columns and
+-- saved queries that the Converter's upgrade steps add are left to them. Text compares without
+-- regard to case, as in Jet; INTEGER PRIMARY KEY AUTOINCREMENT is Jet's AutoNumber.
+CREATE TABLE [AutoEnrolment] (
+  [CalcBasis] TEXT COLLATE NOCASE, [ContSchedule] TEXT COLLATE NOCASE, [NESTEmpRef] TEXT COLLATE NOCASE,
+  [NESTPassword] TEXT COLLATE NOCASE, [NESTUserID] TEXT COLLATE NOCASE, [PayrollID] LONG,
+  [PaytSrc] TEXT COLLATE NOCASE, [ProviderName] TEXT COLLATE NOCASE, [ProviderType] TEXT COLLATE NOCASE,
+  [TaxRelief] TEXT COLLATE NOCASE);
+CREATE TABLE [Employees] (
+  [EmployeeID] INTEGER PRIMARY KEY AUTOINCREMENT, [Address1] TEXT COLLATE NOCASE,
+  [Address2] TEXT COLLATE NOCASE, [Address3] TEXT COLLATE NOCASE, [Address4] TEXT COLLATE NOCASE,
+  [AECalcBasis] TEXT COLLATE NOCASE, [AECalcBasisEmp] TEXT COLLATE NOCASE, [AECat] TEXT COLLATE NOCASE,
+  [AEEmployeeCont] CURRENCY, [AEEmployeeContAmt] CURRENCY, [AEEmployerCont] CURRENCY,
+  [AEEmployerContAmt] CURRENCY, [AEEnrolementDate] DATETIME, [AEOptOutDate] DATETIME, [AEOptOutFormSub] BIT,
+  [AEOptOutRef] TEXT COLLATE NOCASE, [AEStat] TEXT COLLATE NOCASE, [AETaxRelief] TEXT COLLATE NOCASE,
+  [ApptOfDirector] DATETIME, [BasisNonCumulative] BIT, [BenTaxedViaPR] BIT, [BirthDate] DATETIME, [DEA] BIT,
+  [DEARate] TEXT COLLATE NOCASE, [DirectorsNIC] TEXT COLLATE NOCASE, [EEACitizen] BIT, [EPM6] BIT,
+  [FlexiblyAccPensRight] BIT, [Fore1] TEXT COLLATE NOCASE, [Fore2] TEXT COLLATE NOCASE,
+  [ForeignCountry] TEXT COLLATE NOCASE, [Gender] TEXT COLLATE NOCASE, [HoursWorked] TEXT COLLATE NOCASE,
+  [IncBHC] BIT, [Initials] TEXT COLLATE NOCASE, [InOutUK] BIT, [irregularEmployment] BIT, [IsDirector] BIT,
+  [IsRegDays] BIT, [IsRegHours] BIT, [LeaveDate] DATETIME, [leaveDateSubID] LONG, [LeaveDateSubmitted] BIT,
+  [NILetter] TEXT COLLATE NOCASE, [NINO] TEXT COLLATE NOCASE, [Notes] TEXT COLLATE NOCASE, [OccPenInd] BIT,
+  [OccPensionAmount] CURRENCY, [OccPensionBereaved] BIT, [OrigSortCode] TEXT COLLATE NOCASE,
+  [P45BasisNonCumulative] BIT, [P45LeavingDate] DATETIME, [P45TaxCode] TEXT COLLATE NOCASE,
+  [P45TotalPay] CURRENCY, [P45TotalTax] CURRENCY, [PassportNumber] TEXT COLLATE NOCASE,
+  [PayFreq] TEXT COLLATE NOCASE, [PayID] TEXT COLLATE NOCASE, [PaymentToNonInd] BIT, [PayrollID] LONG,
+  [PrtnrBirthDate] DATETIME, [PrtnrFore1] TEXT COLLATE NOCASE, [PrtnrFore2] TEXT COLLATE NOCASE,
+  [PrtnrInitials] TEXT COLLATE NOCASE, [PrtnrNINO] TEXT COLLATE NOCASE, [PrtnrSur] TEXT COLLATE NOCASE,
+  [PrtnrTtl] TEXT COLLATE NOCASE, [RecSortCode] TEXT COLLATE NOCASE, [RegDayRate] CURRENCY,
+  [RegHourRate] CURRENCY, [RegNoDays] CURRENCY, [RegNoHours] CURRENCY, [RegNonTxblAmt] CURRENCY,
+  [regPayAmount] CURRENCY, [RegPaytTyp] TEXT COLLATE NOCASE, [RegTxblAmt] CURRENCY, [SCON] TEXT COLLATE NOCASE,
+  [slPlanType] TEXT COLLATE NOCASE, [SrtrStudentLoan] BIT, [StartDate] DATETIME, [startDateSubID] LONG,
+  [startDateSubmitted] BIT, [StartDec] TEXT COLLATE NOCASE, [StartingForm] TEXT COLLATE NOCASE,
+  [Stay183DaysOrMore] BIT, [StayLessThan183Days] BIT, [StudentLoan] BIT, [Sur] TEXT COLLATE NOCASE,
+  [TaxCode] TEXT COLLATE NOCASE, [TaxWkOfApptOfDirector] TEXT COLLATE NOCASE, [Ttl] TEXT COLLATE NOCASE,
+  [UKPostcode] TEXT COLLATE NOCASE);
+CREATE TABLE [HighWaterMark] (
+  [hwID] INTEGER PRIMARY KEY AUTOINCREMENT, [HighWaterMark] CURRENCY, [payrollID] LONG,
+  [Type] TEXT COLLATE NOCASE);
+CREATE TABLE [NESTContributionSchedules] (
+  [ContSchedID] INTEGER PRIMARY KEY AUTOINCREMENT, [ContRef] TEXT COLLATE NOCASE, [DueDate] DATETIME,
+  [EPED] DATETIME, [EPSD] DATETIME, [Frequency] TEXT COLLATE NOCASE, [NESTEmployerID] LONG,
+  [PaymentSource] TEXT COLLATE NOCASE, [Status] TEXT COLLATE NOCASE, [TotalAmount] CURRENCY);
+CREATE TABLE [NESTEmployers] (
+  [NESTEmployerID] INTEGER PRIMARY KEY AUTOINCREMENT, [EmployerStatus] TEXT COLLATE NOCASE,
+  [NESTEmployerReferenceNumber] TEXT COLLATE NOCASE, [NESTPassword] TEXT COLLATE NOCASE,
+  [NESTUserID] TEXT COLLATE NOCASE, [OrganizationName] TEXT COLLATE NOCASE, [PAYEOffNo] TEXT COLLATE NOCASE,
+  [PAYEOffRef] TEXT COLLATE NOCASE);
+CREATE TABLE [NESTRecord] (
+  [EmpCont] CURRENCY, [MbrCont] CURRENCY, [NINO] TEXT COLLATE NOCASE, [PenEarn] CURRENCY, [SubID] LONG,
+  [Surname] TEXT COLLATE NOCASE, [UniqueID] TEXT COLLATE NOCASE);
+CREATE TABLE [NESTSubmission] (
+  [nsID] INTEGER PRIMARY KEY AUTOINCREMENT, [employerID] TEXT COLLATE NOCASE, [IsSubmitted] BIT,
+  [subDate] DATETIME, [subType] TEXT COLLATE NOCASE);
+CREATE TABLE [NILettersV] (
+  [NILnVID] INTEGER PRIMARY KEY AUTOINCREMENT, [DefermentRefunds] BIT, [EmeConts] CURRENCY,
+  [EmeContsYTD] CURRENCY, [EmrConts] CURRENCY, [EmrContsYTD] CURRENCY, [GrossForNI] CURRENCY,
+  [GrossForNIYTD] CURRENCY, [LEL] CURRENCY, [LELtoPT] CURRENCY, [LELtoST] CURRENCY,
+  [Letter] TEXT COLLATE NOCASE, [OverUEL] CURRENCY, [PaymentID] LONG, [PTtoUAP] CURRENCY,
+  [SCON] TEXT COLLATE NOCASE, [STtoPT] CURRENCY, [UAPtoUEL] CURRENCY);
+CREATE TABLE [P32s] (
+  [P32ID] INTEGER PRIMARY KEY AUTOINCREMENT, [ALAllowanceToDate] CURRENCY, [ALDueThisMonth] CURRENCY,
+  [ALDueToDate] CURRENCY, [ALPreviouslyPaid] CURRENCY, [ALRelevantPayToDate] CURRENCY, [AmountDue] CURRENCY,
+  [ASPPNIComp] CURRENCY, [ASPPRec] CURRENCY, [CISDedMade] CURRENCY, [CISDedSuffered] CURRENCY,
+  [GrossNICs] CURRENCY, [IncTaxSubCont] CURRENCY, [Manual] BIT, [MonthNo] LONG, [NetNICs] CURRENCY,
+  [OSPPNIComp] CURRENCY, [OSPPRec] CURRENCY, [PAYEIncTax] CURRENCY, [PayrollID] LONG, [PymtFromDt] DATETIME,
+  [PymtToDt] DATETIME, [SAPNIComp] CURRENCY, [SAPRec] CURRENCY, [SMPNIComp] CURRENCY, [SMPRec] CURRENCY,
+  [SSPRec] CURRENCY, [StudLoanDeds] CURRENCY, [TotDedsFromNICs] CURRENCY, [TYStartDate] DATETIME);
+CREATE TABLE [P60NILandV] (
+  [EmployeeNIC] CURRENCY, [LEL] CURRENCY, [LELtoPT] CURRENCY, [NILetter] TEXT COLLATE NOCASE, [P60ID] LONG,
+  [PTtoUAP] CURRENCY, [UAPtoUEL] CURRENCY);
+CREATE TABLE [P60s] (
+  [p60ID] INTEGER PRIMARY KEY AUTOINCREMENT, [AddressLine1] TEXT COLLATE NOCASE,
+  [AddressLine2] TEXT COLLATE NOCASE, [AddressLine3] TEXT COLLATE NOCASE, [AddressLine4] TEXT COLLATE NOCASE,
+  [ASPPYTD] CURRENCY, [EmployeeID] LONG, [FinalTaxCode] TEXT COLLATE NOCASE,
+  [ForeignCountry] TEXT COLLATE NOCASE, [ForenamesOrInitials] TEXT COLLATE NOCASE, [Month1] BIT,
+  [NINO] TEXT COLLATE NOCASE, [OSPPYTD] CURRENCY, [PayID] TEXT COLLATE NOCASE, [PayinPrevEmployment] CURRENCY,
+  [PayInThisEmployment] CURRENCY, [SAPYTD] CURRENCY, [ShPPYTD] CURRENCY, [SMPYTD] CURRENCY, [SSPYTD] CURRENCY,
+  [StudentLoanDeductions] CURRENCY, [Surname] TEXT COLLATE NOCASE, [TaxInPrevEmployment] CURRENCY,
+  [TaxinThisEmployment] CURRENCY, [TotalPayForYear] CURRENCY, [TotalTaxForYear] CURRENCY,
+  [UKPostcode] TEXT COLLATE NOCASE, [Week1] BIT, [yearEndID] LONG);
+CREATE TABLE [Payments] (
+  [PaymentID] INTEGER PRIMARY KEY AUTOINCREMENT, [ ] CURRENCY, [AECalcBasis] TEXT COLLATE NOCASE,
+  [AECalcBasisEmp] TEXT COLLATE NOCASE, [AECat] TEXT COLLATE NOCASE, [AEDatePaid] DATETIME,
+  [AEEmployeeCont] CURRENCY, [AEEmployeeContAmt] CURRENCY, [AEEmployeeContDed] CURRENCY,
+  [AEEmployerCont] CURRENCY, [AEEmployerContAmt] CURRENCY, [AEEmployerContDed] CURRENCY,
+  [AEEnrolementDate] DATETIME, [AEFLPenEarnEmpeeCont] CURRENCY, [AEGrosPenEarn] CURRENCY,
+  [AEGrosQualEarn] CURRENCY, [AENonPaytReason] TEXT COLLATE NOCASE, [AEOptOutDate] DATETIME,
+  [AEPensionable] CURRENCY, [AEStat] TEXT COLLATE NOCASE, [AETaxRelief] TEXT COLLATE NOCASE,
+  [ASPPYTD] CURRENCY, [BACSRndStr] TEXT COLLATE NOCASE, [BasicPay] CURRENCY, [BasisNonCumulative] BIT,
+  [BenefitsTaxedViaPayroll] CURRENCY, [Bonus] CURRENCY, [DayRate] CURRENCY, [DEA] CURRENCY,
+  [DednsFromNetPay] CURRENCY, [DirectorsNIC] TEXT COLLATE NOCASE, [EmpeeContribnsNotPaid] CURRENCY,
+  [EmpeeContribnsPaid] CURRENCY, [EmpID] LONG, [employeeID] LONG, [ExtRef] TEXT COLLATE NOCASE,
+  [FlexiblyAccPensRight] BIT, [FPSSubmitted] BIT, [FTD_ASPPYTD] CURRENCY,
+  [FTD_BenefitsTaxedViaPayrollYTD] CURRENCY, [FTD_EmpeeContribnsNotPaidYTD] CURRENCY,
+  [FTD_EmpeeContribnsPaidYTD] CURRENCY, [FTD_EmpeeContribnsYTD] CURRENCY,
+  [FTD_GrossEarningsForNICsYTD] CURRENCY, [FTD_OSPPYTD] CURRENCY, [FTD_SAPYTD] CURRENCY,
+  [FTD_ShPPYTD] CURRENCY, [FTD_SMPYTD] CURRENCY, [FTD_SSPYTD] CURRENCY, [FTD_StudentLoansTD] CURRENCY,
+  [FTDGrossPay] CURRENCY, [FTDTaxablePay] CURRENCY, [FTDTotalTax] CURRENCY, [GrossPay] CURRENCY,
+  [GrossPayExcTCP] CURRENCY, [HourRate] CURRENCY, [HoursWorked] TEXT COLLATE NOCASE, [IncBHC] BIT,
+  [IsDays] BIT, [IsDirector] BIT, [IsHours] BIT, [ItemsSubjectToClass1NIC] CURRENCY,
+  [lateReportingReason] TEXT COLLATE NOCASE, [MonthNo] LONG, [NoDays] CURRENCY, [NoHours] CURRENCY,
+  [NonTaxOrNICPmt] CURRENCY, [OHours] CURRENCY, [OHoursAlt] CURRENCY, [OldPayID] CURRENCY, [OnStrike] BIT,
+  [ORate] CURRENCY, [ORateAlt] CURRENCY, [OrigSortCode] TEXT COLLATE NOCASE, [OSPPYTD] CURRENCY,
+  [OverTime] CURRENCY, [PayAfterStatDedns] CURRENCY, [PayFreq] TEXT COLLATE NOCASE,
+  [PayId] TEXT COLLATE NOCASE, [payIDChanged] BIT, [paymentAfterLeaving] BIT, [PaytTyp] TEXT COLLATE NOCASE,
+  [PensionDeathBen] BIT, [PeriodsCovered] TEXT COLLATE NOCASE, [PmtDate] DATETIME, [prID] LONG, [Printed] BIT,
+  [RecSortCode] TEXT COLLATE NOCASE, [REfunded] BIT, [RefundID] LONG, [SAPYTD] CURRENCY,
+  [SCON] TEXT COLLATE NOCASE, [ShPPYTD] CURRENCY, [SmallEmpStatRecRate] BIT, [SMPYTD] CURRENCY,
+  [SSPYTD] CURRENCY, [StudentLoanRecovered] CURRENCY, [SubID] LONG, [TaxablePay] CURRENCY,
+  [TaxCode] TEXT COLLATE NOCASE, [TaxDeductedOrRefunded] CURRENCY, [TCPAmount] CURRENCY,
+  [TCPType] TEXT COLLATE NOCASE, [UCFPLSNonTax] CURRENCY, [UCFPLSTot] CURRENCY, [UnpaidAbsence] BIT,
+  [UseEmeTaxCode] BIT, [WeekNo] LONG);
+CREATE TABLE [PayrolledCars] (
+  [prcID] INTEGER PRIMARY KEY AUTOINCREMENT, [Amendment] BIT, [AvailFrom] DATETIME, [AvailTo] DATETIME,
+  [CashEquiv] CURRENCY, [CO2] TEXT COLLATE NOCASE, [EmpID] LONG, [FPSComplete] BIT, [FPSSubID] LONG,
+  [FreeFuelCashEquiv] CURRENCY, [FreeFuelProvided] DATETIME, [FreeFuelWithdrawn] DATETIME,
+  [Fuel] TEXT COLLATE NOCASE, [ID] LONG, [Make] TEXT COLLATE NOCASE, [Price] CURRENCY);
+CREATE TABLE [Payrolls] (
+  [PayrollID] INTEGER PRIMARY KEY AUTOINCREMENT, [ALConCompLevyAll] CURRENCY, [ALNotReq] BIT, [Ceased] BIT,
+  [ContactFore1] TEXT COLLATE NOCASE, [ContactFore2] TEXT COLLATE NOCASE, [ContactSur] TEXT COLLATE NOCASE,
+  [contactTelNo] TEXT COLLATE NOCASE, [ContactTtl] TEXT COLLATE NOCASE, [CorpTaxRef] TEXT COLLATE NOCASE,
+  [CurrTaxYrEndDate] DATETIME, [DateCeased] DATETIME, [defDate] DATETIME, [DoNotSubmit] TEXT COLLATE NOCASE,
+  [EAApplicable] TEXT COLLATE NOCASE, [EAClaimed] TEXT COLLATE NOCASE, [empAddress1] TEXT COLLATE NOCASE,
+  [empAddress2] TEXT COLLATE NOCASE, [empAddress3] TEXT COLLATE NOCASE, [empAddress4] TEXT COLLATE NOCASE,
+  [empName] TEXT COLLATE NOCASE, [empPostcode] TEXT COLLATE NOCASE, [EncSenderID] TEXT COLLATE NOCASE,
+  [EncSenderPassword] TEXT COLLATE NOCASE, [HMRCOfficeName] TEXT COLLATE NOCASE,
+  [HMRCOfficeNo] TEXT COLLATE NOCASE, [HMRCOfficeRef] TEXT COLLATE NOCASE, [payrollName] TEXT COLLATE NOCASE,
+  [SelfAssUnTaxRef] TEXT COLLATE NOCASE, [senderType] TEXT COLLATE NOCASE, [SmallEmpStatRecRate] BIT,
+  [TaxRef] TEXT COLLATE NOCASE);
+CREATE TABLE [PrevFigures] (
+  [pfID] INTEGER PRIMARY KEY AUTOINCREMENT, [empID] LONG, [PFTDBenTaxedViaPR] CURRENCY,
+  [PFTDEmpeePenContsNUPNA] CURRENCY, [PFTDEmpeePenContsUPNA] CURRENCY, [PFTDEmployeeNI] CURRENCY,
+  [PFTDEmployerNI] CURRENCY, [PFTDGross] CURRENCY, [PFTDGrossForNI] CURRENCY, [PFTDLEL] CURRENCY,
+  [PFTDLELToPT] CURRENCY, [PFTDNILetter] TEXT COLLATE NOCASE, [PFTDPTToUEL] CURRENCY, [PFTDSAP] CURRENCY,
+  [PFTDShPP] CURRENCY, [PFTDSL] CURRENCY, [PFTDSMP] CURRENCY, [PFTDSPP] CURRENCY, [PFTDTax] CURRENCY,
+  [PFTDTaxYearEndDate] DATETIME, [prID] LONG);
+CREATE TABLE [SchedRec] (
+  [schRecID] INTEGER PRIMARY KEY AUTOINCREMENT, [Amount] CURRENCY, [EndDate] DATETIME, [IsLinked] BIT,
+  [IsPaid] BIT, [IsWk1to6] BIT, [StartDate] DATETIME, [StatID] LONG, [WeekNo] LONG);
+CREATE TABLE [SchedRecPayt] (
+  [srpID] INTEGER PRIMARY KEY AUTOINCREMENT, [paytID] LONG, [srID] LONG);
+CREATE TABLE [Statutory] (
+  [StatID] INTEGER PRIMARY KEY AUTOINCREMENT, [AWE] CURRENCY, [BabyBornDate] DATETIME, [BabyDueDate] DATETIME,
+  [BDW_SAT] DATETIME, [BDW_SUN] DATETIME, [CalcForAdpoption] BIT, [CalcForBirth] BIT, [CondMet] BIT,
+  [DateChildPlaced] DATETIME, [DateMatchNotified] DATETIME, [EarningRate] CURRENCY, [employeeID] LONG,
+  [ExpectedDOB] DATETIME, [IntSMPStartDate] DATETIME, [IsMother] BIT, [MIN_SMP_START] DATETIME,
+  [NoConsWeek] CURRENCY, [NoQualDays] TEXT COLLATE NOCASE, [NoWaitingDays] TEXT COLLATE NOCASE,
+  [NoWeeks] TEXT COLLATE NOCASE, [NumWeeks] CURRENCY, [OddDays] TEXT COLLATE NOCASE,
+  [PeriodCanRunFromDt] DATETIME, [PeriodCanRunToDt] DATETIME, [PIWFrom] DATETIME, [PIWTo] DATETIME,
+  [PregRelIllStartDate] DATETIME, [PrevAWE] CURRENCY, [PrevLastDay] DATETIME, [PrevLink] BIT,
+  [PrevMetConditions] BIT, [PrevNoWaitingDays] TEXT COLLATE NOCASE, [PrevNoWeeks] TEXT COLLATE NOCASE,
+  [PrevOddDays] TEXT COLLATE NOCASE, [PRI_START] DATETIME, [QDFri] BIT, [QDMon] BIT, [QDSat] BIT, [QDSun] BIT,
+  [QDThu] BIT, [QDTue] BIT, [QDWed] BIT, [QW_SAT] DATETIME, [QW_SUN] DATETIME,
+  [SC7_MotherReturnedToWorkDt] DATETIME, [SC7_SMPorMAPeriodFromDt] DATETIME, [SC7_SMPorMAPeriodToDt] DATETIME,
+  [SelectedPeriodEndDate] DATETIME, [SelectedPeriodStartDate] DATETIME, [SSPDue] CURRENCY,
+  [SSPEndDate] DATETIME, [StartDate] DATETIME, [StatType] TEXT COLLATE NOCASE, [TotalAnnC1NICGTTH] BIT,
+  [TotalAnnC1NICLTETH] BIT);
+CREATE TABLE [Submissions] (
+  [subID] INTEGER PRIMARY KEY AUTOINCREMENT, [ClassString] TEXT COLLATE NOCASE,
+  [CorrelationID] TEXT COLLATE NOCASE, [documentRef] TEXT COLLATE NOCASE, [ErrorFile] TEXT COLLATE NOCASE,
+  [IRmark] TEXT COLLATE NOCASE, [RecFile] TEXT COLLATE NOCASE, [SenderID] CURRENCY,
+  [Status] TEXT COLLATE NOCASE, [SubmissionType] TEXT COLLATE NOCASE, [TimeStamp] DATETIME,
+  [xmlFile] TEXT COLLATE NOCASE);
+CREATE TABLE [Version] (
+  [Number] LONG);
+CREATE TABLE [WorkingDays] (
+  [wdID] INTEGER PRIMARY KEY AUTOINCREMENT, [DateWorked] DATETIME, [KITDay] BIT, [StatID] LONG);
+CREATE TABLE [YearEnds] (
+  [YearEndID] INTEGER PRIMARY KEY AUTOINCREMENT, [payrollID] LONG, [taxYearEndDate] DATETIME);
+CREATE TABLE [ArcEmployees] (
+  [ArcID] LONG, [Address1] TEXT COLLATE NOCASE, [Address2] TEXT COLLATE NOCASE, [Address3] TEXT COLLATE NOCASE,
+  [Address4] TEXT COLLATE NOCASE, [AECalcBasis] TEXT COLLATE NOCASE, [AECalcBasisEmp] TEXT COLLATE NOCASE,
+  [AECat] TEXT COLLATE NOCASE, [AEEmployeeCont] CURRENCY, [AEEmployeeContAmt] CURRENCY,
+  [AEEmployerCont] CURRENCY, [AEEmployerContAmt] CURRENCY, [AEEnrolementDate] DATETIME,
+  [AEOptOutDate] DATETIME, [AEOptOutFormSub] BIT, [AEOptOutRef] TEXT COLLATE NOCASE,
+  [AEStat] TEXT COLLATE NOCASE, [AETaxRelief] TEXT COLLATE NOCASE, [ApptOfDirector] DATETIME,
+  [BasisNonCumulative] BIT, [BenTaxedViaPR] BIT, [BirthDate] DATETIME, [DEA] BIT,
+  [DEARate] TEXT COLLATE NOCASE, [DirectorsNIC] TEXT COLLATE NOCASE, [EEACitizen] BIT, [EmployeeID] LONG,
+  [EPM6] BIT, [FlexiblyAccPensRight] BIT, [Fore1] TEXT COLLATE NOCASE, [Fore2] TEXT COLLATE NOCASE,
+  [ForeignCountry] TEXT COLLATE NOCASE, [Gender] TEXT COLLATE NOCASE, [HoursWorked] TEXT COLLATE NOCASE,
+  [IncBHC] BIT, [Initials] TEXT COLLATE NOCASE, [InOutUK] BIT, [irregularEmployment] BIT, [IsDirector] BIT,
+  [IsRegDays] BIT, [IsRegHours] BIT, [LeaveDate] DATETIME, [leaveDateSubID] LONG, [LeaveDateSubmitted] BIT,
+  [NILetter] TEXT COLLATE NOCASE, [NINO] TEXT COLLATE NOCASE, [Notes] TEXT COLLATE NOCASE, [OccPenInd] BIT,
+  [OccPensionAmount] CURRENCY, [OccPensionBereaved] BIT, [OrigSortCode] TEXT COLLATE NOCASE,
+  [P45BasisNonCumulative] BIT, [P45LeavingDate] DATETIME, [P45TaxCode] TEXT COLLATE NOCASE,
+  [P45TotalPay] CURRENCY, [P45TotalTax] CURRENCY, [PassportNumber] TEXT COLLATE NOCASE,
+  [PayFreq] TEXT COLLATE NOCASE, [PayId] TEXT COLLATE NOCASE, [PaymentToNonInd] BIT, [PayrollID] LONG,
+  [PrtnrBirthDate] DATETIME, [PrtnrFore1] TEXT COLLATE NOCASE, [PrtnrFore2] TEXT COLLATE NOCASE,
+  [PrtnrInitials] TEXT COLLATE NOCASE, [PrtnrNINO] TEXT COLLATE NOCASE, [PrtnrSur] TEXT COLLATE NOCASE,
+  [PrtnrTtl] TEXT COLLATE NOCASE, [RecSortCode] TEXT COLLATE NOCASE, [RegDayRate] CURRENCY,
+  [RegHourRate] CURRENCY, [RegNoDays] CURRENCY, [RegNoHours] CURRENCY, [RegNonTxblAmt] CURRENCY,
+  [regPayAmount] CURRENCY, [RegPaytTyp] TEXT COLLATE NOCASE, [RegTxblAmt] CURRENCY, [SCON] TEXT COLLATE NOCASE,
+  [slPlanType] TEXT COLLATE NOCASE, [SrtrStudentLoan] BIT, [StartDate] DATETIME, [startDateSubID] LONG,
+  [startDateSubmitted] BIT, [StartDec] TEXT COLLATE NOCASE, [StartingForm] TEXT COLLATE NOCASE,
+  [Stay183DaysOrMore] BIT, [StayLessThan183Days] BIT, [StudentLoan] BIT, [Sur] TEXT COLLATE NOCASE,
+  [TaxCode] TEXT COLLATE NOCASE, [TaxWkOfApptOfDirector] TEXT COLLATE NOCASE, [Ttl] TEXT COLLATE NOCASE,
+  [UKPostcode] TEXT COLLATE NOCASE);
+CREATE TABLE [ArcNILettersV] (
+  [ArcID] LONG, [DefermentRefunds] BIT, [EmeConts] CURRENCY, [EmeContsYTD] CURRENCY, [EmrConts] CURRENCY,
+  [EmrContsYTD] CURRENCY, [GrossForNI] CURRENCY, [GrossForNIYTD] CURRENCY, [LEL] CURRENCY, [LELtoPT] CURRENCY,
+  [LELtoST] CURRENCY, [Letter] TEXT COLLATE NOCASE, [NILnVID] LONG, [OverUEL] CURRENCY, [PaymentID] LONG,
+  [PTtoUAP] CURRENCY, [SCON] TEXT COLLATE NOCASE, [STtoPT] CURRENCY, [UAPtoUEL] CURRENCY);
+CREATE TABLE [ArcP32s] (
+  [ArcID] LONG, [ALAllowanceToDate] CURRENCY, [ALDueThisMonth] CURRENCY, [ALDueToDate] CURRENCY,
+  [ALPreviouslyPaid] CURRENCY, [ALRelevantPayToDate] CURRENCY, [AmountDue] CURRENCY, [ASPPNIComp] CURRENCY,
+  [ASPPRec] CURRENCY, [CISDedMade] CURRENCY, [CISDedSuffered] CURRENCY, [GrossNICs] CURRENCY,
+  [IncTaxSubCont] CURRENCY, [Manual] BIT, [MonthNo] LONG, [NetNICs] CURRENCY, [OSPPNIComp] CURRENCY,
+  [OSPPRec] CURRENCY, [P32ID] LONG, [PAYEIncTax] CURRENCY, [PayrollID] LONG, [PymtFromDt] DATETIME,
+  [PymtToDt] DATETIME, [SAPNIComp] CURRENCY, [SAPRec] CURRENCY, [SMPNIComp] CURRENCY, [SMPRec] CURRENCY,
+  [SSPRec] CURRENCY, [StudLoanDeds] CURRENCY, [TotDedsFromNICs] CURRENCY, [TYStartDate] DATETIME);
+CREATE TABLE [ArcPayments] (
+  [ArcID] LONG, [AECalcBasis] TEXT COLLATE NOCASE, [AECalcBasisEmp] TEXT COLLATE NOCASE,
+  [AECat] TEXT COLLATE NOCASE, [AEDatePaid] DATETIME, [AEEmployeeCont] CURRENCY, [AEEmployeeContAmt] CURRENCY,
+  [AEEmployeeContDed] CURRENCY, [AEEmployerCont] CURRENCY, [AEEmployerContAmt] CURRENCY,
+  [AEEmployerContDed] CURRENCY, [AEEnrolementDate] DATETIME, [AEFLPenEarnEmpeeCont] CURRENCY,
+  [AEGrosPenEarn] CURRENCY, [AEGrosQualEarn] CURRENCY, [AENonPaytReason] TEXT COLLATE NOCASE,
+  [AEOptOutDate] DATETIME, [AEPensionable] CURRENCY, [AEStat] TEXT COLLATE NOCASE,
+  [AETaxRelief] TEXT COLLATE NOCASE, [ASPPYTD] CURRENCY, [BACSRndStr] TEXT COLLATE NOCASE, [BasicPay] CURRENCY,
+  [BasisNonCumulative] BIT, [BenefitsTaxedViaPayroll] CURRENCY, [Bonus] CURRENCY, [DayRate] CURRENCY,
+  [DEA] CURRENCY, [DednsFromNetPay] CURRENCY, [DirectorsNIC] TEXT COLLATE NOCASE,
+  [EmpeeContribnsNotPaid] CURRENCY, [EmpeeContribnsPaid] CURRENCY, [employeeID] LONG,
+  [ExtRef] TEXT COLLATE NOCASE, [FlexiblyAccPensRight] BIT, [FPSSubmitted] BIT, [FTD_ASPPYTD] CURRENCY,
+  [FTD_BenefitsTaxedViaPayrollYTD] CURRENCY, [FTD_EmpeeContribnsNotPaidYTD] CURRENCY,
+  [FTD_EmpeeContribnsPaidYTD] CURRENCY, [FTD_EmpeeContribnsYTD] CURRENCY,
+  [FTD_GrossEarningsForNICsYTD] CURRENCY, [FTD_OSPPYTD] CURRENCY, [FTD_SAPYTD] CURRENCY,
+  [FTD_ShPPYTD] CURRENCY, [FTD_SMPYTD] CURRENCY, [FTD_SSPYTD] CURRENCY, [FTD_StudentLoansTD] CURRENCY,
+  [FTDGrossPay] CURRENCY, [FTDTaxablePay] CURRENCY, [FTDTotalTax] CURRENCY, [GrossPay] CURRENCY,
+  [GrossPayExcTCP] CURRENCY, [HourRate] CURRENCY, [HoursWorked] TEXT COLLATE NOCASE, [IncBHC] BIT,
+  [IsDays] BIT, [IsDirector] BIT, [IsHours] BIT, [ItemsSubjectToClass1NIC] CURRENCY,
+  [lateReportingReason] TEXT COLLATE NOCASE, [MonthNo] LONG, [NoDays] CURRENCY, [NoHours] CURRENCY,
+  [NonTaxOrNICPmt] CURRENCY, [OHours] CURRENCY, [OHoursAlt] CURRENCY, [OldPayID] CURRENCY, [OnStrike] BIT,
+  [ORate] CURRENCY, [ORateAlt] CURRENCY, [OrigSortCode] TEXT COLLATE NOCASE, [OSPPYTD] CURRENCY,
+  [Overtime] CURRENCY, [PayAfterStatDedns] CURRENCY, [PayFreq] TEXT COLLATE NOCASE,
+  [PayId] TEXT COLLATE NOCASE, [payIDChanged] BIT, [paymentAfterLeaving] BIT, [paymentID] LONG,
+  [PaytTyp] TEXT COLLATE NOCASE, [PensionDeathBen] BIT, [PeriodsCovered] TEXT COLLATE NOCASE,
+  [PmtDate] DATETIME, [Printed] BIT, [RecSortCode] TEXT COLLATE NOCASE, [Refunded] BIT, [RefundID] LONG,
+  [SAPYTD] CURRENCY, [SCON] TEXT COLLATE NOCASE, [ShPPYTD] CURRENCY, [SmallEmpStatRecRate] BIT,
+  [SMPYTD] CURRENCY, [SSPYTD] CURRENCY, [StudentLoanRecovered] CURRENCY, [SubID] LONG, [TaxablePay] CURRENCY,
+  [TaxCode] TEXT COLLATE NOCASE, [TaxDeductedOrRefunded] CURRENCY, [TCPAmount] CURRENCY,
+  [TCPType] TEXT COLLATE NOCASE, [UCFPLSNonTax] CURRENCY, [UCFPLSTot] CURRENCY, [UnpaidAbsence] BIT,
+  [UseEmeTaxCode] BIT, [WeekNo] LONG);
+CREATE TABLE [ArcPayrolledCars] (
+  [ArcID] LONG, [Amendment] BIT, [AvailFrom] DATETIME, [AvailTo] DATETIME, [CashEquiv] CURRENCY,
+  [CO2] TEXT COLLATE NOCASE, [empID] LONG, [FPSComplete] BIT, [FPSSubID] LONG, [FreeFuelCashEquiv] CURRENCY,
+  [FreeFuelProvided] DATETIME, [FreeFuelWithdrawn] DATETIME, [Fuel] TEXT COLLATE NOCASE, [ID] LONG,
+  [Make] TEXT COLLATE NOCASE, [prcID] LONG, [Price] CURRENCY);
+CREATE TABLE [ArcPrevFigures] (
+  [ArcID] LONG, [empID] LONG, [pfID] LONG, [PFTDBenTaxedViaPR] CURRENCY, [PFTDEmpeePenContsNUPNA] CURRENCY,
+  [PFTDEmpeePenContsUPNA] CURRENCY, [PFTDEmployeeNI] CURRENCY, [PFTDEmployerNI] CURRENCY, [PFTDGross] CURRENCY,
+  [PFTDGrossForNI] CURRENCY, [PFTDLEL] CURRENCY, [PFTDLELToPT] CURRENCY, [PFTDNILetter] TEXT COLLATE NOCASE,
+  [PFTDPTToUEL] CURRENCY, [PFTDSAP] CURRENCY, [PFTDShPP] CURRENCY, [PFTDSL] CURRENCY, [PFTDSMP] CURRENCY,
+  [PFTDSPP] CURRENCY, [PFTDTax] CURRENCY, [PFTDTaxYearEndDate] DATETIME, [prID] LONG);
+CREATE TABLE [ArcSchedRec] (
+  [ArcID] LONG, [Amount] CURRENCY, [EndDate] DATETIME, [IsLinked] BIT, [IsPaid] BIT, [IsWk1to6] BIT,
+  [schRecID] LONG, [StartDate] DATETIME, [statID] LONG, [WeekNo] LONG);
+CREATE TABLE [ArcSchedRecPayt] (
+  [ArcID] LONG, [paytID] LONG, [srID] LONG, [srpID] LONG);
+CREATE TABLE [ArcStatutory] (
+  [ArcID] LONG, [AWE] CURRENCY, [BabyBornDate] DATETIME, [BabyDueDate] DATETIME, [BDW_SAT] DATETIME,
+  [BDW_SUN] DATETIME, [CalcForAdpoption] BIT, [CalcForBirth] BIT, [CondMet] BIT, [DateChildPlaced] DATETIME,
+  [DateMatchNotified] DATETIME, [EarningRate] CURRENCY, [employeeID] LONG, [ExpectedDOB] DATETIME,
+  [IntSMPStartDate] DATETIME, [IsMother] BIT, [MIN_SMP_START] DATETIME, [NoConsWeek] CURRENCY,
+  [NoQualDays] TEXT COLLATE NOCASE, [NoWaitingDays] TEXT COLLATE NOCASE, [NoWeeks] TEXT COLLATE NOCASE,
+  [NumWeeks] CURRENCY, [OddDays] TEXT COLLATE NOCASE, [PeriodCanRunFromDt] DATETIME,
+  [PeriodCanRunToDt] DATETIME, [PIWFrom] DATETIME, [PIWTo] DATETIME, [PregRelIllStartDate] DATETIME,
+  [PrevAWE] CURRENCY, [PrevLastDay] DATETIME, [PrevLink] BIT, [PrevMetConditions] BIT,
+  [PrevNoWaitingDays] TEXT COLLATE NOCASE, [PrevNoWeeks] TEXT COLLATE NOCASE,
+  [PrevOddDays] TEXT COLLATE NOCASE, [PRI_START] DATETIME, [QDFri] BIT, [QDMon] BIT, [QDSat] BIT, [QDSun] BIT,
+  [QDThu] BIT, [QDTue] BIT, [QDWed] BIT, [QW_SAT] DATETIME, [QW_SUN] DATETIME,
+  [SC7_MotherReturnedToWorkDt] DATETIME, [SC7_SMPorMAPeriodFromDt] DATETIME, [SC7_SMPorMAPeriodToDt] DATETIME,
+  [SelectedPeriodEndDate] DATETIME, [SelectedPeriodStartDate] DATETIME, [SSPDue] CURRENCY,
+  [SSPEndDate] DATETIME, [StartDate] DATETIME, [statID] LONG, [StatType] TEXT COLLATE NOCASE,
+  [TotalAnnC1NICGTTH] BIT, [TotalAnnC1NICLTETH] BIT);
+CREATE TABLE [ArcWorkingDays] (
+  [ArcID] LONG, [DateWorked] DATETIME, [KITDay] BIT, [statID] LONG, [wdID] LONG);
+CREATE TABLE [DeletedNILettersV] (
+  [DefermentRefunds] BIT, [EmeConts] CURRENCY, [EmeContsYTD] CURRENCY, [EmrConts] CURRENCY,
+  [EmrContsYTD] CURRENCY, [GrossForNI] CURRENCY, [GrossForNIYTD] CURRENCY, [LEL] CURRENCY, [LELtoPT] CURRENCY,
+  [LELtoST] CURRENCY, [Letter] TEXT COLLATE NOCASE, [OverUEL] CURRENCY, [paymentID] LONG, [PTtoUAP] CURRENCY,
+  [SCON] TEXT COLLATE NOCASE, [STtoPT] CURRENCY, [UAPtoUEL] CURRENCY);
+CREATE TABLE [DeletedPayments] (
+  [AECalcBasis] TEXT COLLATE NOCASE, [AECalcBasisEmp] TEXT COLLATE NOCASE, [AECat] TEXT COLLATE NOCASE,
+  [AEDatePaid] DATETIME, [AEEmployeeCont] CURRENCY, [AEEmployeeContAmt] CURRENCY, [AEEmployeeContDed] CURRENCY,
+  [AEEmployerCont] CURRENCY, [AEEmployerContAmt] CURRENCY, [AEEmployerContDed] CURRENCY,
+  [AEEnrolementDate] DATETIME, [AEFLPenEarnEmpeeCont] CURRENCY, [AEGrosPenEarn] CURRENCY,
+  [AEGrosQualEarn] CURRENCY, [AENonPaytReason] TEXT COLLATE NOCASE, [AEOptOutDate] DATETIME,
+  [AEPensionable] CURRENCY, [AEStat] TEXT COLLATE NOCASE, [AETaxRelief] TEXT COLLATE NOCASE,
+  [ASPPYTD] CURRENCY, [BACSRndStr] TEXT COLLATE NOCASE, [BasicPay] CURRENCY, [BasisNonCumulative] BIT,
+  [BenefitsTaxedViaPayroll] CURRENCY, [Bonus] CURRENCY, [DayRate] CURRENCY, [DEA] CURRENCY,
+  [DednsFromNetPay] CURRENCY, [DirectorsNIC] TEXT COLLATE NOCASE, [EmpeeContribnsNotPaid] CURRENCY,
+  [EmpeeContribnsPaid] CURRENCY, [employeeID] LONG, [ExtRef] TEXT COLLATE NOCASE, [FlexiblyAccPensRight] BIT,
+  [FPSSubmitted] BIT, [FTD_ASPPYTD] CURRENCY, [FTD_BenefitsTaxedViaPayrollYTD] CURRENCY,
+  [FTD_EmpeeContribnsNotPaidYTD] CURRENCY, [FTD_EmpeeContribnsPaidYTD] CURRENCY,
+  [FTD_EmpeeContribnsYTD] CURRENCY, [FTD_GrossEarningsForNICsYTD] CURRENCY, [FTD_OSPPYTD] CURRENCY,
+  [FTD_SAPYTD] CURRENCY, [FTD_ShPPYTD] CURRENCY, [FTD_SMPYTD] CURRENCY, [FTD_SSPYTD] CURRENCY,
+  [FTD_StudentLoansTD] CURRENCY, [FTDGrossPay] CURRENCY, [FTDTaxablePay] CURRENCY, [FTDTotalTax] CURRENCY,
+  [GrossPay] CURRENCY, [GrossPayExcTCP] CURRENCY, [HourRate] CURRENCY, [HoursWorked] TEXT COLLATE NOCASE,
+  [IncBHC] BIT, [IsDays] BIT, [IsDirector] BIT, [IsHours] BIT, [ItemsSubjectToClass1NIC] CURRENCY,
+  [lateReportingReason] TEXT COLLATE NOCASE, [MonthNo] LONG, [NoDays] CURRENCY, [NoHours] CURRENCY,
+  [NonTaxOrNICPmt] CURRENCY, [OHours] CURRENCY, [OHoursAlt] CURRENCY, [OldPayID] CURRENCY, [OnStrike] BIT,
+  [ORate] CURRENCY, [ORateAlt] CURRENCY, [OrigSortCode] TEXT COLLATE NOCASE, [OSPPYTD] CURRENCY,
+  [Overtime] CURRENCY, [PayAfterStatDedns] CURRENCY, [PayFreq] TEXT COLLATE NOCASE,
+  [PayId] TEXT COLLATE NOCASE, [payIDChanged] BIT, [paymentAfterLeaving] BIT, [PaytTyp] TEXT COLLATE NOCASE,
+  [PensionDeathBen] BIT, [PeriodsCovered] TEXT COLLATE NOCASE, [PmtDate] DATETIME, [Printed] BIT,
+  [RecSortCode] TEXT COLLATE NOCASE, [Refunded] BIT, [RefundID] LONG, [SAPYTD] CURRENCY,
+  [SCON] TEXT COLLATE NOCASE, [ShPPYTD] CURRENCY, [SmallEmpStatRecRate] BIT, [SMPYTD] CURRENCY,
+  [SSPYTD] CURRENCY, [StudentLoanRecovered] CURRENCY, [SubID] LONG, [TaxablePay] CURRENCY,
+  [TaxCode] TEXT COLLATE NOCASE, [TaxDeductedOrRefunded] CURRENCY, [TCPAmount] CURRENCY,
+  [TCPType] TEXT COLLATE NOCASE, [UCFPLSNonTax] CURRENCY, [UCFPLSTot] CURRENCY, [UnpaidAbsence] BIT,
+  [UseEmeTaxCode] BIT, [WeekNo] LONG);
+INSERT INTO [Version] ([Number]) VALUES (0);
