@@ -83,10 +83,7 @@ Public Class PrintToPdfTests
             Rec.SetData("2025-0" & (M + 3) & "-25", "", CStr(M), 2500, 542, 0, 0, 506, 1452, 0, 300, 116, 200, 0, 0, 0, 0, 0, 0, 2500, 2500 * M, 100 * M + 0.5D, 0)
         Next
         Rec.SortData()
-        Dim TP As New TemplatePrinter With {.AppDataPathString = NewAppData()}
-        Assert.True(TP.PrepPrinter(False, 1, False))
-        CType(TP.PSettings, cPrintSettings).PDFFolder = TP.AppDataPathString
-        Assert.True(TP.LoadTemplate("P11", 0D, 0D))
+        Dim TP As TemplatePrinter = PdfPrinter("P11")
         TP.PrintP11(Rec, False, "E7", "AB123456C", "Ms", "Example", "Jane", "J", False)
         TP.ResetProg()
 
@@ -98,6 +95,49 @@ Public Class PrintToPdfTests
             Assert.True(Tax.IndexOf("100.50") < Tax.IndexOf("200.50") AndAlso Tax.IndexOf("200.50") < Tax.IndexOf("300.50"))
             Assert.Contains("Example, Jane", Tax)
         End Using
+        Directory.Delete(TP.AppDataPathString, True)
+    End Sub
+    ''' <summary>
+    ''' A printer set up for PDF whose files go to its data folder.
+    ''' </summary>
+    Private Shared Function PdfPrinter(Typ As String) As TemplatePrinter
+        Dim TP As New TemplatePrinter With {.AppDataPathString = NewAppData()}
+        Assert.True(TP.PrepPrinter(False, 1, False))
+        CType(TP.PSettings, cPrintSettings).PDFFolder = TP.AppDataPathString
+        Assert.True(TP.LoadTemplate(Typ, 0D, 0D))
+        Return TP
+    End Function
+
+    <Fact>
+    Public Sub P32ShowsEachMonthQuarterAndTheYear()
+        Dim T() As String = {"1", "2", "3", "Q1", "4", "5", "6", "Q2", "7", "8", "9", "Q3", "10", "11", "12", "Q4", "GT"}
+        Dim V(16) As TemplatePrinter.P32Vals
+        For i As Integer = 0 To 16
+            V(i) = New TemplatePrinter.P32Vals(T(i)) With {.FullIncTax = FormatNumber(1000 + i, 2), .AmountDue = FormatNumber(2000 + i, 2)}
+        Next
+        Dim TP As TemplatePrinter = PdfPrinter("P32NOSSP")
+        TP.PrintP32(#4/6/2025#, "Acme Monthly", "123PA00012345", "123/AB456", "Acme Ltd", V)
+        TP.ResetProg()
+
+        Dim Txt As String = PdfText(TP.LastPDFFile)
+        Assert.Contains("2025-26", Txt)
+        Assert.Contains("1,016.00", Txt)
+        Assert.Contains("2,016.00", Txt)
+        Assert.DoesNotContain("[", Txt)
+        Directory.Delete(TP.AppDataPathString, True)
+    End Sub
+
+    <Fact>
+    Public Sub EmployerPaymentScheduleEndsWithTheAmountDue()
+        Dim TP As TemplatePrinter = PdfPrinter("EPSCHED")
+        TP.PrintEPSched(TP.PSettings, New EmpPaytSchedRpt("2026-04-06", "2026-05-05"))
+        TP.ResetProg()
+
+        Dim Txt As String = PdfText(TP.LastPDFFile)
+        Assert.Contains("06/04/2026", Txt)
+        Assert.Contains("Payment to Pension Provider", Txt)
+        Assert.Contains("Net Payment Due to HMRC", Txt)
+        Assert.DoesNotContain("[", Txt)
         Directory.Delete(TP.AppDataPathString, True)
     End Sub
 End Class
