@@ -2,7 +2,7 @@
 ' sends into SQL that SQLite takes. The program's SQL text is never changed; only what goes to SQLite.
 ' Each construct translated:
 '  1. PARAMETERS a TYPE, b TYPE; ...  the clause is dropped; each use of a declared name becomes a ?
-'     bound to the value at the name's place in the clause.
+'     bound to the value at the name's place in the clause, made the declared type first.
 '  2. ? marks, [?], and names that SQLite finds in no table (Jet asks for a value for them) are bound by
 '     position, in the order they first appear; one name used twice takes one value.
 '  3. [table]![column]               -> [table].[column]
@@ -48,6 +48,8 @@ Friend Class JetSql
 
     Public Sql As String
     Public ReadOnly Slots As New List(Of Integer)
+    ''' <summary>The type a PARAMETERS clause gives a slot's value.</summary>
+    Public ReadOnly SlotTypes As New Dictionary(Of Integer, String)
 
     ''' <summary>
     ''' The form a date is stored in, and the form a date literal is given in.
@@ -67,6 +69,21 @@ Friend Class JetSql
         End If
         If TypeOf v Is Double Then Return Date.FromOADate(CDbl(v))
         Return CDate(v)
+    End Function
+
+    ''' <summary>
+    ''' A value given to a PARAMETERS name is first made the type the clause declares, as Jet does.
+    ''' </summary>
+    Friend Shared Function AsDeclared(v As Object, T As String) As Object
+        If v Is Nothing OrElse TypeOf v Is DBNull OrElse (TypeOf v Is String AndAlso CStr(v) = "") Then Return DBNull.Value
+        Select Case T
+            Case "DATETIME", "DATE" : Return ToDate(v)
+            Case "LONG", "SHORT", "INTEGER", "BYTE", "COUNTER" : Return CLng(v)
+            Case "CURRENCY", "DOUBLE", "SINGLE", "DECIMAL" : Return CDec(v)
+            Case "BIT", "YESNO", "BOOLEAN" : Return CBool(v)
+            Case "TEXT", "MEMO" : Return CStr(v)
+        End Select
+        Return v
     End Function
 
     ''' <summary>
@@ -188,8 +205,13 @@ Friend Class JetSql
             End While
             Dim decl As String = Join(L, f + 1, Math.Min(e - 1, L.Count - 1))
             For Each part As String In decl.Split(","c)
-                Dim nm As String = part.Trim().Split({" "c, vbTab(0)}, StringSplitOptions.RemoveEmptyEntries)(0).Trim("["c, "]"c)
-                If Not Named.ContainsKey(nm) Then Named(nm) = nextSlot : nextSlot += 1
+                Dim w() As String = part.Trim().Split({" "c, vbTab(0)}, StringSplitOptions.RemoveEmptyEntries)
+                Dim nm As String = w(0).Trim("["c, "]"c)
+                If Not Named.ContainsKey(nm) Then
+                    Named(nm) = nextSlot
+                    If w.Length > 1 Then R.SlotTypes(nextSlot) = UCase(w(1))
+                    nextSlot += 1
+                End If
             Next
             L.RemoveRange(0, Math.Min(e + 1, L.Count))
         End If

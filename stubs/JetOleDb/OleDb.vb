@@ -230,7 +230,9 @@ Namespace Global.System.Data.OleDb
                 End If
                 Dim c As New SqliteCommand(J.Sql, Connection.Sqlite)
                 For Each s As Integer In J.Slots
-                    c.Parameters.Add(New SqliteParameter With {.Value = JetSql.ToSqlite(Parameters(s).Value)})
+                    Dim v As Object = Parameters(s).Value
+                    If J.SlotTypes.ContainsKey(s) Then v = JetSql.AsDeclared(v, J.SlotTypes(s))
+                    c.Parameters.Add(New SqliteParameter With {.Value = JetSql.ToSqlite(v)})
                 Next
                 Try
                     Return exec(c)
@@ -307,17 +309,19 @@ Namespace Global.System.Data.OleDb
             Dim v As Object
             Try
                 v = m_R.GetValue(i)
-            Catch ex As FormatException
+            Catch ex As Exception
                 v = m_R.GetString(i)
             End Try
-            If TypeOf v Is Long AndAlso CLng(v) >= Integer.MinValue AndAlso CLng(v) <= Integer.MaxValue AndAlso Not T.Contains("BIGINT") Then v = CInt(v)
-            If T = "" Then Return v
-            If T.Contains("DATE") OrElse T.Contains("TIME") Then Return JetSql.ToDate(v)
-            If T.StartsWith("BIT") OrElse T.StartsWith("BOOL") OrElse T.StartsWith("YESNO") OrElse T.StartsWith("LOGICAL") Then Return CBool(v)
-            If T.StartsWith("CURRENCY") OrElse T.StartsWith("MONEY") OrElse T.StartsWith("DECIMAL") OrElse T.StartsWith("NUMERIC") Then Return CDec(v)
-            If T.StartsWith("DOUBLE") OrElse T.StartsWith("FLOAT") OrElse T.StartsWith("REAL") Then Return CDbl(v)
-            If T.StartsWith("SINGLE") Then Return CSng(v)
-            If T.StartsWith("TEXT") OrElse T.StartsWith("MEMO") OrElse T.Contains("CHAR") Then Return CStr(v)
+            If TypeOf v Is Long AndAlso CLng(v) >= Integer.MinValue AndAlso CLng(v) <= Integer.MaxValue Then v = CInt(v)
+            ' A value that its column's type cannot hold comes back as it is stored.
+            Try
+                If T.Contains("DATE") OrElse T.Contains("TIME") Then Return JetSql.ToDate(v)
+                If T.StartsWith("BIT") OrElse T.StartsWith("BOOL") OrElse T.StartsWith("YESNO") Then Return CBool(v)
+                If T.StartsWith("CURRENCY") OrElse T.StartsWith("MONEY") OrElse T.StartsWith("DECIMAL") OrElse T.StartsWith("NUMERIC") Then Return CDec(v)
+                If T.StartsWith("DOUBLE") OrElse T.StartsWith("FLOAT") OrElse T.StartsWith("REAL") Then Return CDbl(v)
+                If T.StartsWith("TEXT") OrElse T.StartsWith("MEMO") OrElse T.Contains("CHAR") Then Return CStr(v)
+            Catch ex As Exception
+            End Try
             Return v
         End Function
         Public Function GetString(i As Integer) As String
