@@ -209,7 +209,7 @@ Friend Class JetSql
                 Dim nm As String = w(0).Trim("["c, "]"c)
                 If Not Named.ContainsKey(nm) Then
                     Named(nm) = nextSlot
-                    If w.Length > 1 Then R.SlotTypes(nextSlot) = UCase(w(1))
+                    If w.Length > 1 Then R.SlotTypes(nextSlot) = UCase(w(1).Split("("c)(0))
                     nextSlot += 1
                 End If
             Next

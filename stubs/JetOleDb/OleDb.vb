@@ -7,6 +7,8 @@
 ' - Jet's database password ("Jet OLEDB:Database Password") is accepted and has no effect: the file is
 '   not encrypted.
 ' - Opening a file that does not exist fails, as Jet does; SQLite would create it.
+' - The file is kept in SQLite's WAL mode, so that, as with Jet, one connection can write while
+'   another still reads.
 ' - Parameters are bound by position, as OLE DB does; their names are only labels.
 ' - Values come back as Jet gives them, by the column's declared type: DATETIME a Date, BIT a Boolean,
 '   CURRENCY a Decimal, LONG/COUNTER an Integer, TEXT/MEMO a String, NULL DBNull. Values sent are stored
@@ -113,14 +115,31 @@ Namespace Global.System.Data.OleDb
             Dim c As New SqliteConnection("Data Source=" & file & ";Version=3;")
             Try
                 c.Open()
+                ' Jet lets one connection write while another reads; SQLite does so in WAL mode.
+                Using P As New SqliteCommand("PRAGMA busy_timeout=10000; PRAGMA journal_mode;", c)
+                    If CStr(P.ExecuteScalar()) <> "wal" Then
+                        P.CommandText = "PRAGMA journal_mode=WAL;"
+                        P.ExecuteNonQuery()
+                    End If
+                End Using
             Catch ex As Exception
                 Throw New OleDbException(ex.Message, ex)
             End Try
             m_Sqlite = c
         End Sub
 
+        ''' <summary>
+        ''' The commands and readers run on this connection: SQLite closes a file only once they are
+        ''' done with, and the code leaves some of them open.
+        ''' </summary>
+        Friend ReadOnly Running As New List(Of IDisposable)
+
         Public Sub Close()
             If m_Sqlite IsNot Nothing Then
+                For Each R As IDisposable In Running.ToArray()
+                    R.Dispose()
+                Next
+                Running.Clear()
                 m_Sqlite.Close()
                 m_Sqlite.Dispose()
                 m_Sqlite = Nothing
@@ -201,7 +220,7 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         Public Function ExecuteReader() As OleDbDataReader
-            Return New OleDbDataReader(Run(Function(c) c.ExecuteReader()))
+            Return Run(Function(c) New OleDbDataReader(c.ExecuteReader(), c, Connection))
         End Function
         Public Function ExecuteNonQuery() As Integer
             Return Run(Function(c) c.ExecuteNonQuery())
@@ -229,14 +248,18 @@ Namespace Global.System.Data.OleDb
                     Throw New OleDbException("No value given for one or more required parameters.")
                 End If
                 Dim c As New SqliteCommand(J.Sql, Connection.Sqlite)
+                Connection.Running.Add(c)
                 For Each s As Integer In J.Slots
                     Dim v As Object = Parameters(s).Value
                     If J.SlotTypes.ContainsKey(s) Then v = JetSql.AsDeclared(v, J.SlotTypes(s))
                     c.Parameters.Add(New SqliteParameter With {.Value = JetSql.ToSqlite(v)})
                 Next
                 Try
-                    Return exec(c)
+                    Dim Result As T = exec(c)
+                    If TypeOf Result Is IDisposable Then Connection.Running.Add(CType(Result, IDisposable)) Else c.Dispose() : Connection.Running.Remove(c)
+                    Return Result
                 Catch ex As SqliteException
+                    c.Dispose() : Connection.Running.Remove(c)
                     Dim m As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(ex.Message, "no such column: ([A-Za-z0-9_]+)\s*$")
                     If m.Success AndAlso Not Extra.Contains(m.Groups(1).Value) Then
                         Extra.Add(m.Groups(1).Value)
@@ -251,16 +274,24 @@ Namespace Global.System.Data.OleDb
     Public Class OleDbDataReader
         Implements IDisposable
         Private ReadOnly m_R As SqliteDataReader
+        Private ReadOnly m_Cmd As SqliteCommand
+        Private ReadOnly m_Con As OleDbConnection
 
-        Friend Sub New(r As SqliteDataReader)
+        Friend Sub New(r As SqliteDataReader, cmd As SqliteCommand, con As OleDbConnection)
             m_R = r
+            m_Cmd = cmd
+            m_Con = con
         End Sub
 
         Public Function Read() As Boolean
             Return m_R.Read()
         End Function
         Public Sub Close()
+            If m_R.IsClosed Then Exit Sub
             m_R.Close()
+            m_Cmd.Dispose()
+            m_Con.Running.Remove(m_Cmd)
+            m_Con.Running.Remove(Me)
         End Sub
         Public Sub Dispose() Implements IDisposable.Dispose
             Close()
