@@ -83,7 +83,7 @@ CREATE TABLE [P60s] (
   [TaxinThisEmployment] CURRENCY, [TotalPayForYear] CURRENCY, [TotalTaxForYear] CURRENCY,
   [UKPostcode] TEXT COLLATE NOCASE, [Week1] BIT, [yearEndID] LONG);
 CREATE TABLE [Payments] (
-  [PaymentID] INTEGER PRIMARY KEY AUTOINCREMENT, [ ] CURRENCY, [AECalcBasis] TEXT COLLATE NOCASE,
+  [PaymentID] INTEGER PRIMARY KEY AUTOINCREMENT, [AECalcBasis] TEXT COLLATE NOCASE,
   [AECalcBasisEmp] TEXT COLLATE NOCASE, [AECat] TEXT COLLATE NOCASE, [AEDatePaid] DATETIME,
   [AEEmployeeCont] CURRENCY, [AEEmployeeContAmt] CURRENCY, [AEEmployeeContDed] CURRENCY,
   [AEEmployerCont] CURRENCY, [AEEmployerContAmt] CURRENCY, [AEEmployerContDed] CURRENCY,
@@ -93,7 +93,7 @@ CREATE TABLE [Payments] (
   [ASPPYTD] CURRENCY, [BACSRndStr] TEXT COLLATE NOCASE, [BasicPay] CURRENCY, [BasisNonCumulative] BIT,
   [BenefitsTaxedViaPayroll] CURRENCY, [Bonus] CURRENCY, [DayRate] CURRENCY, [DEA] CURRENCY,
   [DednsFromNetPay] CURRENCY, [DirectorsNIC] TEXT COLLATE NOCASE, [EmpeeContribnsNotPaid] CURRENCY,
-  [EmpeeContribnsPaid] CURRENCY, [EmpID] LONG, [employeeID] LONG, [ExtRef] TEXT COLLATE NOCASE,
+  [EmpeeContribnsPaid] CURRENCY, [employeeID] LONG, [ExtRef] TEXT COLLATE NOCASE,
   [FlexiblyAccPensRight] BIT, [FPSSubmitted] BIT, [FTD_ASPPYTD] CURRENCY,
   [FTD_BenefitsTaxedViaPayrollYTD] CURRENCY, [FTD_EmpeeContribnsNotPaidYTD] CURRENCY,
   [FTD_EmpeeContribnsPaidYTD] CURRENCY, [FTD_EmpeeContribnsYTD] CURRENCY,
@@ -107,7 +107,7 @@ CREATE TABLE [Payments] (
   [ORate] CURRENCY, [ORateAlt] CURRENCY, [OrigSortCode] TEXT COLLATE NOCASE, [OSPPYTD] CURRENCY,
   [OverTime] CURRENCY, [PayAfterStatDedns] CURRENCY, [PayFreq] TEXT COLLATE NOCASE,
   [PayId] TEXT COLLATE NOCASE, [payIDChanged] BIT, [paymentAfterLeaving] BIT, [PaytTyp] TEXT COLLATE NOCASE,
-  [PensionDeathBen] BIT, [PeriodsCovered] TEXT COLLATE NOCASE, [PmtDate] DATETIME, [prID] LONG, [Printed] BIT,
+  [PensionDeathBen] BIT, [PeriodsCovered] TEXT COLLATE NOCASE, [PmtDate] DATETIME, [Printed] BIT,
   [RecSortCode] TEXT COLLATE NOCASE, [REfunded] BIT, [RefundID] LONG, [SAPYTD] CURRENCY,
   [SCON] TEXT COLLATE NOCASE, [ShPPYTD] CURRENCY, [SmallEmpStatRecRate] BIT, [SMPYTD] CURRENCY,
   [SSPYTD] CURRENCY, [StudentLoanRecovered] CURRENCY, [SubID] LONG, [TaxablePay] CURRENCY,
