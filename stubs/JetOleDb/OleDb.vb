@@ -11,7 +11,8 @@
 '   another still reads.
 ' - Parameters are bound by position, as OLE DB does; their names are only labels.
 ' - Values come back as Jet gives them, by the column's declared type: DATETIME a Date, BIT a Boolean,
-'   CURRENCY a Decimal, LONG/COUNTER an Integer, TEXT/MEMO a String, NULL DBNull. Values sent are stored
+'   CURRENCY a Decimal, LONG/COUNTER an Integer, TEXT/MEMO a String, NULL DBNull; a computed column
+'   (Sum, Max ...) gives a Decimal for a fraction and a Date for a stored date. Values sent are stored
 '   as SQLite keeps them: a Date as 'yyyy-MM-dd' text (with ' HH:mm:ss' when it has a time), a Boolean as
 '   1 or 0, a Decimal as a number.
 Imports Mono.Data.Sqlite
@@ -346,6 +347,12 @@ Namespace Global.System.Data.OleDb
             If TypeOf v Is Long AndAlso CLng(v) >= Integer.MinValue AndAlso CLng(v) <= Integer.MaxValue Then v = CInt(v)
             ' A value that its column's type cannot hold comes back as it is stored.
             Try
+                If T = "" Then
+                    ' A computed column (Sum, Max ...): the schema's fractional numbers are all Currency,
+                    ' and dates are stored as 'yyyy-MM-dd' text.
+                    If TypeOf v Is Double Then Return Math.Round(CDec(v), 4)
+                    If TypeOf v Is String AndAlso Text.RegularExpressions.Regex.IsMatch(CStr(v), "^\d{4}-\d{2}-\d{2}( \d{2}:\d{2}(:\d{2})?)?$") Then Return JetSql.ToDate(v)
+                End If
                 If T.Contains("DATE") OrElse T.Contains("TIME") Then Return JetSql.ToDate(v)
                 If T.StartsWith("BIT") OrElse T.StartsWith("BOOL") OrElse T.StartsWith("YESNO") Then Return CBool(v)
                 If T.StartsWith("CURRENCY") OrElse T.StartsWith("MONEY") OrElse T.StartsWith("DECIMAL") OrElse T.StartsWith("NUMERIC") Then Return CDec(v)
