@@ -113,16 +113,10 @@ Namespace Global.System.Data.OleDb
             If file = "" OrElse Not IO.File.Exists(file) Then
                 Throw New OleDbException("Could not find file '" & DataSource & "'.")
             End If
-            Dim c As New SqliteConnection("Data Source=" & file & ";Version=3;")
+            ' Jet lets one connection write while another reads; SQLite does so in WAL mode.
+            Dim c As New SqliteConnection("Data Source=" & file & ";Version=3;Journal Mode=WAL;Default Timeout=10;")
             Try
                 c.Open()
-                ' Jet lets one connection write while another reads; SQLite does so in WAL mode.
-                Using P As New SqliteCommand("PRAGMA busy_timeout=10000; PRAGMA journal_mode;", c)
-                    If CStr(P.ExecuteScalar()) <> "wal" Then
-                        P.CommandText = "PRAGMA journal_mode=WAL;"
-                        P.ExecuteNonQuery()
-                    End If
-                End Using
             Catch ex As Exception
                 Throw New OleDbException(ex.Message, ex)
             End Try
