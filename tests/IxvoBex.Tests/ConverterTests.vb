@@ -102,6 +102,11 @@ Public Class ConverterTests
         DC.SavePayroll(PR)
         Assert.Equal(1L, DC.GetNumberOfPayrolls())
         Assert.Equal("Acme", DC.GetPayroll(PR.ID).payrollName)
+        ' [table]![column], & and SET table.column clear the deferral date by office reference.
+        DC.SavePRDefDate(CStr(PR.ID), "2026-05-01")
+        Assert.Equal("2026-05-01", DC.GetPRDefDate(PR.ID))
+        Assert.True(DC.ClearDefDatePR("123/AB456"))
+        Assert.Equal("", DC.GetPRDefDate(PR.ID))
         Using Con As OleDbConnection = Conv.Open()
             Conv.Exec(Con, "INSERT INTO Employees (payrollID, Sur, Fore1) VALUES (?, ?, ?)", "PR", PR.ID, "Sur", "Smith", "Fore", "Jo")
             Conv.Exec(Con, "INSERT INTO Payments (employeeID, PmtDate, GrossPay, TaxDeductedOrRefunded, SMPYTD) VALUES (1, ?, ?, ?, ?)",
