@@ -165,7 +165,7 @@ Public Class AutoEnrole
     End Sub
 
     Private Sub ESEnroleDate_KeyPress(sender As Object, e As KeyPressEventArgs) Handles ESEnroleDate.KeyPress
-        ValidateDate(ESEnroleDate, e)
+        WizardValidation.ValidateDate(ESEnroleDate, e)
     End Sub
 
 
@@ -185,7 +185,7 @@ Public Class AutoEnrole
     End Sub
 
     Private Sub ESOptOutDate_KeyPress(sender As Object, e As KeyPressEventArgs) Handles ESOptOutDate.KeyPress
-        ValidateDate(ESOptOutDate, e)
+        WizardValidation.ValidateDate(ESOptOutDate, e)
     End Sub
 
 

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports Microsoft.Office.Interop
 Imports FensaVio
-Imports HSDGen
+Imports VELROLIXGen
 
 Public Class EmpDataMenu
     ''' <summary>

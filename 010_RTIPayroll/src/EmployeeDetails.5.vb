@@ -1,6 +1,6 @@
 Imports SolveTo
 Imports TalviVio
-Imports HSDGen
+Imports VELROLIXGen
 Imports AlveNia
 Imports HSDPayrollUser
 Imports RTIPayroll.RTI

@@ -208,7 +208,7 @@ Public Class ExportPayData
     End Sub
 
     Private Sub Date_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToDate.KeyPress, FromDate.KeyPress
-        ValidateDate(sender, e)
+        WizardValidation.ValidateDate(sender, e)
     End Sub
 
     Private Sub Date_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ToDate.Validating, FromDate.Validating

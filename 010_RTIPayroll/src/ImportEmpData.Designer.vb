@@ -26,12 +26,12 @@ Partial Class ImportEmpData
         Me.CancelBTn = New System.Windows.Forms.Button()
         Me.ProcBtn = New System.Windows.Forms.Button()
         Me.PB = New System.Windows.Forms.ProgressBar()
-        Me.SortedLV1 = New HSDGen.SortedLV()
+        Me.SortedLV1 = New VELROLIXGen.SortedLV()
         Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader2 = CType(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader3 = CType(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader4 = CType(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
-        Me.lvPayrolls = New HSDGen.SortedLV()
+        Me.lvPayrolls = New VELROLIXGen.SortedLV()
         Me.ColumnHeader5 = CType(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader6 = CType(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader7 = CType(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
@@ -195,7 +195,7 @@ Partial Class ImportEmpData
 End Sub
     Friend WithEvents cboPayrolls As System.Windows.Forms.ComboBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents SortedLV1 As HSDGen.SortedLV
+    Friend WithEvents SortedLV1 As VELROLIXGen.SortedLV
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
@@ -204,7 +204,7 @@ End Sub
     Friend WithEvents CancelBTn As System.Windows.Forms.Button
     Friend WithEvents ProcBtn As System.Windows.Forms.Button
     Friend WithEvents PB As System.Windows.Forms.ProgressBar
-    Friend WithEvents lvPayrolls As HSDGen.SortedLV
+    Friend WithEvents lvPayrolls As VELROLIXGen.SortedLV
     Friend WithEvents ColumnHeader5 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader6 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader7 As System.Windows.Forms.ColumnHeader

@@ -1,11 +1,11 @@
 Imports AlveNia
 Imports MailKit
 Imports MimeKit
-Imports HSDGen
-Imports HSDSubmissions
+Imports VELROLIXGen
+Imports VELROLIXSubmissions
 Imports HSDPayrollUser
 Imports HSDRTIBackUp
-Imports HSDXmlViewer
+Imports VELROLIXXmlViewer
 Imports DorveTor.clsFedExemption
 Imports DorveTor.clsPayFedTaxes
 Imports DorveTor.clsStateExemption

@@ -328,7 +328,7 @@ Public Class PRMenu
                 End If
             End If
             If UseTaxYrEndDate Then
-                Dim PRImp As New HSDGen.cFPSImport()
+                Dim PRImp As New VELROLIXGen.cFPSImport()
                 PRImp.PRFileGenBACSHash = My.Application.AdvSetting.ShowBACSXRefBtn
                 Call SetImporter(PRImp, UseTaxYearEndDateYr)
                 PRImp.MultiFPS = MltyFPS
@@ -344,8 +344,8 @@ Public Class PRMenu
         End If
     End Sub
 
-    Private Sub SubFPS(FPSImporter As HSDGen.cFPSImport, UseTaxYearEndDate As Integer, prID As Long)
-        Dim FPSSub As New HSDGen.FPS13
+    Private Sub SubFPS(FPSImporter As VELROLIXGen.cFPSImport, UseTaxYearEndDate As Integer, prID As Long)
+        Dim FPSSub As New VELROLIXGen.FPS13
         FPSSub.ExtImporter = FPSImporter
         FPSSub.ValidateIRMark = True
         FPSSub.ValidateFolder = AddressOf ValidateFolder
@@ -385,9 +385,9 @@ Public Class PRMenu
         Dim Submitted As Boolean = FPSSub.Submitted
     End Sub
 
-    Private Sub MSubFPS(FPSImporter As HSDGen.cFPSImport, UseTaxYearEndDate As Integer)
+    Private Sub MSubFPS(FPSImporter As VELROLIXGen.cFPSImport, UseTaxYearEndDate As Integer)
         ' Unlike SubFPS, no payroll is preselected and the ceased-payroll checkbox is not copied.
-        Dim FPSSub As New HSDGen.MPFPS13
+        Dim FPSSub As New VELROLIXGen.MPFPS13
         FPSSub.ExtImporter = FPSImporter
         FPSSub.ValidateIRMark = True
         FPSSub.ValidateFolder = AddressOf ValidateFolder
@@ -450,13 +450,13 @@ Public Class PRMenu
                 ' reads them.
                 P32Calc.Recalc(PRID, TaxYear)
             End If
-            Dim EPS As New HSDGen.EPS
+            Dim EPS As New VELROLIXGen.EPS
             Call SetEPSFormDetails(EPS, PRID)
             EPS.ShowDialog()
         End If
     End Sub
 
-    Private Sub SetEPSFormDetails(frm As HSDGen.EPS, Optional prID As Long = -1)
+    Private Sub SetEPSFormDetails(frm As VELROLIXGen.EPS, Optional prID As Long = -1)
         frm.GetALDetails = AddressOf PayrollsData.LoadALData
         frm.IsALNotRequired = AddressOf PayrollsData.IsALNotReq
         frm.ValidateFolder = AddressOf ValidateFolder
@@ -611,7 +611,7 @@ Public Class PRMenu
     End Sub
 
     Private Sub AboutToolStripMenuItem_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutToolStripMenuItem.Click
-        aboutHSD.ShowDialog()
+        aboutVELROLIX.ShowDialog()
     End Sub
 
 
@@ -861,7 +861,7 @@ Public Class PRMenu
 
 
     Private Sub SubmissionHistoryToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SubmissionHistoryToolStripMenuItem.Click
-        Dim SubHistory As New HSDSubmitter.SubHist
+        Dim SubHistory As New VELROLIXSubmitter.SubHist
         SubHistory.APP_REF = "SOFTWARE\Valvatec Software\RTIPayroll"
         SubHistory.AppRef = My.Application.AppRef
         SubHistory.AppDataPath = Properties.AppDataPath
@@ -878,7 +878,7 @@ Public Class PRMenu
         SubHistory.ShowDialog()
     End Sub
 
-    Private Sub SetImporter(obj As HSDGen.cFPSImport, UseTaxYearEndDate As Integer)
+    Private Sub SetImporter(obj As VELROLIXGen.cFPSImport, UseTaxYearEndDate As Integer)
         ' Each import gets a new OpenFileDialog, not the form's CDGOpen.
         Dim CDGOpen As OpenFileDialog = New OpenFileDialog
         obj.CDGOpen = CDGOpen
@@ -915,7 +915,7 @@ Public Class PRMenu
     Private Sub NINumberVerificationRequestToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NINumberVerificationRequestToolStripMenuItem.Click
         If Not My.Application.AdvSetting.AllowSubmission Then Exit Sub
         Dim prID As Long = SelectedPayrollID
-        Dim NVR As New HSDGen.NVREmp
+        Dim NVR As New VELROLIXGen.NVREmp
         NVR.ReqPwd = My.Application.AdvSetting.ReqSenderPassword
         NVR.ReqSndrID = My.Application.AdvSetting.ReqSenderID
         NVR.ValidateFolder = AddressOf ValidateFolder
@@ -1153,7 +1153,7 @@ CDecS(P11EmpData(pmts).EMPEECONT), CDecS(P11EmpData(pmts).EMPERCONT), CDecS(P11E
         DBScreen.AppDataPath = Properties.AppDataPath
     End Sub
     Private Sub ProxyServerSettingToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ProxyServerSettingToolStripMenuItem.Click
-        HSDProxySet.Settings.Showsettings(Properties.UserSettingsFile)
+        VELROLIXProxySet.Settings.Showsettings(Properties.UserSettingsFile)
     End Sub
 
     Private Sub AdvancedSettingsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AdvancedSettingsToolStripMenuItem.Click

@@ -20,7 +20,7 @@ Partial Public Class PayDetails
 	End Sub
 
 	Private Sub ESOptOutDate_KeyPress(sender As Object, e As KeyPressEventArgs) Handles ESOptOutDate.KeyPress
-		ValidateDate(ESOptOutDate, e)
+		WizardValidation.ValidateDate(ESOptOutDate, e)
 	End Sub
 
 	''' <summary>

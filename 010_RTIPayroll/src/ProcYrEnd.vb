@@ -1,6 +1,6 @@
 Imports AlveNia
 Imports SolveTo
-Imports HSDGen
+Imports VELROLIXGen
 Imports Microsoft.VisualBasic.Compatibility.VB6
 
 ''' <summary>

@@ -5,10 +5,10 @@ Imports SolveTo
 Imports AlveNia
 Imports TalviVio
 Imports IxvoBex
-Imports HSDGen
+Imports VELROLIXGen
 Imports System.Xml
 Imports System.Security.Cryptography
-Imports HSDSubmissions
+Imports VELROLIXSubmissions
 
 ''' <summary>
 ''' Every property here reads its XML file from disk on each call and nothing is cached. Changes

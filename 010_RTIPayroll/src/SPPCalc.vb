@@ -39,7 +39,7 @@ Public Class SPPCalc
     End Sub
 
     Private Sub DTB_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ExpDOB.KeyPress, OSPP_StartDate.KeyPress, BabyBornDate.KeyPress
-        ValidateDate(sender, e)
+        WizardValidation.ValidateDate(sender, e)
     End Sub
 
     Private Sub DTB_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ExpDOB.Validating, OSPP_StartDate.Validating, BabyBornDate.Validating

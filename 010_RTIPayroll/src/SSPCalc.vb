@@ -266,7 +266,7 @@ Public Class SSPCalc
     End Sub
 
     Private Sub prevPIWLastDay_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles prevPIWLastDay.KeyPress
-        ValidateDate(Me.prevPIWLastDay, e)
+        WizardValidation.ValidateDate(Me.prevPIWLastDay, e)
     End Sub
 
     Private Sub prevPIWLastDay_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles prevPIWLastDay.Validating

@@ -101,7 +101,7 @@ Public Class Starter
 
 
     Private Sub DateOfLeaving_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateOfLeaving.KeyPress
-        ValidateDate(DateOfLeaving, e)
+        WizardValidation.ValidateDate(DateOfLeaving, e)
     End Sub
 
     Private Sub DateOfLeaving_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles DateOfLeaving.Validating
@@ -166,7 +166,7 @@ Public Class Starter
     End Sub
 
     Private Sub StartDate_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles StartDate.KeyPress
-        ValidateDate(StartDate, e)
+        WizardValidation.ValidateDate(StartDate, e)
     End Sub
 
     Private Sub StartDate_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles StartDate.Validating

@@ -88,7 +88,7 @@ Public Class StatSchedRec
     End Sub
 
     Private Sub DTB_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles EntStartDate.KeyPress, EntEndDate.KeyPress
-        Call ValidateDate(sender, e)
+        Call WizardValidation.ValidateDate(sender, e)
     End Sub
 
     Private Sub DTB_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles EntStartDate.Validating, EntEndDate.Validating

@@ -798,4 +798,10 @@ Module Validation
     End Function
 
 
+
+    Public Function ValidSortCode(ByVal S As String) As Boolean
+        'A sort code is six digits, written without dashes.
+        Return Regex.IsMatch(S, "^[0-9]{6}$")
+    End Function
+
 End Module

@@ -1,4 +1,4 @@
-Imports HSDGen.Utilities
+Imports VELROLIXGen.Utilities
 
 ''' <summary>
 ''' Dialog for one employee's figures in one pay period. Loading, validating and saving are done by

@@ -1,7 +1,7 @@
-Imports HSDBase.ColMatching
+Imports VELROLIXBase.ColMatching
 
 Public Class cEmpImport
-    Inherits HSDBase._IImport
+    Inherits VELROLIXBase._IImport
 
 
     ''' <summary>
@@ -108,7 +108,7 @@ Public Class cEmpImport
 
 #Region "Data Loading"
     Private DC As Integer
-    Private SCols() As HSDBase.SpreadsheetCols
+    Private SCols() As VELROLIXBase.SpreadsheetCols
     Private SC As Integer
     Private Keys As Collection
     ''' <summary>
@@ -232,7 +232,7 @@ Public Class cEmpImport
         ' Date columns are reformatted before saving because GetCellDataDt converts dates only for
         ' CSV input. Saving as CSV lets GetData read both input types through the same
         ' TextFieldParser path.
-        HSDBase.ColMatching.FormatDateSSCol(XLS, HSDBase.ColMatching.GetDateCols(DCols, SCols))
+        VELROLIXBase.ColMatching.FormatDateSSCol(XLS, VELROLIXBase.ColMatching.GetDateCols(DCols, SCols))
         XLS.Activate()
         XLS.SaveAs(CF, Microsoft.Office.Interop.Excel.XlFileFormat.xlCSV)
 
@@ -363,10 +363,10 @@ L0:
     ''' </summary>
     Private Sub AddSSCol(ByRef N As String, ByRef Col As Integer)
         ReDim Preserve SCols(SC)
-        SCols(SC) = New HSDBase.SpreadsheetCols
+        SCols(SC) = New VELROLIXBase.SpreadsheetCols
         SCols(SC).Nm = N
         SCols(SC).ColId = Col
-        SCols(SC).FID = HSDBase.ColMatching.GetColID(DCols, N)
+        SCols(SC).FID = VELROLIXBase.ColMatching.GetColID(DCols, N)
         If SCols(SC).FID > -1 Then
             DCols(SCols(SC).FID).SrcName = N
             DCols(SCols(SC).FID).SrcCol = SC
@@ -378,7 +378,7 @@ L0:
         Dim F As String
         Dim NR As Long
         Dim R() As EmpRows
-        Dim E() As HSDBase.Exceptions
+        Dim E() As VELROLIXBase.Exceptions
         Dim EC As Integer
         Dim SuccessfulMatch As Boolean
         Dim F1 As frmColHdrs
@@ -509,7 +509,7 @@ L0:
             End If
         Next
     End Sub
-    Private Sub GetData(ByRef N As String, ByRef R() As EmpRows, ByRef RC As Integer, ByRef E() As HSDBase.Exceptions, ByRef EC As Integer, ByVal NR As Long, Del As String, ByVal IncHdrs As Boolean, ByVal CSV As Boolean)
+    Private Sub GetData(ByRef N As String, ByRef R() As EmpRows, ByRef RC As Integer, ByRef E() As VELROLIXBase.Exceptions, ByRef EC As Integer, ByVal NR As Long, Del As String, ByVal IncHdrs As Boolean, ByVal CSV As Boolean)
         On Error GoTo L0
 
         Dim I As Integer
@@ -577,7 +577,7 @@ L0:
     End Sub
 #End Region
 #Region "Data Validation"
-    Public Sub Validation(ByVal R() As EmpRows, ByVal RC As Long, ByRef E() As HSDBase.Exceptions, ByRef EC As Integer, ByVal IsXML As Boolean, ByVal Con As AlveNia.DataConnection.ConnectionObj)
+    Public Sub Validation(ByVal R() As EmpRows, ByVal RC As Long, ByRef E() As VELROLIXBase.Exceptions, ByRef EC As Integer, ByVal IsXML As Boolean, ByVal Con As AlveNia.DataConnection.ConnectionObj)
         Dim O As Integer
         ' This offset turns a record index into the row number shown to the user. With a header
         ' line the first record is reported as 2, without one as 1. The index counts only rows
@@ -727,7 +727,7 @@ L0:
         ' name, for example "Week1/Month1" or "EmployedAsADirector", or the Collection lookup
         ' raises an error.
         Dim k As Long = Keys(UCase(N))
-        Dim FC As HSDBase.ColMatching.Frmts = DCols(k)
+        Dim FC As VELROLIXBase.ColMatching.Frmts = DCols(k)
         If FC.SrcCol >= 0 Then
             Dim I As Integer = SCols(FC.SrcCol).ColId - 1
             ' A line shorter than the mapped column yields an empty value instead of an index
@@ -750,7 +750,7 @@ L0:
     Private Function GetCellData(ByVal Flds() As String, ByVal N As String) As String
         Dim RStr As String = ""
         Dim k As Long = Keys(UCase(N))
-        Dim FC As HSDBase.ColMatching.Frmts = DCols(k)
+        Dim FC As VELROLIXBase.ColMatching.Frmts = DCols(k)
         If FC.SrcCol >= 0 Then
             Dim I As Integer = SCols(FC.SrcCol).ColId - 1
             If I < Flds.Length Then
@@ -763,7 +763,7 @@ L0:
     Private Function GetCellDataU(ByVal Flds() As String, ByVal N As String) As String
         Dim RStr As String = ""
         Dim k As Long = Keys(UCase(N))
-        Dim FC As HSDBase.ColMatching.Frmts = DCols(k)
+        Dim FC As VELROLIXBase.ColMatching.Frmts = DCols(k)
         If FC.SrcCol >= 0 Then
             Dim I As Integer = SCols(FC.SrcCol).ColId - 1
             If I < Flds.Length Then
@@ -783,7 +783,7 @@ L0:
     Private Function GetCellDataN(ByVal Flds() As String, ByVal N As String) As String
         Dim RStr As String = ""
         Dim k As Long = Keys(UCase(N))
-        Dim FC As HSDBase.ColMatching.Frmts = DCols(k)
+        Dim FC As VELROLIXBase.ColMatching.Frmts = DCols(k)
         Dim I As Integer
         If FC.SrcCol >= 0 Then
             I = SCols(FC.SrcCol).ColId - 1
@@ -800,7 +800,7 @@ L0:
     ''' messages are added without setting RESULT False, but they still block the import because
     ''' ProcessSheet only looks at EC.
     ''' </summary>
-    Private Function Validate(ByRef R As EmpRows, ByRef Ri As Integer, ByRef E() As HSDBase.Exceptions, ByRef EC As Integer, ByVal Con As AlveNia.DataConnection.ConnectionObj) As Boolean
+    Private Function Validate(ByRef R As EmpRows, ByRef Ri As Integer, ByRef E() As VELROLIXBase.Exceptions, ByRef EC As Integer, ByVal Con As AlveNia.DataConnection.ConnectionObj) As Boolean
         Dim RESULT As Boolean = True
         Dim TYBed As Date
         ' The default tax year end is the current tax year's start plus one year, minus one day,
@@ -823,7 +823,7 @@ L0:
                 TYBed = GetPRTYED(Con, CDecL(R.PRID))
             End If
         End If
-        If Not ValidNINO(R.NINO) Then AddExc(E, EC, GetID(Ri, R), "Invalid [NI Number] field.") : RESULT = False
+        If Not WizardValidation.ValidNINO(R.NINO) Then AddExc(E, EC, GetID(Ri, R), "Invalid [NI Number] field.") : RESULT = False
         If Not ValidString(R.Title, 0, 35, "H", "^[A-Za-z].*$") Then AddExc(E, EC, GetID(Ri, R), "Invalid [Title] field.") : RESULT = False
         If Not ValidString(R.Forename1, 0, 35, "D", "^[A-Za-z].*$") Then AddExc(E, EC, GetID(Ri, R), "Invalid [Forename 1] field.") : RESULT = False
         If Not ValidString(R.Forename2, 0, 35, "D", "^[A-Za-z].*$") Then AddExc(E, EC, GetID(Ri, R), "Invalid [Forename 2] field.") : RESULT = False
@@ -847,12 +847,12 @@ L0:
         If Not ValidateDateString(R.Birthdate, False) Then
             AddExc(E, EC, GetID(Ri, R), "[Birth Date] is not in correct date format") : RESULT = False
         Else
-            If Not ValidateDate(R.Birthdate, True) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Birth Date] value. The birth date must be within the last 130 years.") : RESULT = False
+            If Not Validation.ValidateDate(R.Birthdate, True) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Birth Date] value. The birth date must be within the last 130 years.") : RESULT = False
             If Not ValidateDateRngV2(R.Birthdate, Now(), 130) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Birth Date] value. The birth date must be within the last 130 years.") : RESULT = False
         End If
         If Not ValidateGender(R.Gender) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Gender] value.") : RESULT = False
         If Not ValidString(R.PassportNumber, 0, 35, "G", "^.*$") Then AddExc(E, EC, GetID(Ri, R), "Invalid [Passport Number] field.") : RESULT = False
-        If Not ValidNINO(R.PartnersNINO) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Partner NI Number] field.") : RESULT = False
+        If Not WizardValidation.ValidNINO(R.PartnersNINO) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Partner NI Number] field.") : RESULT = False
         If Not ValidString(R.PartnersForename1, 0, 35, "D", "^[A-Za-z].*$") Then AddExc(E, EC, GetID(Ri, R), "Invalid [Partner Forename 1] field.") : RESULT = False
         If Not ValidString(R.PartnersForename2, 0, 35, "D", "^[A-Za-z].*$") Then AddExc(E, EC, GetID(Ri, R), "Invalid [Partner Forename 2] field.") : RESULT = False
         If Not ValidString(R.PartnersInitials, 0, 5, "", "^[A-Za-z][A-Za-z ]*") Then AddExc(E, EC, GetID(Ri, R), "Invalid [Partner Initials] field.") : RESULT = False
@@ -862,7 +862,7 @@ L0:
         If Not ValidateDateString(R.StartDate, False) Then
             AddExc(E, EC, GetID(Ri, R), "[Start Date] is not in correct date format") : RESULT = False
         Else
-            If Not ValidateDate(R.StartDate, False) Then AddExc(E, EC, GetID(Ri, R), "Invaild [Start Date] field.") : RESULT = False
+            If Not Validation.ValidateDate(R.StartDate, False) Then AddExc(E, EC, GetID(Ri, R), "Invaild [Start Date] field.") : RESULT = False
             If Not ValidSLDate(R.StartDate) Then AddExc(E, EC, GetID(Ri, R), "The value of the [Start Date] field cannot be more than 30 days in the future.") : RESULT = False
         End If
         If Not ValidateStartDec(R.StartDec) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Start Dec] field.  The starting declaration must be A, B, C, or blank.") : RESULT = False
@@ -898,7 +898,7 @@ L0:
         If Not ValidateDateString(R.LeavingDate, False) Then
             AddExc(E, EC, GetID(Ri, R), "[Leaving Date] is not in correct date format") : RESULT = False
         Else
-            If Not ValidateDate(R.LeavingDate, False) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Leaving Date] value.") : RESULT = False
+            If Not Validation.ValidateDate(R.LeavingDate, False) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Leaving Date] value.") : RESULT = False
             If Not ValidSLDateV2(R.LeavingDate) Then AddExc(E, EC, GetID(Ri, R), "The [Leaving Date] field must be within the previous 6 tax years.") : RESULT = False
             If Not ValidSLDate(R.LeavingDate) Then AddExc(E, EC, GetID(Ri, R), "The [Leaving Date] field cannot be more than 30 days in the future.") : RESULT = False
         End If
@@ -967,9 +967,9 @@ L0:
     ''' <summary>
     ''' EC is both the count and the next free index; the array grows by one element per message.
     ''' </summary>
-    Protected Sub AddExc(ByRef E() As HSDBase.Exceptions, ByRef EC As Integer, ByRef R As String, ByRef M As String)
+    Protected Sub AddExc(ByRef E() As VELROLIXBase.Exceptions, ByRef EC As Integer, ByRef R As String, ByRef M As String)
         ReDim Preserve E(EC)
-        E(EC) = New HSDBase.Exceptions
+        E(EC) = New VELROLIXBase.Exceptions
         E(EC).R = R
         E(EC).Msg = M
         EC = EC + 1

@@ -695,7 +695,7 @@ L0:
             End If
         End If
 
-        If ValidNINO(R.NINO) = False Then
+        If WizardValidation.ValidNINO(R.NINO) = False Then
             Call Me.AddExc(E, EC, GetID(HasSF, R, Ri),
                             "Invalid [NI Number] field.")
             VOK = False

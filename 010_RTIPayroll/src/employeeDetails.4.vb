@@ -22,7 +22,7 @@ Partial Public Class employeeDetails
             MsgBox("Either the [Partner Forenames] or the [Partner Initials] have to be entered", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "   Invalid Values")
         ElseIf _PDDOB <> "" AndAlso Not IsDate(_PDDOB) Then
             MsgBox("Please enter a valid [Partner Date of Birth]", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "   Invalid Value")
-        ElseIf Not ValidNINO(_PDNINO) Then
+        ElseIf Not WizardValidation.ValidNINO(_PDNINO) Then
             MsgBox("Please enter a valid [Partner NI Number]", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "   Invalid Value")
         ElseIf _PDSur = "" And (_PDFore1 <> "" Or _PDFore2 <> "" Or _PDInit <> "" Or _PDDOB <> "" Or _PDNINO <> "") Then
             MsgBox("Please make sure that a [Partner Surname] has been entered if Partner Details have been entered", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "   Invalid Values")
@@ -54,7 +54,7 @@ Partial Public Class employeeDetails
         ElseIf frm.PDDOB.Text <> "" AndAlso Not IsDate(frm.PDDOB.Text) Then
             MsgBox("Please enter a valid [Partner Date of Birth]", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "   Invalid Value")
             frm.PDDOB.Focus()
-        ElseIf Not ValidNINO(frm.PDNINO.Text) Then
+        ElseIf Not WizardValidation.ValidNINO(frm.PDNINO.Text) Then
             MsgBox("Please enter a valid [Partner NI Number]", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "   Invalid Value")
             frm.PDNINO.Focus()
         ElseIf frm.PDSur.Text = "" And (frm.PDFore1.Text <> "" Or frm.PDFore2.Text <> "" Or frm.PDInit.Text <> "" Or frm.PDDOB.Text <> "" Or frm.PDNINO.Text <> "") Then

@@ -1,7 +1,7 @@
 Option Explicit On
 Imports Microsoft.Office.Interop
 Imports Microsoft.VisualBasic.Compatibility.VB6
-Imports HSDGen
+Imports VELROLIXGen
 
 Public Class reportNstApprove
     Dim m_ShowSelected As Boolean = False
@@ -130,7 +130,7 @@ Public Class reportNstApprove
                 ' slots.
                 Dim UBS As Long = UBound(SchIDs)
 
-                HSDSubmitter.cNESTSubmit.SubmitFile(NESTMods.NESTSERVER, NESTMods.NESTApprovePayment, FNs, ValFlds, ValFldSIDs, Properties.PRODNM, Properties.PRODVER, GenFNs, IsVista, FromCDG, BaseSize, NIX, Licensing.LicNo, Licensing.SerNo, My.Application.AppRef(), Properties.SERVSTAT = "1", Properties.StatServer, Properties.xmlPath, EmpNames, TYRNames, "NstApprPyt", AddressOf PFW.ProcessNESTFileOwner, MustReadValStatus, True, Amounts, AddressOf PFW.ProcessExceptions, SchIDs, SubSTs, ValFldSts, SubSIDs, ErList, Properties.UserSettingsFile, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {})
+                VELROLIXSubmitter.cNESTSubmit.SubmitFile(NESTMods.NESTSERVER, NESTMods.NESTApprovePayment, FNs, ValFlds, ValFldSIDs, Properties.PRODNM, Properties.PRODVER, GenFNs, IsVista, FromCDG, BaseSize, NIX, Licensing.LicNo, Licensing.SerNo, My.Application.AppRef(), Properties.SERVSTAT = "1", Properties.StatServer, Properties.xmlPath, EmpNames, TYRNames, "NstApprPyt", AddressOf PFW.ProcessNESTFileOwner, MustReadValStatus, True, Amounts, AddressOf PFW.ProcessExceptions, SchIDs, SubSTs, ValFldSts, SubSIDs, ErList, Properties.UserSettingsFile, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {})
                 ' Reload and refilter so the statuses reflect the submission.
                 My.Application.DataCon.ListContSchedules(lvRpt, NESTStat, EmpID, fromDt.Text, toDt.Text)
                 FilterLV()
@@ -174,7 +174,7 @@ Public Class reportNstApprove
         End Try
     End Sub
 
-    Private Sub SetImporter(ByVal obj As HSDGen.cNESTUpdContImport)
+    Private Sub SetImporter(ByVal obj As VELROLIXGen.cNESTUpdContImport)
         obj.CDGOpen = My.Forms.PRMenu.CDGOpen
         obj.MoveNESTAE = AddressOf MoveXSL.MoveNESTAE
         obj.SubmitStatistics = AddressOf SubStats.SubmitStatistics

@@ -1,5 +1,5 @@
 Imports Microsoft.VisualBasic.ApplicationServices
-Imports HSDXmlViewer
+Imports VELROLIXXmlViewer
 
 Namespace My
     ''' <summary>
@@ -9,7 +9,7 @@ Namespace My
     Partial Friend Class MyApplication
 
         Public DataCon As AlveNia.DataConnection
-        Public AdvSetting As HSDAdvancedSettings.AdvSettings
+        Public AdvSetting As VELROLIXAdvancedSettings.AdvSettings
         Public AllowXML As Boolean = False
 
         ''' <summary>
@@ -96,7 +96,7 @@ Namespace My
             End If
 
             'Archives AutoSubmissions txt file
-            HSDSubmissions.SubmissionRecs.ArchiveSubmissions("SOFTWARE\Example Vendor\RTIPayroll", Properties.AppDataPath)
+            VELROLIXSubmissions.SubmissionRecs.ArchiveSubmissions("SOFTWARE\Example Vendor\RTIPayroll", Properties.AppDataPath)
 
 
             'Set the current tax year start date
@@ -117,7 +117,7 @@ Namespace My
                 SetDefaults()
 
 
-                AdvSetting = New HSDAdvancedSettings.AdvSettings(AppRef(), UserSettingsFile, PayrollsFile, TestMode)
+                AdvSetting = New VELROLIXAdvancedSettings.AdvSettings(AppRef(), UserSettingsFile, PayrollsFile, TestMode)
 
                 'The Create or Upgrade of database has been done.
                 If AdvSetting.EncrpytPayrollsFile() Then
@@ -158,7 +158,7 @@ Namespace My
                     createPayrollsFolder()
 
                     'Init XMl Returns Dictionary
-                    HSDXmlViewer.HSDXMLViewer.InitViewer()
+                    VELROLIXXmlViewer.HSDXMLViewer.InitViewer()
 
                     SetScreenLocation()
 
