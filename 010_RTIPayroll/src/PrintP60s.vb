@@ -306,7 +306,7 @@ Public Class PrintP60s
     ''' Two non-empty values are summed and reformatted, so "10.00" and "5.50" give FormatC(15.50).
     ''' A single non-empty value is returned unchanged, and two empty ones give "".
     ''' </summary>
-    Private Function AddStringV(S1 As String, S2 As String) As String
+    Friend Shared Function AddStringV(S1 As String, S2 As String) As String
         If S1 <> "" And S2 <> "" Then Return FormatC(CDecS(S1) + CDecS(S2))
         If S1 <> "" Then Return S1
         If S2 <> "" Then Return S2

@@ -140,4 +140,21 @@ Module StatCalcs
         End If
     End Function
 
+
+    ''' <summary>
+    ''' A weekly schedule from StartDt. The first ERWeeks weeks pay the earnings-related percentage of
+    ''' AWE; every later week pays the lower of that and the standard rate for the week's start date.
+    ''' </summary>
+    Public Function WeeklySchedule(StartDt As Date, NoWeeks As Integer, ERWeeks As Integer, AWE As Decimal, ERP As Decimal, StdRate As Func(Of Date, Decimal)) As SolveTo.SchedRec()
+        If NoWeeks <= 0 Then Return Nothing
+        Dim Sch(NoWeeks - 1) As SolveTo.SchedRec
+        Dim ERAmt As Decimal = CalcEarnRates(AWE, ERP)
+        For Pos As Integer = 0 To NoWeeks - 1
+            Dim WkStart As Date = StartDt.AddDays(7 * Pos)
+            Sch(Pos) = New SolveTo.SchedRec With {.WeekNo = Pos + 1, .StartDate = WkStart, .EndDate = WkStart.AddDays(6), .IsWk1to6 = Pos < ERWeeks, .Amount = ERAmt}
+            If Pos >= ERWeeks Then Sch(Pos).Amount = Math.Min(ERAmt, StdRate(WkStart))
+        Next
+        Return Sch
+    End Function
+
 End Module
