@@ -37,14 +37,14 @@ Partial Class EmpPayHist
         Me.CloseBtn = New System.Windows.Forms.Button()
         Me.PrtSelPSBtn = New System.Windows.Forms.Button()
         Me.ExportBtn = New System.Windows.Forms.Button()
-        Me.lvAll = New RTIPayroll.SortedLV()
+        Me.lvAll = New VELROLIXGen.SortedLV()
         Me.ColumnHeader7 = DirectCast(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader8 = DirectCast(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader9 = DirectCast(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader10 = DirectCast(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader11 = DirectCast(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader12 = DirectCast(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
-        Me.lvFilter = New RTIPayroll.SortedLV()
+        Me.lvFilter = New VELROLIXGen.SortedLV()
         Me.ColumnHeader1 = DirectCast(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader2 = DirectCast(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader3 = DirectCast(New System.Windows.Forms.ColumnHeader(),System.Windows.Forms.ColumnHeader)
@@ -343,7 +343,7 @@ End Sub
     Friend WithEvents chkIncLeft As System.Windows.Forms.CheckBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents findEmpSurn As System.Windows.Forms.TextBox
-    Friend WithEvents lvFilter As RTIPayroll.SortedLV
+    Friend WithEvents lvFilter As VELROLIXGen.SortedLV
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
@@ -355,7 +355,7 @@ End Sub
     Friend WithEvents SelectAllBtn As System.Windows.Forms.Button
     Friend WithEvents ClearSelection As System.Windows.Forms.Button
     Friend WithEvents FilterListBtn As System.Windows.Forms.Button
-    Friend WithEvents lvAll As RTIPayroll.SortedLV
+    Friend WithEvents lvAll As VELROLIXGen.SortedLV
     Friend WithEvents ColumnHeader7 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader8 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader9 As System.Windows.Forms.ColumnHeader

@@ -27,7 +27,7 @@ Partial Class PayrollCarsList
         Me.EmployeeName = New System.Windows.Forms.TextBox()
         Me.Label10 = New System.Windows.Forms.Label()
         Me.Label6 = New System.Windows.Forms.Label()
-        Me.lvRecs = New RTIPayroll.SortedLV()
+        Me.lvRecs = New VELROLIXGen.SortedLV()
         Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader2 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader3 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
@@ -154,7 +154,7 @@ Partial Class PayrollCarsList
     Friend WithEvents CloseBtn As System.Windows.Forms.Button
     Friend WithEvents AddBtn As System.Windows.Forms.Button
     Friend WithEvents ViewBtn As System.Windows.Forms.Button
-    Friend WithEvents lvRecs As RTIPayroll.SortedLV
+    Friend WithEvents lvRecs As VELROLIXGen.SortedLV
     Friend WithEvents WorkNo As System.Windows.Forms.TextBox
     Friend WithEvents EmployeeName As System.Windows.Forms.TextBox
     Friend WithEvents Label10 As System.Windows.Forms.Label

@@ -30,10 +30,10 @@ Partial Class PrintP60s
         Me.lblTYED = New System.Windows.Forms.Label()
         Me.ListP60sBtn = New System.Windows.Forms.Button()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
-        Me.lvFiltered = New RTIPayroll.SortedLV()
+        Me.lvFiltered = New VELROLIXGen.SortedLV()
         Me.ColumnHeader3 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader4 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
-        Me.lvAll = New RTIPayroll.SortedLV()
+        Me.lvAll = New VELROLIXGen.SortedLV()
         Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader2 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.GroupBox3 = New System.Windows.Forms.GroupBox()
@@ -353,13 +353,13 @@ Partial Class PrintP60s
     Friend WithEvents optName As System.Windows.Forms.RadioButton
     Friend WithEvents optWrkNo As System.Windows.Forms.RadioButton
     Friend WithEvents optAllEmp As System.Windows.Forms.RadioButton
-    Friend WithEvents lvAll As RTIPayroll.SortedLV
+    Friend WithEvents lvAll As VELROLIXGen.SortedLV
     Friend WithEvents SwitchViewBtn As System.Windows.Forms.Button
     Friend WithEvents SelectNoneBtn As System.Windows.Forms.Button
     Friend WithEvents SelectAllBtn As System.Windows.Forms.Button
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
-    Friend WithEvents lvFiltered As RTIPayroll.SortedLV
+    Friend WithEvents lvFiltered As VELROLIXGen.SortedLV
     Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader4 As System.Windows.Forms.ColumnHeader
     Friend WithEvents PrintSelP60sBtn As System.Windows.Forms.Button

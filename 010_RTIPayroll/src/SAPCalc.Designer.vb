@@ -55,14 +55,14 @@ Partial Class SAPCalc
         Me.EditSBtn = New System.Windows.Forms.Button()
         Me.AddSBtn = New System.Windows.Forms.Button()
         Me.ExportToExcelBTn = New System.Windows.Forms.Button()
-        Me.lvSchedule = New RTIPayroll.SortedLV()
+        Me.lvSchedule = New VELROLIXGen.SortedLV()
         Me.ColumnHeader3 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.colPayDate = New System.Windows.Forms.ColumnHeader()
         Me.colAmt = New System.Windows.Forms.ColumnHeader()
         Me.SAPWrkDays = New System.Windows.Forms.Panel()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
         Me.SaveWDBtn = New System.Windows.Forms.Button()
-        Me.lvWorkigDays = New RTIPayroll.SortedLV()
+        Me.lvWorkigDays = New VELROLIXGen.SortedLV()
         Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader2 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.AddWDBTn = New System.Windows.Forms.Button()
@@ -616,7 +616,7 @@ Partial Class SAPCalc
     Friend WithEvents SchBtn As System.Windows.Forms.Button
     Friend WithEvents SAPSched As System.Windows.Forms.Panel
     Friend WithEvents ExportToExcelBTn As System.Windows.Forms.Button
-    Friend WithEvents lvSchedule As RTIPayroll.SortedLV
+    Friend WithEvents lvSchedule As VELROLIXGen.SortedLV
     Friend WithEvents colPayDate As System.Windows.Forms.ColumnHeader
     Friend WithEvents colAmt As System.Windows.Forms.ColumnHeader
     Friend WithEvents Label8 As System.Windows.Forms.Label
@@ -626,7 +626,7 @@ Partial Class SAPCalc
     Friend WithEvents SAPWrkDays As System.Windows.Forms.Panel
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents SaveWDBtn As System.Windows.Forms.Button
-    Friend WithEvents lvWorkigDays As RTIPayroll.SortedLV
+    Friend WithEvents lvWorkigDays As VELROLIXGen.SortedLV
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
     Friend WithEvents AddWDBTn As System.Windows.Forms.Button

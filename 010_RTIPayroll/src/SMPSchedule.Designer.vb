@@ -23,7 +23,7 @@ Partial Class SMPSchedule
         Me.Label1 = New System.Windows.Forms.Label
         Me.CloseBtn = New System.Windows.Forms.Button
         Me.SetUpSchBtn = New System.Windows.Forms.Button
-        Me.lvPymtSched = New RTIPayroll.SortedLV
+        Me.lvPymtSched = New VELROLIXGen.SortedLV
         Me.colPayDate = New System.Windows.Forms.ColumnHeader
         Me.colAmt = New System.Windows.Forms.ColumnHeader
         Me.SuspendLayout()

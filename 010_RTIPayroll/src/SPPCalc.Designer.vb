@@ -64,7 +64,7 @@ Partial Class SPPCalc
         Me.EditSBtn = New System.Windows.Forms.Button()
         Me.AddSBtn = New System.Windows.Forms.Button()
         Me.ExportToExcelBTn = New System.Windows.Forms.Button()
-        Me.lvSchedule = New RTIPayroll.SortedLV()
+        Me.lvSchedule = New VELROLIXGen.SortedLV()
         Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.colPayDate = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.colAmt = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)

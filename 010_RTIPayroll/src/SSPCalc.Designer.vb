@@ -80,7 +80,7 @@ Partial Class SSPCalc
         Me.EditSBtn = New System.Windows.Forms.Button()
         Me.AddSBtn = New System.Windows.Forms.Button()
         Me.ExportToExcelBTn = New System.Windows.Forms.Button()
-        Me.lvSchedule = New RTIPayroll.SortedLV()
+        Me.lvSchedule = New VELROLIXGen.SortedLV()
         Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.colPayDate = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.colAmt = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
@@ -861,7 +861,7 @@ Partial Class SSPCalc
     Friend WithEvents EditSBtn As System.Windows.Forms.Button
     Friend WithEvents AddSBtn As System.Windows.Forms.Button
     Friend WithEvents ExportToExcelBTn As System.Windows.Forms.Button
-    Friend WithEvents lvSchedule As RTIPayroll.SortedLV
+    Friend WithEvents lvSchedule As VELROLIXGen.SortedLV
     Friend WithEvents colPayDate As System.Windows.Forms.ColumnHeader
     Friend WithEvents colAmt As System.Windows.Forms.ColumnHeader
     Friend WithEvents SchBtn As System.Windows.Forms.Button

@@ -22,7 +22,7 @@ Partial Class SSPSchedule
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(SSPSchedule))
         Me.Label1 = New System.Windows.Forms.Label()
         Me.CloseBtn = New System.Windows.Forms.Button()
-        Me.lvPymtSched = New RTIPayroll.SortedLV()
+        Me.lvPymtSched = New VELROLIXGen.SortedLV()
         Me.colPayDate = DirectCast(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.colAmt = DirectCast(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.Button1 = New System.Windows.Forms.Button()
@@ -115,7 +115,7 @@ Partial Class SSPSchedule
 
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents lvPymtSched As RTIPayroll.SortedLV
+    Friend WithEvents lvPymtSched As VELROLIXGen.SortedLV
     Friend WithEvents colPayDate As System.Windows.Forms.ColumnHeader
     Friend WithEvents colAmt As System.Windows.Forms.ColumnHeader
     Friend WithEvents CloseBtn As System.Windows.Forms.Button

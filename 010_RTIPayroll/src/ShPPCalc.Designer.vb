@@ -67,14 +67,14 @@ Partial Class ShPPCalc
         Me.EditSBtn = New System.Windows.Forms.Button()
         Me.AddSBtn = New System.Windows.Forms.Button()
         Me.ExportToExcelBTn = New System.Windows.Forms.Button()
-        Me.lvSchedule = New RTIPayroll.SortedLV()
+        Me.lvSchedule = New VELROLIXGen.SortedLV()
         Me.ColumnHeader3 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.colPayDate = New System.Windows.Forms.ColumnHeader()
         Me.colAmt = New System.Windows.Forms.ColumnHeader()
         Me.ShPPWrkDays = New System.Windows.Forms.Panel()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
         Me.SaveWDBtn = New System.Windows.Forms.Button()
-        Me.lvWorkigDays = New RTIPayroll.SortedLV()
+        Me.lvWorkigDays = New VELROLIXGen.SortedLV()
         Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader2 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.AddWDBTn = New System.Windows.Forms.Button()
@@ -745,7 +745,7 @@ Partial Class ShPPCalc
     Friend WithEvents optCalcShPPForBirth As System.Windows.Forms.RadioButton
     Friend WithEvents ShPPSched As System.Windows.Forms.Panel
     Friend WithEvents ExportToExcelBTn As System.Windows.Forms.Button
-    Friend WithEvents lvSchedule As RTIPayroll.SortedLV
+    Friend WithEvents lvSchedule As VELROLIXGen.SortedLV
     Friend WithEvents colPayDate As System.Windows.Forms.ColumnHeader
     Friend WithEvents colAmt As System.Windows.Forms.ColumnHeader
     Friend WithEvents Label8 As System.Windows.Forms.Label
@@ -757,7 +757,7 @@ Partial Class ShPPCalc
     Friend WithEvents ShPPWrkDays As System.Windows.Forms.Panel
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents SaveWDBtn As System.Windows.Forms.Button
-    Friend WithEvents lvWorkigDays As RTIPayroll.SortedLV
+    Friend WithEvents lvWorkigDays As VELROLIXGen.SortedLV
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
     Friend WithEvents AddWDBTn As System.Windows.Forms.Button

@@ -22,7 +22,7 @@ Partial Class ShPPSchedule
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ShPPSchedule))
         Me.Label1 = New System.Windows.Forms.Label()
         Me.CloseBtn = New System.Windows.Forms.Button()
-        Me.lvPymtSched = New RTIPayroll.SortedLV()
+        Me.lvPymtSched = New VELROLIXGen.SortedLV()
         Me.colPayDate = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.colAmt = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.SetUpSchBtn = New System.Windows.Forms.Button()
@@ -104,7 +104,7 @@ Partial Class ShPPSchedule
 
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents lvPymtSched As RTIPayroll.SortedLV
+    Friend WithEvents lvPymtSched As VELROLIXGen.SortedLV
     Friend WithEvents colPayDate As System.Windows.Forms.ColumnHeader
     Friend WithEvents colAmt As System.Windows.Forms.ColumnHeader
     Friend WithEvents CloseBtn As System.Windows.Forms.Button

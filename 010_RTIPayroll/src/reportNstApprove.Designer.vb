@@ -44,14 +44,14 @@ Partial Class reportNstApprove
         Me.ClrSelCritBtn = New System.Windows.Forms.Button()
         Me.closeBtn = New System.Windows.Forms.Button()
         Me.UpdStatusBtn = New System.Windows.Forms.Button()
-        Me.lvRptF = New RTIPayroll.SortedLV()
+        Me.lvRptF = New VELROLIXGen.SortedLV()
         Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader2 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader3 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader4 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader5 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader6 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
-        Me.lvRpt = New RTIPayroll.SortedLV()
+        Me.lvRpt = New VELROLIXGen.SortedLV()
         Me.colPR = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.colN = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.Label2 = New System.Windows.Forms.Label()
@@ -454,7 +454,7 @@ Partial Class reportNstApprove
 
     End Sub
     Friend WithEvents listBtn As System.Windows.Forms.Button
-    Friend WithEvents lvRpt As RTIPayroll.SortedLV
+    Friend WithEvents lvRpt As VELROLIXGen.SortedLV
     Friend WithEvents colPR As System.Windows.Forms.ColumnHeader
     Friend WithEvents colN As System.Windows.Forms.ColumnHeader
     Friend WithEvents expBtn As System.Windows.Forms.Button
@@ -462,7 +462,7 @@ Partial Class reportNstApprove
     Friend WithEvents ShowBtn As System.Windows.Forms.Button
     Friend WithEvents UnchkAllBtn As System.Windows.Forms.Button
     Friend WithEvents CheckAllBtn As System.Windows.Forms.Button
-    Friend WithEvents lvRptF As RTIPayroll.SortedLV
+    Friend WithEvents lvRptF As VELROLIXGen.SortedLV
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
     Friend WithEvents optAA As System.Windows.Forms.RadioButton

@@ -34,7 +34,7 @@ Partial Class StatPayt
         Me.optSPP = New System.Windows.Forms.RadioButton()
         Me.optSAP = New System.Windows.Forms.RadioButton()
         Me.optSMP = New System.Windows.Forms.RadioButton()
-        Me.lvRecs = New RTIPayroll.SortedLV()
+        Me.lvRecs = New VELROLIXGen.SortedLV()
         Me.Panel1.SuspendLayout()
         Me.SuspendLayout()
         '

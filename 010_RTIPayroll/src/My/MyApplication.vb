@@ -84,15 +84,20 @@ Namespace My
                 Exit Sub
             End If
 
+            e.Cancel = Not StartBehindLicence()
+        End Sub
+
+        ''' <summary>
+        ''' The steps of the start that follow the licence check. False cancels the start.
+        ''' </summary>
+        Friend Function StartBehindLicence() As Boolean
             ' True selects the full converter run (Begin) rather than the database-only run.
             If Not UpgradeDB(True) Then
-                e.Cancel = True
-                Exit Sub
+                Return False
             End If
 
             If Not ValidFormatting() Then
-                e.Cancel = True
-                Exit Sub
+                Return False
             End If
 
             'Archives AutoSubmissions txt file
@@ -176,13 +181,13 @@ Namespace My
 
                 Else
                     'Some kind of error detected so exit
-                    e.Cancel = True
-                    Exit Sub
+                    Return False
                 End If
             Else
-                e.Cancel = True
+                Return False
             End If
-        End Sub
+            Return True
+        End Function
 
         Sub createPayrollsFolder()
             CreateFolder(Properties.PAYROLLFolder)

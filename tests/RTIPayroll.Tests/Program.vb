@@ -1,0 +1,47 @@
+Imports System.Reflection
+
+' The program keeps one data folder, one database and one set of default forms a thread, so the
+' tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The program as its start leaves it behind the licence check: the data folder made anew with the
+''' files that ship with the program (as the build installs them), then the start's own steps.
+''' </summary>
+Friend Module Program
+    Private Started As Boolean = False
+
+    ''' <summary>Empties the data folder and puts back the shipped files, as on a new machine.</summary>
+    Public Sub NewDataFolder()
+        Dim Data As String = RTIPayroll.Properties.AppDataPath.Replace("\", "/")
+        If Directory.Exists(Data) Then Directory.Delete(Data, True)
+        Dim Shipped As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Settings")
+        For Each F As String In Directory.GetFiles(Shipped, "*", SearchOption.AllDirectories)
+            Dim Dest As String = Path.Combine(Data, "Settings", F.Substring(Shipped.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(Dest))
+            File.Copy(F, Dest)
+        Next
+        Started = False
+    End Sub
+
+    ''' <summary>Runs the start behind the licence check once on a new data folder.</summary>
+    Public Function Start() As Boolean
+        If Not Started Then
+            NewDataFolder()
+            Started = RTIPayroll.My.MyProject.Application.StartBehindLicence()
+        End If
+        Return Started
+    End Function
+
+    ''' <summary>Closes, after a moment, every form that a modal call leaves open.</summary>
+    Public Function CloseDialogs() As Timer
+        Dim T As New Timer With {.Interval = 300}
+        AddHandler T.Tick, Sub()
+                               For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
+                                   If F.Modal Then F.Close()
+                               Next
+                           End Sub
+        T.Start()
+        Return T
+    End Function
+End Module

@@ -1,0 +1,85 @@
+''' <summary>
+''' SMP and ASPP worked by hand from the rates that ship in TaxRates.xml (2025-26: standard rate
+''' 187.18; 2026-27: 194.32; 90% of AWE; SMP 39 weeks, the first 6 earnings related).
+''' </summary>
+Public Class StatPayTests
+
+    Private Shared Function Calculate(Of T As RTIPayroll.StatCalcForm)(ByVal F As T, ByVal AWE As String) As T
+        F.AWE.Text = AWE
+        F.EntCondMet.Yes = True
+        F.optLTETH.Checked = True
+        F.Show()
+        F.CalcBtn.PerformClick()
+        Return F
+    End Function
+
+    <Fact>
+    Public Sub SMPPaysSixWeeksAt90PercentOfAWEThenTheStandardRate()
+        Assert.True(Start())
+        Using F As New RTIPayroll.SMPCalc
+            F.ExpectedDOB.Text = "15/09/2026"
+            F.IntSMPStartDate.Text = "06/09/2026"
+            Assert.Equal("31/05/2026", F.QW_SUN.Text)
+            Assert.Equal("28/06/2026", F.MIN_SMP_START.Text)
+            Calculate(F, "500.00")
+            Dim S() As SolveTo.SchedRec = F.ObjData.Schedule
+            Assert.Equal(39, S.Length)
+            Assert.Equal(#9/6/2026#, S(0).StartDate)
+            Assert.All(S.Take(6), Sub(W) Assert.Equal(450D, W.Amount))
+            Assert.All(S.Skip(6), Sub(W) Assert.Equal(194.32D, W.Amount))
+            Assert.Equal(#10/18/2026#, S(6).StartDate)
+            Assert.Equal(9112.56D, S.Sum(Function(W) W.Amount))
+            Assert.True(F.ObjData.SMPID > 0)
+            F.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SMPStartsTheDayAfterAnEarlyBirth()
+        Assert.True(Start())
+        Using F As New RTIPayroll.SMPCalc
+            F.ExpectedDOB.Text = "15/09/2026"
+            F.IntSMPStartDate.Text = "06/09/2026"
+            F.BabyBornDate.Text = "30/08/2026"
+            Assert.Equal("31/08/2026", F.MPPStartDate.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SMPBelowTheLowerEarningsLimitIsRefused()
+        Assert.True(Start())
+        Using T As Timer = CloseDialogs(), F As New RTIPayroll.SMPCalc
+            F.ExpectedDOB.Text = "15/09/2026"
+            F.IntSMPStartDate.Text = "06/09/2026"
+            Calculate(F, "100.00")
+            Assert.Null(F.ObjData.Schedule)
+            Assert.True(F.EntCondMet.No)
+            F.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASPPPaysTheLowerOf90PercentOfAWEAndTheStandardRateForEachWholeWeek()
+        Assert.True(Start())
+        For Each C In {New With {.AWE = "200.00", .Rate = 180D}, New With {.AWE = "600.00", .Rate = 194.32D}}
+            Using F As New RTIPayroll.ASPPCalc
+                F.optBirth.Checked = True
+                F.BabyDueDate.Text = "20/05/2026"
+                F.BabyBornDate.Text = "18/05/2026"
+                Assert.Equal("07/02/2026", F.QW_SAT.Text)
+                Assert.Equal("05/10/2026", F.PeriodCanRunFromDt.Text)
+                F.SC7_SMPorMAPeriodFromDt.Text = "19/05/2026"
+                F.SC7_SMPorMAPeriodToDt.Text = "15/02/2027"
+                F.SC7_MotherReturnedToWorkDt.Text = "31/10/2026"
+                F.SelectedPeriodStartDate.Text = "01/11/2026"
+                F.SelectedPeriodEndDate.Text = "14/12/2026"
+                Calculate(F, C.AWE)
+                Dim S() As SolveTo.SchedRec = F.ObjData.Schedule
+                Assert.Equal(6, S.Length)
+                Assert.Equal(#12/12/2026#, S(5).EndDate)
+                Assert.All(S, Sub(W) Assert.Equal(C.Rate, W.Amount))
+                F.Close()
+            End Using
+        Next
+    End Sub
+End Class
