@@ -2,6 +2,9 @@ Imports FensaVio
 Imports SolveTo
 Imports UglyToad.PdfPig
 
+' The printer shows its progress window; Windows Forms under Mono takes one test at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Prints through TemplatePrinter to PDF as the program does (PrepPrinter, LoadTemplate, print)
 ''' with the shipped templates, and reads the PDF's text back.
