@@ -1,5 +1,5 @@
 Imports Microsoft.VisualBasic.ApplicationServices
-Imports HSDXmlViewer
+Imports VELROLIXXmlViewer
 
 Namespace My
     ''' <summary>
@@ -9,7 +9,7 @@ Namespace My
     Partial Friend Class MyApplication
 
         Public DataCon As AlveNia.DataConnection
-        Public AdvSetting As HSDAdvancedSettings.AdvSettings
+        Public AdvSetting As VELROLIXAdvancedSettings.AdvSettings
         Public AllowXML As Boolean = False
 
         ''' <summary>
@@ -84,19 +84,24 @@ Namespace My
                 Exit Sub
             End If
 
+            e.Cancel = Not StartBehindLicence()
+        End Sub
+
+        ''' <summary>
+        ''' The steps of the start that follow the licence check. False cancels the start.
+        ''' </summary>
+        Friend Function StartBehindLicence() As Boolean
             ' True selects the full converter run (Begin) rather than the database-only run.
             If Not UpgradeDB(True) Then
-                e.Cancel = True
-                Exit Sub
+                Return False
             End If
 
             If Not ValidFormatting() Then
-                e.Cancel = True
-                Exit Sub
+                Return False
             End If
 
             'Archives AutoSubmissions txt file
-            HSDSubmissions.SubmissionRecs.ArchiveSubmissions("SOFTWARE\Example Vendor\RTIPayroll", Properties.AppDataPath)
+            VELROLIXSubmissions.SubmissionRecs.ArchiveSubmissions("SOFTWARE\Example Vendor\RTIPayroll", Properties.AppDataPath)
 
 
             'Set the current tax year start date
@@ -117,7 +122,7 @@ Namespace My
                 SetDefaults()
 
 
-                AdvSetting = New HSDAdvancedSettings.AdvSettings(AppRef(), UserSettingsFile, PayrollsFile, TestMode)
+                AdvSetting = New VELROLIXAdvancedSettings.AdvSettings(AppRef(), UserSettingsFile, PayrollsFile, TestMode)
 
                 'The Create or Upgrade of database has been done.
                 If AdvSetting.EncrpytPayrollsFile() Then
@@ -158,7 +163,7 @@ Namespace My
                     createPayrollsFolder()
 
                     'Init XMl Returns Dictionary
-                    HSDXmlViewer.HSDXMLViewer.InitViewer()
+                    VELROLIXXmlViewer.HSDXMLViewer.InitViewer()
 
                     SetScreenLocation()
 
@@ -176,13 +181,13 @@ Namespace My
 
                 Else
                     'Some kind of error detected so exit
-                    e.Cancel = True
-                    Exit Sub
+                    Return False
                 End If
             Else
-                e.Cancel = True
+                Return False
             End If
-        End Sub
+            Return True
+        End Function
 
         Sub createPayrollsFolder()
             CreateFolder(Properties.PAYROLLFolder)
