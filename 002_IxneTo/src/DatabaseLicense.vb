@@ -767,20 +767,21 @@ Partial Public Class DatabaseLicense
     ''' the elements stay unset, since errors here are swallowed.
     ''' </summary>
     Protected Function GetValuesA(Qry As String, Name() As String, Params() As QryParams) As String()
-        ReDim GetValuesA(UBound(Name))
+        Dim Vals(UBound(Name)) As String
         Dim dr As OleDbDataReader = Nothing
 
         Try
             dr = GetDataReaderA(Qry, Params)
             If dr.Read Then
                 For i As Integer = 0 To UBound(Name)
-                    GetValuesA(i) = "" & dr(Name(i))
+                    Vals(i) = "" & dr(Name(i))
                 Next
             End If
             dr.Close()
         Catch ex As Exception
             If dr IsNot Nothing Then dr.Close()
         End Try
+        Return Vals
     End Function
     Protected Function GetValues(Qry As String, Name() As String, ParamArray Params() As QryParams) As String()
         GetValues = GetValuesA(Qry, Name, Params)

@@ -7,7 +7,7 @@ Module LicenseFileModule
     Const Key As String = "ENCRYPTION_KEY_PLACEHOLDER"
     Const EncryptFiles As Boolean = True
     Public Const DownLoadsURL As String = "http://www.vendor.example/downloads.html"
-    Public Function GetVal(ByVal Doc As XmlDocument, ByVal fNm As String, ByVal Def As String, ByVal IsAddIn As Boolean) As String
+    Public Function GetVal(ByVal Doc As XmlDocument, ByVal fNm As String, Optional ByVal Def As String = "", Optional ByVal IsAddIn As Boolean = False) As String
         Dim nd As XmlNode
         Dim V As String
         Dim FN As String = fNm

@@ -48,7 +48,7 @@ Module mGenValCode
         Return result
     End Function
 
-    Private Function ProcessSerNon(ByRef serNo As String, ByRef instDt As Date, ByRef sysDt As Date, ByRef ValA As String) As Boolean
+    Friend Function ProcessSerNon(ByRef serNo As String, ByRef instDt As Date, ByRef sysDt As Date, ByRef ValA As String) As Boolean
         Try
             Dim xd1 As String, n1 As String
             ProcessSerNon = False
@@ -72,6 +72,17 @@ Module mGenValCode
         Catch ex As Exception
 
         End Try
+    End Function
+
+    ''' <summary>The inverse of UnPack: a number of up to six digits as five base-18 characters.</summary>
+    Friend Function Pack(ByVal N As String) As String
+        Dim o As Long = Val(N), i As Integer
+        Pack = ""
+        setMask()
+        For i = 1 To 5
+            Pack = pRef(o Mod 18) & Pack
+            o \= 18
+        Next
     End Function
 
     Private Function UnPack(ByRef pd As String, Optional ByRef rl As Boolean = False) As String
