@@ -19,7 +19,7 @@ Public Class EmployeeTests
             Assert.Equal("Smith", Back.Sur)
             Assert.Equal("AB123456C", Back.NINO)
             Assert.Equal("1257L", Back.TaxCode)
-            Assert.Equal(CDate("01/02/1980"), CDate(Back.BirthDate))
+            Assert.Equal("1980-02-01", Back.BirthDate)
         End Using
     End Sub
 End Class

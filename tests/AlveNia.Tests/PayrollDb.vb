@@ -28,6 +28,8 @@ Public Class PayrollDb
     Public Shared Sub Within(Work As Action)
         Dim Failure As Exception = Nothing
         Dim T As New Threading.Thread(Sub()
+                                           ' The program's users enter and read dates in the UK form.
+                                           Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
                                            Try
                                                Work()
                                            Catch ex As Exception
@@ -45,6 +47,40 @@ Public Class PayrollDb
         PR.payrollName = Name
         Within(Sub() Data.SavePayroll(PR))
         Return PR.ID
+    End Function
+
+    Public Function NewEmployee(PrID As Long, Sur As String) As Long
+        Dim Emp As New Employee
+        Emp.Fore1 = "Anne"
+        Emp.Sur = Sur
+        Emp.NINO = "AB123456C"
+        Emp.TaxCode = "1257L"
+        Emp.PayFreq = "M1"
+        Within(Sub() Data.SaveEmployee(Emp, PrID))
+        Return Emp.ID
+    End Function
+
+    ''' <summary>
+    ''' A payment saved as the pay run saves it, with one NI letter line.
+    ''' </summary>
+    Public Function NewPayment(PrID As Long, EmpID As Long, PmtDate As String, Taxable As Decimal, Tax As Decimal,
+                               Optional Loan As Decimal = 0, Optional EmeNI As Decimal = 0, Optional EmrNI As Decimal = 0) As Long
+        Dim Pay As New Employment
+        Pay.PmtDate = PmtDate
+        Pay.PayFreq = "M1"
+        Pay.GrossPay = CStr(Taxable)
+        Pay.TaxablePay = CStr(Taxable)
+        Pay.TaxDeductedOrRefunded = CStr(Tax)
+        Pay.StudentLoanRecovered = CStr(Loan)
+        Pay.PayAfterStatDedns = CStr(Taxable - Tax - Loan - EmeNI)
+        Dim NI As New NILettersV
+        NI.Letter = "A"
+        NI.GrossForNI = Taxable
+        NI.EmeConts = EmeNI
+        NI.EmrConts = EmrNI
+        Pay.NILV = {NI}
+        Within(Sub() Data.SaveEmployment(Pay, PrID, EmpID))
+        Return Pay.ID
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
