@@ -39,6 +39,7 @@ Public Module GlobalProcs
     ''' Sums both values and writes two decimals without grouping, e.g. "1,200.5" and "3" give
     ''' "1203.50". If either is empty, the other comes back unchanged.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function AddVString(ByRef S1 As String, S2 As String) As String
         If S1 <> "" And S2 <> "" Then
             Return FormatC2(CDecS(S1) + CDecS(S2))

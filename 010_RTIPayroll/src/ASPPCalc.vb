@@ -138,7 +138,7 @@ Public Class ASPPCalc
     Protected Overrides Sub CalcSchedule(ByVal FAWE As Decimal, ByVal O As StatRates)
         Dim QW As Date = CDate(QW_SAT.Text)
         ObjData.EarningRate = StatCalcs.CalcEarnRates(FAWE, O.EarningRelatedPercentage(QW))
-        ObjData.Schedule = StatCalcs.WeeklySchedule(CDate(SelectedPeriodStartDate.Text), WholeWeeks(), 0, FAWE, O.EarningRelatedPercentage(QW), AddressOf O.ASPPStandardRate)
+        ObjData.Schedule = StatCalcs.WeeklySchedule(CDate(SelectedPeriodStartDate.Text), WholeWeeks(), 0, FAWE, O.EarningRelatedPercentage(QW), Function(D As Date) O.ASPPStandardRate(D))
     End Sub
 
     Protected Overrides Function BlankForm() As Boolean

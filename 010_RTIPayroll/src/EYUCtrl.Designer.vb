@@ -34,7 +34,7 @@ Partial Class EYUCtrl
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.cboTY = New System.Windows.Forms.ComboBox()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.lstEmployees = New SortedLV()
+        Me.lstEmployees = New VELROLIXGen.SortedLV()
         Me.colName = New System.Windows.Forms.ColumnHeader()
         Me.colWorkNo = New System.Windows.Forms.ColumnHeader()
         Me.GroupBox2.SuspendLayout()
@@ -236,7 +236,7 @@ Partial Class EYUCtrl
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
     Friend WithEvents chkIncLeft As System.Windows.Forms.CheckBox
     Public WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents lstEmployees As SortedLV
+    Friend WithEvents lstEmployees As VELROLIXGen.SortedLV
     Friend WithEvents colName As System.Windows.Forms.ColumnHeader
     Friend WithEvents colWorkNo As System.Windows.Forms.ColumnHeader
     Public WithEvents cboPayroll As System.Windows.Forms.ComboBox

@@ -112,7 +112,7 @@ Public Class EYUMenu
         PRMenu.CDGOpen.CheckFileExists = True
         PRMenu.CDGOpen.Multiselect = False
         PRMenu.CDGOpen.DefaultExt = My.Application.DefExt
-        PRMenu.CDGOpen.Filter = My.Application.Filter
+        PRMenu.CDGOpen.Filter = My.Application.FilterText
         'default to showing only the doc types for which we have templates
         'so that the odds of the user copying a wrong template layout to their payroll file are reduced as much as possible
         PRMenu.CDGOpen.FilterIndex = 1

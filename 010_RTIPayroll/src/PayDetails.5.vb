@@ -1,3 +1,4 @@
+Imports SolveTo
 Imports TalviVio
 
 Partial Public Class PayDetails

@@ -268,7 +268,7 @@ Partial Class Payslips
     Friend WithEvents optAllPers As System.Windows.Forms.RadioButton
     Friend WithEvents optSelPer As System.Windows.Forms.RadioButton
     Friend WithEvents lstPayPeriods As System.Windows.Forms.ListBox
-    Friend WithEvents lvPayslips As SortedLV
+    Friend WithEvents lvPayslips As VELROLIXGen.SortedLV
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
@@ -282,7 +282,7 @@ Partial Class Payslips
     Friend WithEvents ExportBtn As System.Windows.Forms.Button
     Friend WithEvents PrintIntBtn As System.Windows.Forms.Button
     Friend WithEvents IssueBtn As System.Windows.Forms.Button
-    Friend WithEvents lvFiltered As SortedLV
+    Friend WithEvents lvFiltered As VELROLIXGen.SortedLV
     Friend WithEvents ColumnHeader6 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader7 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader8 As System.Windows.Forms.ColumnHeader

@@ -724,7 +724,7 @@ Module Properties
     ''' </summary>
     Public ReadOnly Property FPSNS() As String
         Get
-            Dim S As Date = CurrentTaxYearStartDate()
+            Dim S As Date = CurrentTaxYearStartDate
             If S <= #4/5/2013# Then Return Settings("HSDRTI/NamesSpaces/FPS")
             If S >= #4/6/2013# Then Return Settings("HSDRTI/NamesSpaces/FPS[@StartDate='2013-04-06']")
             Return Settings("HSDRTI/NamesSpaces/FPS")
@@ -733,7 +733,7 @@ Module Properties
 
     Public ReadOnly Property EASNS() As String
         Get
-            Dim S As Date = CurrentTaxYearStartDate()
+            Dim S As Date = CurrentTaxYearStartDate
             If S <= #4/5/2013# Then Return Settings("HSDRTI/NamesSpaces/EAS")
             If S >= #4/6/2013# Then Return Settings("HSDRTI/NamesSpaces/EAS[@StartDate='2013-04-06']")
             Return Settings("HSDRTI/NamesSpaces/EAS")
@@ -742,7 +742,7 @@ Module Properties
 
     Public ReadOnly Property NVRNS() As String
         Get
-            Dim S As Date = CurrentTaxYearStartDate()
+            Dim S As Date = CurrentTaxYearStartDate
             If S <= #4/5/2013# Then Return Settings("HSDRTI/NamesSpaces/NVR")
             If S >= #4/6/2013# Then Return Settings("HSDRTI/NamesSpaces/NVR[@StartDate='2013-04-06']")
             Return Settings("HSDRTI/NamesSpaces/NVR")

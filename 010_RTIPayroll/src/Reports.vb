@@ -686,7 +686,7 @@ Public Class Reports
 
       ' GenReport reads Ref back as the month start date and ID as the month number, 1 to 12, so
       ' the start date and MthDgt must stay in these positions.
-      Dim li As New Lists.ListFld(Converters.FormatD(TStart) & "-" & Converters.FormatD(TE), TalviVio.Convertors.FormatXD(TStart), TalviVio.Convertors.FormatXD(TE), MthDgt)
+      Dim li As New Lists.ListFld(Converters.FormatD(TStart) & "-" & Converters.FormatD(TE), SolveTo.GlobalProcs.FormatXD(TStart), SolveTo.GlobalProcs.FormatXD(TE), MthDgt)
 
       TStart = TStart.AddMonths(1)
 

@@ -105,7 +105,7 @@ Public Class SMPCalc
     Protected Overrides Sub CalcSchedule(ByVal FAWE As Decimal, ByVal O As StatRates)
         Dim QW As Date = CDate(QW_SAT.Text)
         ObjData.EarningRate = StatCalcs.CalcEarnRates(FAWE, O.EarningRelatedPercentage(QW))
-        ObjData.Schedule = StatCalcs.WeeklySchedule(CDate(MPPStartDate.Text), O.MPPWeeks(QW), O.MaxWeeksEarningRelated(QW), FAWE, O.EarningRelatedPercentage(QW), AddressOf O.SMPStandardRate)
+        ObjData.Schedule = StatCalcs.WeeklySchedule(CDate(MPPStartDate.Text), O.MPPWeeks(QW), O.MaxWeeksEarningRelated(QW), FAWE, O.EarningRelatedPercentage(QW), Function(D As Date) O.SMPStandardRate(D))
     End Sub
 
     Protected Overrides Function BlankForm() As Boolean

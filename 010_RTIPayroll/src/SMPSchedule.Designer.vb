@@ -104,7 +104,7 @@ Partial Class SMPSchedule
 
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents lvPymtSched As SortedLV
+    Friend WithEvents lvPymtSched As VELROLIXGen.SortedLV
     Friend WithEvents colPayDate As System.Windows.Forms.ColumnHeader
     Friend WithEvents colAmt As System.Windows.Forms.ColumnHeader
     Friend WithEvents CloseBtn As System.Windows.Forms.Button

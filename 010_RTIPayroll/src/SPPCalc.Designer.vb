@@ -619,7 +619,7 @@ Partial Class SPPCalc
     Friend WithEvents Label9 As System.Windows.Forms.Label
     Friend WithEvents OSPPSched As System.Windows.Forms.Panel
     Friend WithEvents ExportToExcelBTn As System.Windows.Forms.Button
-    Friend WithEvents lvSchedule As SortedLV
+    Friend WithEvents lvSchedule As VELROLIXGen.SortedLV
     Friend WithEvents colPayDate As System.Windows.Forms.ColumnHeader
     Friend WithEvents colAmt As System.Windows.Forms.ColumnHeader
     Friend WithEvents DeleteSBtn As System.Windows.Forms.Button

@@ -851,7 +851,7 @@ Public Class cNewEmp
         ' The previous-pay tax year end starts as the payroll's own year end. It is therefore
         ' non-empty even if screen 4b is never shown, and it is saved with the employee. The
         ' year-end-date check on screen 4b only fails if the user clears the year.
-        m_PFTDTaxYearEndDate = GlobalProcs.FormatXD(Payroll_currentTaxYearEndDate)
+        m_PFTDTaxYearEndDate = SolveTo.GlobalProcs.FormatXD(Payroll_currentTaxYearEndDate)
 
         If Process_Wizard() = True Then
             Return m_peID

@@ -219,7 +219,7 @@ Partial Class StatPayt
     Friend WithEvents EmployeeName As System.Windows.Forms.TextBox
     Friend WithEvents Label10 As System.Windows.Forms.Label
     Friend WithEvents Label6 As System.Windows.Forms.Label
-    Friend WithEvents lvRecs As SortedLV
+    Friend WithEvents lvRecs As VELROLIXGen.SortedLV
     Friend WithEvents AddBtn As System.Windows.Forms.Button
     Friend WithEvents DeleteBtn As System.Windows.Forms.Button
     Friend WithEvents ViewBtn As System.Windows.Forms.Button
