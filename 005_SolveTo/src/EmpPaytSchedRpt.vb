@@ -45,6 +45,28 @@ Public Class EmpPaytSchedRpt
             Return f_GTStudentLn
         End Get
     End Property
+    ' The NI and pension totals split into the employee's and the employer's part.
+    Protected f_GTNIEme, f_GTNIEmr, f_GTPensionEme, f_GTPensionEmr As Decimal
+    Public ReadOnly Property GTNIEme() As Decimal
+        Get
+            Return f_GTNIEme
+        End Get
+    End Property
+    Public ReadOnly Property GTNIEmr() As Decimal
+        Get
+            Return f_GTNIEmr
+        End Get
+    End Property
+    Public ReadOnly Property GTPensionEme() As Decimal
+        Get
+            Return f_GTPensionEme
+        End Get
+    End Property
+    Public ReadOnly Property GTPensionEmr() As Decimal
+        Get
+            Return f_GTPensionEmr
+        End Get
+    End Property
     Public ReadOnly Property FromDate_yyyyMMdd() As String
         Get
             Return SolveTo.convertors.FormatXD(m_FromDate)
@@ -144,6 +166,10 @@ Public Class EmpPaytSchedRpt
         f_GTNI += CDecS("" & DR.Item("TotalNIC"))
         f_GTPension += CDecS("" & DR.Item("TotalPension"))
         f_GTStudentLn += CDecS("" & DR.Item("StudentLoan"))
+        f_GTNIEme += Row.NIEme
+        f_GTNIEmr += Row.NIEmr
+        f_GTPensionEme += Row.PensionEme
+        f_GTPensionEmr += Row.PensionEmr
         f_TotNonNICTermPayt += CDecS("" & DR.Item("TotNonNICTermPayt"))
     End Sub
     ''' <summary>
@@ -250,7 +276,16 @@ Public Class EmpPaytSchedRpt
             f_NI = CDecS("" & DR.Item("TotalNIC"))
             f_Pension = CDecS("" & DR.Item("TotalPension"))
             f_StudentLn = CDecS("" & DR.Item("StudentLoan"))
+            NIEme = CDecS("" & DR.Item("EMENIC"))
+            NIEmr = CDecS("" & DR.Item("EMRNIC"))
+            PensionEme = CDecS("" & DR.Item("EMEPension"))
+            PensionEmr = CDecS("" & DR.Item("EMRPensions"))
         End Sub
+        ' The NI and pension of the row split into the employee's and the employer's part.
+        Public ReadOnly Property NIEme As Decimal
+        Public ReadOnly Property NIEmr As Decimal
+        Public ReadOnly Property PensionEme As Decimal
+        Public ReadOnly Property PensionEmr As Decimal
 
         Public ReadOnly Property DataRow As String()
             Get

@@ -90,7 +90,7 @@ Partial Public Class PayDetails
     ''' one group box. It calls itself for nested group boxes, so the depth follows the nesting.
     ''' Keep both overloads in step when adding a control type.
     ''' </summary>
-    Public Sub SetFont(ByVal GB As GroupBox)
+    Public Sub SetFont(ByVal GB As Control)
         For Each ctl As Control In GB.Controls
             If TypeOf ctl Is Label Then
                 Dim l As Label = DirectCast(ctl, Label)

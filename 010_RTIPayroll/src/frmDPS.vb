@@ -88,9 +88,9 @@ Namespace Global.HSDDPS
                     xml = WC.UploadString(ServerURL, "POST", RetrieveRequest(SN, SP, TR, HWM, Typ))
                 End Using
                 Dim Before As Integer = HWM
-                DPS.ProcessDPS(xml, MoreData, HWM, PN, Typ)
+                RTIPayroll.DPS.ProcessDPS(xml, MoreData, HWM, PN, Typ)
                 If HWM > Before Then
-                    DPS.AppendToXMLObj(DObj, xml)
+                    RTIPayroll.DPS.AppendToXMLObj(DObj, xml)
                     Got += HWM - Before
                 Else
                     MoreData = False
@@ -98,7 +98,7 @@ Namespace Global.HSDDPS
             End While
             If Got = 0 Then Return ""
             _DataCon.HighWaterMark(Typ, prID) = HWM
-            Dim FN As String = DPS.SaveXMLFile(DObj, Typ, PN)
+            Dim FN As String = RTIPayroll.DPS.SaveXMLFile(DObj, Typ, PN)
             If Typ = "P6" Or Typ = "P9" Then TaxCodeUpd(Typ, FN, prID)
             Return FN
         End Function
@@ -121,7 +121,7 @@ Namespace Global.HSDDPS
 
         Private Sub btnView_Click(sender As Object, e As EventArgs) Handles btnView.Click
             If lstTypes.SelectedItem Is Nothing Then Exit Sub
-            Dim FV As New FolderViewer
+            Dim FV As New RTIPayroll.FolderViewer
             FV.CatType = CStr(lstTypes.SelectedItem)
             FV.ShowDialog(Me)
         End Sub

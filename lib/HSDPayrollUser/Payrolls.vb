@@ -72,7 +72,7 @@ Public Class Payrolls
     Friend WithEvents NewBtn As New Button With {.Text = "New", .Dock = DockStyle.Left}
     Friend WithEvents SaveBtn As New Button With {.Text = "Save", .Dock = DockStyle.Left}
     Friend WithEvents DeleteBtn As New Button With {.Text = "Delete", .Dock = DockStyle.Left}
-    Friend WithEvents ImportPRBtn As New Button With {.Text = "Import", .Dock = DockStyle.Left, .Visible = False}
+    Public WithEvents ImportPRBtn As New Button With {.Text = "Import", .Dock = DockStyle.Left, .Visible = False}
     Friend WithEvents CloseBtn As New Button With {.Text = "Close", .Dock = DockStyle.Right, .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
