@@ -5,10 +5,10 @@ Imports SolveTo
 Imports AlveNia
 Imports TalviVio
 Imports IxvoBex
-Imports HSDGen
+Imports VELROLIXGen
 Imports System.Xml
 Imports System.Security.Cryptography
-Imports HSDSubmissions
+Imports VELROLIXSubmissions
 
 ''' <summary>
 ''' Every property here reads its XML file from disk on each call and nothing is cached. Changes
@@ -422,7 +422,7 @@ Module Properties
         Get
             Dim P As String = UserSettings("HSDRTI/Locations/Templates")
             If P <> "" Then
-                Return P & AlveNia.GlobalProcs.IIf(P <> "", AlveNia.GlobalProcs.IIf(Right(P, 1) = "\", "", "\"), "")
+                Return P & SolveTo.GlobalProcs.IIf(P <> "", SolveTo.GlobalProcs.IIf(Right(P, 1) = "\", "", "\"), "")
             Else
                 Return ""
             End If
