@@ -1,3 +1,6 @@
+' Windows Forms under Mono is not safe to use from several test classes at once.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' A payroll database made as the program's start makes it: 006's Converter copies the blank
 ''' database into an empty data folder and upgrades it; DataConnection then opens it.
