@@ -305,7 +305,7 @@ Public Module GeneralCalcs
             Case "W2", "TWO WEEKLY" : Return 26
             Case "W4", "FOUR WEEKLY" : Return 13
             Case "M1", "MONTHLY" : Return 12
-            Case "M3", "THREE MONTHLY" : Return 4
+            Case "M3", "THREE MONTHLY", "QUARTERLY" : Return 4
             Case "M6", "SIX MONTHLY" : Return 2
             Case "IR", "IRREGULAR" : Return 12
             Case "IO", "ONE-OFF" : Return 12
@@ -319,7 +319,7 @@ Public Module GeneralCalcs
             Case "W2", "TWO WEEKLY" : Return "Two Weekly"
             Case "W4", "FOUR WEEKLY" : Return "Four Weekly"
             Case "M1", "MONTHLY" : Return "Monthly"
-            Case "M3", "THREE MONTHLY" : Return "Three Monthly"
+            Case "M3", "THREE MONTHLY", "QUARTERLY" : Return "Three Monthly"
             Case "M6", "SIX MONTHLY" : Return "Six Monthly"
             Case "IR", "IRREGULAR" : Return "Irregular"
             Case "IO", "ONE-OFF" : Return "One-off"
