@@ -254,17 +254,3 @@ Partial Public Class DataConnection
 #End Region
 
 End Class
-
-#Region "Constants and their enumerated equivalents"
-
-Public Module Constants
-
-    Public Const OffRef As String = "A564"      'Office Reference
-    Public Const OffNo As String = "564"      'Office Number
-    Public Const sID As String = "YOUR_SENDER_ID"       ' Software company
-    Public Const SPWD As String = "YOUR_PASSWORD"  'Password
-
-
-End Module
-
-#End Region
