@@ -2,9 +2,6 @@ Imports FensaVio
 Imports SolveTo
 Imports UglyToad.PdfPig
 
-' The printer shows its progress window; Windows Forms under Mono takes one test at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' Prints through TemplatePrinter to PDF as the program does (PrepPrinter, LoadTemplate, print)
 ''' with the shipped templates, and reads the PDF's text back.
@@ -32,23 +29,34 @@ Public Class PrintToPdfTests
 
     <Fact>
     Public Sub EmailedPayslipIsAPdfShowingNameAndNetPay()
-        Dim P As New PayslipData With {.Name = "Jane Q Example", .PRName = "Acme Monthly", .NINO = "AB123456C", .TaxCode = "1257L",
-            .PayId = "E7", .PerNo = "9", .PmtDate = "2026-12-14", .GPDesc = "Monthly", .GPAmt = 2500D, .Basic = 2500D, .Bonus = 150D,
-            .TaxDeductedOrRefunded = 300D, .EmpeeContribnsInPd = 120D, .StudentLoanRecovered = 40D, .NetPay = 2190.55D, .EmailPayslip = True}
+        Dim P As PayslipData = Nothing
+        Using Db As New PayrollDb
+            Dim PrID As Long = Db.NewPayroll("Acme Monthly")
+            Dim EmpID As Long = Db.NewEmployee(PrID, "Example")
+            Dim PayID As Long = Db.NewPayment(PrID, EmpID, "14/12/2026", 2500D, 300D, Loan:=40D, EmeNI:=120D)
+            PayrollDb.Within(Sub() P = Db.Data.GetPaySlips(PrID, EmpID, PayID))
+        End Using
         Dim TP As New TemplatePrinter With {.AppDataPathString = NewAppData()}
         Assert.True(TP.PrepPrinter(False, 1, False))
         Assert.True(TP.LoadTemplate("PAYSLIP2023", 0D, 0D))
-        TP.EmailPaySlip(TP.PSettings, P)
+        ' The payment date is read in the UK form, as the program's users enter it.
+        Dim Culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            TP.EmailPaySlip(TP.PSettings, P)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
         TP.ResetProg()
 
         ' E-mailed payslips go to the temporary folder, named by employee and payment date.
-        Assert.StartsWith(Path.Combine(Path.GetTempPath(), "Payslip - Jane Q Example 2026-12-14"), TP.LastPDFFile)
+        Assert.StartsWith(Path.Combine(Path.GetTempPath(), "Payslip - " & P.Name & " 2026-12-14"), TP.LastPDFFile)
         Dim Txt As String = PdfText(TP.LastPDFFile)
         File.Delete(TP.LastPDFFile)
         Directory.Delete(TP.AppDataPathString, True)
-        Assert.Contains("Jane Q Example", Txt)
-        Assert.Contains("2,190.55", Txt)
-        Assert.Contains("Bonus Pay", Txt)
+        Assert.Contains("Anne", Txt)
+        Assert.Contains("Example", Txt)
+        Assert.Contains("2,040.00", Txt)
         Assert.Contains("Student Loan", Txt)
         Assert.DoesNotContain("[", Txt)
     End Sub
