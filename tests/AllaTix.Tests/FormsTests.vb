@@ -75,4 +75,19 @@ Public Class FormsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ImportSettingsKeepTheChosenFileTypeAndFolder()
+        Dim D As New DataFolder
+        OpenSetup(D, "RTIPRO1").Dispose()
+        Using F As New AllaTix.IEFileSet
+            F.Show()
+            Assert.True(DataFolder.Ctl(Of RadioButton)(F, "optXLS").Checked)
+            DataFolder.Ctl(Of RadioButton)(F, "optCSV").Checked = True
+            F.DefFPS.SetFolder(D.Path, "FPSIn")
+            F.Close()
+        End Using
+        Assert.Equal("CSV", D.UserSetting("HSDRTI/Import/DefFileType"))
+        Assert.Equal(D.Path & "\FPSIn", D.UserSetting("HSDRTI/FileLocs/FPS"))
+    End Sub
+
 End Class
