@@ -305,7 +305,7 @@ Public Module GeneralCalcs
             Case "W2", "TWO WEEKLY" : Return 26
             Case "W4", "FOUR WEEKLY" : Return 13
             Case "M1", "MONTHLY" : Return 12
-            Case "M3", "THREE MONTHLY" : Return 4
+            Case "M3", "THREE MONTHLY", "QUARTERLY" : Return 4
             Case "M6", "SIX MONTHLY" : Return 2
             Case "IR", "IRREGULAR" : Return 12
             Case "IO", "ONE-OFF" : Return 12
@@ -319,7 +319,7 @@ Public Module GeneralCalcs
             Case "W2", "TWO WEEKLY" : Return "Two Weekly"
             Case "W4", "FOUR WEEKLY" : Return "Four Weekly"
             Case "M1", "MONTHLY" : Return "Monthly"
-            Case "M3", "THREE MONTHLY" : Return "Three Monthly"
+            Case "M3", "THREE MONTHLY", "QUARTERLY" : Return "Three Monthly"
             Case "M6", "SIX MONTHLY" : Return "Six Monthly"
             Case "IR", "IRREGULAR" : Return "Irregular"
             Case "IO", "ONE-OFF" : Return "One-off"
@@ -451,5 +451,36 @@ Public Module GeneralCalcs
         ' Gives the same result as CalcWeekNo with P = 1. StartDate is never after Dt, so the day
         ' count is never negative.
         CalcTaxWk = CUShort(DateDiff(DateInterval.Day, StartDate, Dt)) \ 7 + 1
+    End Function
+    ''' <summary>
+    ''' Money as text with two decimals, e.g. 7.5 gives "7.50"; text is read through CDecS.
+    ''' </summary>
+    Public Function FormatCS(D As Decimal) As String
+        Return Format(D, "0.00")
+    End Function
+    Public Function FormatCS(D As String) As String
+        Return Format(CDecS(D), "0.00")
+    End Function
+    ''' <summary>
+    ''' Up to four decimals without trailing zeros: 1.25000 gives "1.25", 5 gives "5". Blank stays blank.
+    ''' </summary>
+    Public Function FormatCP(D As Decimal) As String
+        Dim R As String = Format(D, "0.####")
+        If R.EndsWith(".") Then R = Mid(R, 1, R.Length - 1)
+        Return R
+    End Function
+    Public Function FormatCP(D As String) As String
+        If D = "" Then Return ""
+        Return FormatCP(CDecS(D))
+    End Function
+    ''' <summary>
+    ''' A date as the database stores it, yyyy-MM-dd; blank or unreadable text gives "".
+    ''' </summary>
+    Public Function toDBDt(D As Date) As String
+        Return Format(D, "yyyy-MM-dd")
+    End Function
+    Public Function toDBDt(D As String) As String
+        If D = "" OrElse Not IsDate(D) Then Return ""
+        Return toDBDt(CDate(D))
     End Function
 End Module
