@@ -167,7 +167,7 @@ Partial Public Class PayDetails
         ShowHideBtns("E")
     End Sub
 
-    Private Sub PrintPaySlip()
+    Private Sub PrintPaySlip() Handles PPSBtn.Click
         Dim T As FensaVio.TemplatePrinter = Nothing
         Dim EO As EmailObj = Nothing
 
@@ -282,7 +282,7 @@ Partial Public Class PayDetails
 
     End Sub
 
-    Private Sub Delete()
+    Private Sub Delete() Handles DPDBtn.Click
         Dim MR As MsgBoxResult
         Dim m_refundEmt As SolveTo.Employment
 
