@@ -56,7 +56,7 @@ Module Properties
                     XDoc.Load(RatesFile)
                     Dim Nsmgr As XmlNamespaceManager = New XmlNamespaceManager(XDoc.NameTable)
                     Nsmgr.AddNamespace("n", "TaxRates.xsd")
-                    Dim List As XmlNodeList = XDoc.SelectNodes("n:HSDTaxRates/n:Rates/n:Emergency", Nsmgr)
+                    Dim List As XmlNodeList = XDoc.SelectNodes("n:VELROLIXTaxRates/n:Rates/n:Emergency", Nsmgr)
                     Dim I As Integer
                     For I = 0 To List.Count - 1
                         Dim SD As String = GetAttrib(List.Item(I), "@StartDate")
@@ -786,7 +786,7 @@ Module Properties
                     XDoc.Load(RatesFile)
                     Dim Nsmgr As XmlNamespaceManager = New XmlNamespaceManager(XDoc.NameTable)
                     Nsmgr.AddNamespace("n", "TaxRates.xsd")
-                    Dim List As XmlNodeList = XDoc.SelectNodes("n:HSDTaxRates/n:Rates/n:EmploymentAllowance", Nsmgr)
+                    Dim List As XmlNodeList = XDoc.SelectNodes("n:VELROLIXTaxRates/n:Rates/n:EmploymentAllowance", Nsmgr)
                     Dim I As Integer
                     For I = 0 To List.Count - 1
                         Dim SD As String = GetAttrib(List.Item(I), "@StartDate")
@@ -1199,7 +1199,7 @@ Module Properties
                     XDoc.Load(RatesFile)
                     Dim Nsmgr As XmlNamespaceManager = New XmlNamespaceManager(XDoc.NameTable)
                     Nsmgr.AddNamespace("n", "TaxRates.xsd")
-                    Dim List As XmlNodeList = XDoc.SelectNodes("n:HSDTaxRates/n:Rates/n:ALAllowance", Nsmgr)
+                    Dim List As XmlNodeList = XDoc.SelectNodes("n:VELROLIXTaxRates/n:Rates/n:ALAllowance", Nsmgr)
                     Dim I As Integer
                     For I = 0 To List.Count - 1
                         Dim SD As String = GetAttrib(List.Item(I), "@StartDate")
@@ -1236,7 +1236,7 @@ Module Properties
                     XDoc.Load(RatesFile)
                     Dim Nsmgr As XmlNamespaceManager = New XmlNamespaceManager(XDoc.NameTable)
                     Nsmgr.AddNamespace("n", "TaxRates.xsd")
-                    Dim List As XmlNodeList = XDoc.SelectNodes("n:HSDTaxRates/n:Rates/n:ALPercent", Nsmgr)
+                    Dim List As XmlNodeList = XDoc.SelectNodes("n:VELROLIXTaxRates/n:Rates/n:ALPercent", Nsmgr)
                     Dim I As Integer
                     For I = 0 To List.Count - 1
                         Dim SD As String = GetAttrib(List.Item(I), "@StartDate")
