@@ -57,10 +57,12 @@ Public Class CalcPAYETests
     End Sub
 
     ' S1257L: taxable 1951 over starter 331 at 19%, basic to 1413 at 20%, the rest at 21%.
+    ' Scottish D codes count from the intermediate rate: SD1 is the higher rate, 42%.
     <Fact>
     Public Sub ScottishCodeUsesScottishBands()
         Dim N As Decimal
         Assert.Equal(392.27D, Calc("S1257L", #4/25/2026#, False, "M", 0, 0, 3000, N))
+        Assert.Equal(518.51D, Calc("SD1", #4/25/2026#, False, "M", 0, 0, 1234.56D, N))
     End Sub
 
     ' A date outside every rate set raises the missing-rates error.
