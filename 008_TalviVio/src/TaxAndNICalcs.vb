@@ -1387,7 +1387,7 @@ Public Class TaxAndNICalcs
             PTtoFUST4 -= PTtoFUST2
             FUSTtoUEL4 -= FUSTtoUEL2
             ST4 -= ST2
-            STtoLEL4 -= STtoLEL4
+            STtoLEL4 -= STtoLEL2
             V.BulkSetWithLELtoST(fNILetter, SCON, curPay, GrosstPr, LEL4, LELtoST4, LELtoPT4, UAP4, UEL4, OverUEL4, EmrConts4, EmeConts4, False, PTtoFUST4, FUSTtoUEL4, ST4, STtoLEL4)
 
         End If
@@ -1523,7 +1523,7 @@ Public Class TaxAndNICalcs
                 PTtoFUST4 -= PTtoFUST2
                 FUSTtoUEL4 -= FUSTtoUEL2
                 ST4 -= ST2
-                STtoLEL4 -= STtoLEL4
+                STtoLEL4 -= STtoLEL2
                 V(iv).BulkSetWithLELtoST(V(iv).Letter, V(iv).SCON, curPayIf, ltrGross, LEL4, LELtoST4, LELtoPT4, UAP4, UEL4, OverUEL4, EmrConts4, EmeConts4, False, PTtoFUST4, FUSTtoUEL4, ST4, STtoLEL4)
             Next
         End If
