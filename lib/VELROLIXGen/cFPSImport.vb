@@ -62,8 +62,8 @@ Public Class cFPSImport
 
     Private Function InYear(ByVal PmtDate As String) As Boolean
         If UseTaxYearEnd <= 0 Then Return True
-        If Not IsDate(PmtDate) Then Return False
-        Dim D As Date = CDate(PmtDate)
+        Dim D As Date
+        If Not ToDate(PmtDate, D) Then Return False
         Return D >= New Date(UseTaxYearEnd - 1, 4, 6) AndAlso D <= New Date(UseTaxYearEnd, 4, 5)
     End Function
 
@@ -74,8 +74,17 @@ Public Class cFPSImport
         End Get
     End Property
 
-    Private Shared Function XDate(ByVal S As String) As String
-        If IsDate(S) Then Return Format(CDate(S), "yyyy-MM-dd")
+    ''' <summary>A date as the payroll file holds it: yyyy-MM-dd, the UK dd/MM/yyyy, or as the culture reads it.</summary>
+    Friend Shared Function ToDate(ByVal S As String, ByRef D As Date) As Boolean
+        If Date.TryParseExact(Trim(S & ""), {"yyyy-MM-dd", "dd/MM/yyyy", "yyyy-MM-dd HH:mm:ss", "dd/MM/yyyy HH:mm:ss"},
+                              Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, D) Then Return True
+        If IsDate(S) Then D = CDate(S) : Return True
+        Return False
+    End Function
+
+    Friend Shared Function XDate(ByVal S As String) As String
+        Dim D As Date
+        If ToDate(S, D) Then Return Format(D, "yyyy-MM-dd")
         Return S
     End Function
 
@@ -145,13 +154,13 @@ Public Class cFPSImport
     Private Shared Function EmployeeEl(ByVal N As XNamespace, ByVal Em As Employee, ByVal P As Employment) As XElement
         Dim Emt As New XElement(N + "Employment")
         If YesNo(Em.IsDirector) AndAlso Em.DirectorsNIC <> "" Then Emt.Add(New XElement(N + "DirectorsNIC", Em.DirectorsNIC))
-        If Not YesNo(Em.NoStarter) AndAlso IsDate(Em.StartDate) Then
+        If Not YesNo(Em.NoStarter) AndAlso Em.StartDate <> "" Then
             Dim St As New XElement(N + "Starter", New XElement(N + "StartDate", XDate(Em.StartDate)))
             If Em.StartDec <> "" Then St.Add(New XElement(N + "StartDec", Em.StartDec))
             Emt.Add(St)
         End If
         If P.PayId <> "" Then Emt.Add(New XElement(N + "PayId", P.PayId))
-        If IsDate(Em.LeavingDate) Then Emt.Add(New XElement(N + "LeavingDate", XDate(Em.LeavingDate)))
+        If Em.LeavingDate <> "" Then Emt.Add(New XElement(N + "LeavingDate", XDate(Em.LeavingDate)))
         Dim FTD As New XElement(N + "FiguresToDate",
             New XElement(N + "TaxablePay", RTIDoc.Amt(P.FTD_TaxablePay)),
             New XElement(N + "TotalTax", RTIDoc.Amt(P.FTD_TotalTax)))
