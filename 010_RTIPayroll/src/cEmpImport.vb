@@ -847,7 +847,7 @@ L0:
         If Not ValidateDateString(R.Birthdate, False) Then
             AddExc(E, EC, GetID(Ri, R), "[Birth Date] is not in correct date format") : RESULT = False
         Else
-            If Not Validation.ValidateDate(R.Birthdate, True) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Birth Date] value. The birth date must be within the last 130 years.") : RESULT = False
+            If Not RTIPayroll.Validation.ValidateDate(R.Birthdate, True) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Birth Date] value. The birth date must be within the last 130 years.") : RESULT = False
             If Not ValidateDateRngV2(R.Birthdate, Now(), 130) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Birth Date] value. The birth date must be within the last 130 years.") : RESULT = False
         End If
         If Not ValidateGender(R.Gender) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Gender] value.") : RESULT = False
@@ -862,7 +862,7 @@ L0:
         If Not ValidateDateString(R.StartDate, False) Then
             AddExc(E, EC, GetID(Ri, R), "[Start Date] is not in correct date format") : RESULT = False
         Else
-            If Not Validation.ValidateDate(R.StartDate, False) Then AddExc(E, EC, GetID(Ri, R), "Invaild [Start Date] field.") : RESULT = False
+            If Not RTIPayroll.Validation.ValidateDate(R.StartDate, False) Then AddExc(E, EC, GetID(Ri, R), "Invaild [Start Date] field.") : RESULT = False
             If Not ValidSLDate(R.StartDate) Then AddExc(E, EC, GetID(Ri, R), "The value of the [Start Date] field cannot be more than 30 days in the future.") : RESULT = False
         End If
         If Not ValidateStartDec(R.StartDec) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Start Dec] field.  The starting declaration must be A, B, C, or blank.") : RESULT = False
@@ -898,7 +898,7 @@ L0:
         If Not ValidateDateString(R.LeavingDate, False) Then
             AddExc(E, EC, GetID(Ri, R), "[Leaving Date] is not in correct date format") : RESULT = False
         Else
-            If Not Validation.ValidateDate(R.LeavingDate, False) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Leaving Date] value.") : RESULT = False
+            If Not RTIPayroll.Validation.ValidateDate(R.LeavingDate, False) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Leaving Date] value.") : RESULT = False
             If Not ValidSLDateV2(R.LeavingDate) Then AddExc(E, EC, GetID(Ri, R), "The [Leaving Date] field must be within the previous 6 tax years.") : RESULT = False
             If Not ValidSLDate(R.LeavingDate) Then AddExc(E, EC, GetID(Ri, R), "The [Leaving Date] field cannot be more than 30 days in the future.") : RESULT = False
         End If
