@@ -17,34 +17,8 @@ Module mReg
        ByVal ulOptions As Integer, _
        ByVal samDesired As Integer, _
        ByRef phkResult As Integer) As Integer
-   Private Declare Function RegSetValueEx Lib "advapi32" _
-      Alias "RegSetValueExA" _
-      (ByVal hKey As Integer, _
-       ByVal lpValueName As String, _
-       ByVal Reserved As Integer, _
-       ByVal dwType As Integer, _
-       ByVal szData As String, _
-       ByVal cbData As Integer) As Integer
-   Private Declare Function RegCloseKey Lib "advapi32" _
-      (ByVal hKey As Integer) As Integer
-   Private Declare Function RegQueryValueEx Lib "advapi32" _
-      Alias "RegQueryValueExA" _
-      (ByVal hKey As Integer, _
-       ByVal lpValueName As String, _
-       ByVal lpReserved As Integer, _
-       ByRef lpType As Integer, _
-       ByVal szData As String, _
-       ByRef lpcbData As Integer) As Integer
-   Private Declare Function RegCreateKeyEx Lib "advapi32" _
-      Alias "RegCreateKeyExA" (ByVal hKey As Integer, _
-         ByVal lpSubKey As String, _
-         ByVal Reserved As Integer, _
-         ByVal lpClass As String, _
-         ByVal dwOptions As Integer, _
-         ByVal samDesired As Integer, _
-         ByRef lpSecurityAttributes As SECURITY_ATTRIBUTES, _
-         ByRef phkResult As Integer, _
-         ByRef lpdwDisposition As Integer) As Integer
+   ' RegCreateKeyEx, RegQueryValueEx, RegSetValueEx, RegCloseKey and RegDeleteKey come from
+   ' the advapi32 stand-in (stubs/Advapi32), as this DLL can't be had here.
    Private Declare Function RegEnumKeyEx Lib "advapi32.dll" _
            Alias "RegEnumKeyExA" _
            (ByVal hKey As Integer, _
@@ -66,9 +40,6 @@ Module mReg
            ByRef lpType As Integer, _
            ByVal lpData As String, _
            ByRef lpcbData As Integer) As Integer
-   Private Declare Function RegDeleteKey Lib "advapi32.dll" _
-           Alias "RegDeleteKeyA" (ByVal hKey As Integer, _
-           ByVal lpSubKey As String) As Integer
    Private Declare Function RegDeleteValue Lib "advapi32.dll" _
            Alias "RegDeleteValueA" _
            (ByVal hKey As Integer, _
