@@ -314,10 +314,26 @@ Public Class cLicence
         Try
             DB.ReadLocalLicense("", "", "", "", "", "", "")
             DB.WriteLicenseDetails(FullLicenseNumber, LicenseNumber, SerialNumber, UserNo, "", "", "", PinNo)
+            ' The other users' licences in the database that are due a test go to the server too.
+            DB.LicTest = AddressOf InternalCheckTestNoFeedBack
+            DB.PerformCheckTestForAll()
+        Catch ex As Exception
         Finally
             DB.CloseCon()
         End Try
     End Sub
+
+    ''' <summary>The server's test of another licence, with no dialogs; a refusal gives False.</summary>
+    Public Function InternalCheckTestNoFeedBack(ByRef Pin As String, ByRef SerNo As String, ByRef LicNo As String, ByRef FullLicNo As String, ByRef ExpDate As String) As Boolean
+        Dim ErrMsg As String = ""
+        Dim Ans As XmlDocument = LicenceRequestEx(TestWebAdd, UserSettingsFile, Nothing, "", ErrMsg, False, "CHECKTEST", New String() {
+            "Pin", Pin, "Ref", AppRef, "Serial", SerNo, "Licence", LicNo, "FullLicence", FullLicNo, "Vers", Version, "FullVers", FullVersion})
+        If Ans Is Nothing Then Return False
+        Dim NT As String = ReadNode(Ans, "Root/App/NextTestDate")
+        If IsDate(NT) Then FullLicNo = Replace(LicNo, "-", "") & PackDate(Pin, CDate(NT)) & Mid(Replace(SerNo, "-", ""), 21)
+        ExpDate = ReadNode(Ans, "Root/App/NewExpDate")
+        Return True
+    End Function
 
     Public Sub ResetLicence()
         ClearLicenseDetails()
