@@ -34,13 +34,13 @@ Partial Class Payslips
         Me.ExportBtn = New System.Windows.Forms.Button()
         Me.PrintIntBtn = New System.Windows.Forms.Button()
         Me.IssueBtn = New System.Windows.Forms.Button()
-        Me.lvFiltered = New RTIPayroll.SortedLV()
+        Me.lvFiltered = New VELROLIXGen.SortedLV()
         Me.ColumnHeader6 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader7 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader8 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader9 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader10 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
-        Me.lvPayslips = New RTIPayroll.SortedLV()
+        Me.lvPayslips = New VELROLIXGen.SortedLV()
         Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader2 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader3 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
@@ -268,7 +268,7 @@ Partial Class Payslips
     Friend WithEvents optAllPers As System.Windows.Forms.RadioButton
     Friend WithEvents optSelPer As System.Windows.Forms.RadioButton
     Friend WithEvents lstPayPeriods As System.Windows.Forms.ListBox
-    Friend WithEvents lvPayslips As SortedLV
+    Friend WithEvents lvPayslips As VELROLIXGen.SortedLV
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
@@ -282,7 +282,7 @@ Partial Class Payslips
     Friend WithEvents ExportBtn As System.Windows.Forms.Button
     Friend WithEvents PrintIntBtn As System.Windows.Forms.Button
     Friend WithEvents IssueBtn As System.Windows.Forms.Button
-    Friend WithEvents lvFiltered As SortedLV
+    Friend WithEvents lvFiltered As VELROLIXGen.SortedLV
     Friend WithEvents ColumnHeader6 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader7 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader8 As System.Windows.Forms.ColumnHeader

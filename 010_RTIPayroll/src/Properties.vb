@@ -5,10 +5,10 @@ Imports SolveTo
 Imports AlveNia
 Imports TalviVio
 Imports IxvoBex
-Imports HSDGen
+Imports VELROLIXGen
 Imports System.Xml
 Imports System.Security.Cryptography
-Imports HSDSubmissions
+Imports VELROLIXSubmissions
 
 ''' <summary>
 ''' Every property here reads its XML file from disk on each call and nothing is cached. Changes
@@ -56,7 +56,7 @@ Module Properties
                     XDoc.Load(RatesFile)
                     Dim Nsmgr As XmlNamespaceManager = New XmlNamespaceManager(XDoc.NameTable)
                     Nsmgr.AddNamespace("n", "TaxRates.xsd")
-                    Dim List As XmlNodeList = XDoc.SelectNodes("n:HSDTaxRates/n:Rates/n:Emergency", Nsmgr)
+                    Dim List As XmlNodeList = XDoc.SelectNodes("n:VELROLIXTaxRates/n:Rates/n:Emergency", Nsmgr)
                     Dim I As Integer
                     For I = 0 To List.Count - 1
                         Dim SD As String = GetAttrib(List.Item(I), "@StartDate")
@@ -724,7 +724,7 @@ Module Properties
     ''' </summary>
     Public ReadOnly Property FPSNS() As String
         Get
-            Dim S As Date = CurrentTaxYearStartDate()
+            Dim S As Date = CurrentTaxYearStartDate
             If S <= #4/5/2013# Then Return Settings("HSDRTI/NamesSpaces/FPS")
             If S >= #4/6/2013# Then Return Settings("HSDRTI/NamesSpaces/FPS[@StartDate='2013-04-06']")
             Return Settings("HSDRTI/NamesSpaces/FPS")
@@ -733,7 +733,7 @@ Module Properties
 
     Public ReadOnly Property EASNS() As String
         Get
-            Dim S As Date = CurrentTaxYearStartDate()
+            Dim S As Date = CurrentTaxYearStartDate
             If S <= #4/5/2013# Then Return Settings("HSDRTI/NamesSpaces/EAS")
             If S >= #4/6/2013# Then Return Settings("HSDRTI/NamesSpaces/EAS[@StartDate='2013-04-06']")
             Return Settings("HSDRTI/NamesSpaces/EAS")
@@ -742,7 +742,7 @@ Module Properties
 
     Public ReadOnly Property NVRNS() As String
         Get
-            Dim S As Date = CurrentTaxYearStartDate()
+            Dim S As Date = CurrentTaxYearStartDate
             If S <= #4/5/2013# Then Return Settings("HSDRTI/NamesSpaces/NVR")
             If S >= #4/6/2013# Then Return Settings("HSDRTI/NamesSpaces/NVR[@StartDate='2013-04-06']")
             Return Settings("HSDRTI/NamesSpaces/NVR")
@@ -786,7 +786,7 @@ Module Properties
                     XDoc.Load(RatesFile)
                     Dim Nsmgr As XmlNamespaceManager = New XmlNamespaceManager(XDoc.NameTable)
                     Nsmgr.AddNamespace("n", "TaxRates.xsd")
-                    Dim List As XmlNodeList = XDoc.SelectNodes("n:HSDTaxRates/n:Rates/n:EmploymentAllowance", Nsmgr)
+                    Dim List As XmlNodeList = XDoc.SelectNodes("n:VELROLIXTaxRates/n:Rates/n:EmploymentAllowance", Nsmgr)
                     Dim I As Integer
                     For I = 0 To List.Count - 1
                         Dim SD As String = GetAttrib(List.Item(I), "@StartDate")
@@ -1199,7 +1199,7 @@ Module Properties
                     XDoc.Load(RatesFile)
                     Dim Nsmgr As XmlNamespaceManager = New XmlNamespaceManager(XDoc.NameTable)
                     Nsmgr.AddNamespace("n", "TaxRates.xsd")
-                    Dim List As XmlNodeList = XDoc.SelectNodes("n:HSDTaxRates/n:Rates/n:ALAllowance", Nsmgr)
+                    Dim List As XmlNodeList = XDoc.SelectNodes("n:VELROLIXTaxRates/n:Rates/n:ALAllowance", Nsmgr)
                     Dim I As Integer
                     For I = 0 To List.Count - 1
                         Dim SD As String = GetAttrib(List.Item(I), "@StartDate")
@@ -1236,7 +1236,7 @@ Module Properties
                     XDoc.Load(RatesFile)
                     Dim Nsmgr As XmlNamespaceManager = New XmlNamespaceManager(XDoc.NameTable)
                     Nsmgr.AddNamespace("n", "TaxRates.xsd")
-                    Dim List As XmlNodeList = XDoc.SelectNodes("n:HSDTaxRates/n:Rates/n:ALPercent", Nsmgr)
+                    Dim List As XmlNodeList = XDoc.SelectNodes("n:VELROLIXTaxRates/n:Rates/n:ALPercent", Nsmgr)
                     Dim I As Integer
                     For I = 0 To List.Count - 1
                         Dim SD As String = GetAttrib(List.Item(I), "@StartDate")

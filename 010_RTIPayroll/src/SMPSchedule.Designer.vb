@@ -23,7 +23,7 @@ Partial Class SMPSchedule
         Me.Label1 = New System.Windows.Forms.Label
         Me.CloseBtn = New System.Windows.Forms.Button
         Me.SetUpSchBtn = New System.Windows.Forms.Button
-        Me.lvPymtSched = New RTIPayroll.SortedLV
+        Me.lvPymtSched = New VELROLIXGen.SortedLV
         Me.colPayDate = New System.Windows.Forms.ColumnHeader
         Me.colAmt = New System.Windows.Forms.ColumnHeader
         Me.SuspendLayout()
@@ -104,7 +104,7 @@ Partial Class SMPSchedule
 
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents lvPymtSched As SortedLV
+    Friend WithEvents lvPymtSched As VELROLIXGen.SortedLV
     Friend WithEvents colPayDate As System.Windows.Forms.ColumnHeader
     Friend WithEvents colAmt As System.Windows.Forms.ColumnHeader
     Friend WithEvents CloseBtn As System.Windows.Forms.Button

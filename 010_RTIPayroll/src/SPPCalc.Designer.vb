@@ -64,7 +64,7 @@ Partial Class SPPCalc
         Me.EditSBtn = New System.Windows.Forms.Button()
         Me.AddSBtn = New System.Windows.Forms.Button()
         Me.ExportToExcelBTn = New System.Windows.Forms.Button()
-        Me.lvSchedule = New RTIPayroll.SortedLV()
+        Me.lvSchedule = New VELROLIXGen.SortedLV()
         Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.colPayDate = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.colAmt = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
@@ -619,7 +619,7 @@ Partial Class SPPCalc
     Friend WithEvents Label9 As System.Windows.Forms.Label
     Friend WithEvents OSPPSched As System.Windows.Forms.Panel
     Friend WithEvents ExportToExcelBTn As System.Windows.Forms.Button
-    Friend WithEvents lvSchedule As SortedLV
+    Friend WithEvents lvSchedule As VELROLIXGen.SortedLV
     Friend WithEvents colPayDate As System.Windows.Forms.ColumnHeader
     Friend WithEvents colAmt As System.Windows.Forms.ColumnHeader
     Friend WithEvents DeleteSBtn As System.Windows.Forms.Button

@@ -1,5 +1,5 @@
 Imports Microsoft.VisualBasic.ApplicationServices
-Imports HSDXmlViewer
+Imports VELROLIXXmlViewer
 
 Namespace My
     ''' <summary>
@@ -84,19 +84,24 @@ Namespace My
                 Exit Sub
             End If
 
+            e.Cancel = Not StartBehindLicence()
+        End Sub
+
+        ''' <summary>
+        ''' The steps of the start that follow the licence check. False cancels the start.
+        ''' </summary>
+        Friend Function StartBehindLicence() As Boolean
             ' True selects the full converter run (Begin) rather than the database-only run.
             If Not UpgradeDB(True) Then
-                e.Cancel = True
-                Exit Sub
+                Return False
             End If
 
             If Not ValidFormatting() Then
-                e.Cancel = True
-                Exit Sub
+                Return False
             End If
 
             'Archives AutoSubmissions txt file
-            HSDSubmissions.SubmissionRecs.ArchiveSubmissions("SOFTWARE\Example Vendor\RTIPayroll", Properties.AppDataPath)
+            VELROLIXSubmissions.SubmissionRecs.ArchiveSubmissions("SOFTWARE\Example Vendor\RTIPayroll", Properties.AppDataPath)
 
 
             'Set the current tax year start date
@@ -158,7 +163,7 @@ Namespace My
                     createPayrollsFolder()
 
                     'Init XMl Returns Dictionary
-                    HSDXmlViewer.HSDXMLViewer.InitViewer()
+                    VELROLIXXmlViewer.HSDXMLViewer.InitViewer()
 
                     SetScreenLocation()
 
@@ -176,13 +181,13 @@ Namespace My
 
                 Else
                     'Some kind of error detected so exit
-                    e.Cancel = True
-                    Exit Sub
+                    Return False
                 End If
             Else
-                e.Cancel = True
+                Return False
             End If
-        End Sub
+            Return True
+        End Function
 
         Sub createPayrollsFolder()
             CreateFolder(Properties.PAYROLLFolder)
