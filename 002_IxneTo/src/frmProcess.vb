@@ -34,9 +34,10 @@ Public Class frmProcess
 
     ''' <summary>
     ''' Activated fires again whenever the window regains focus, including after a child dialog
-    ''' closes, so the flag makes the operation run only once per instance.
+    ''' closes, so the flag makes the operation run only once per instance. Shown starts it where
+    ''' no window manager activates the window (Mono under Xvfb).
     ''' </summary>
-    Private Sub frmProcess_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmProcess_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
         If fgActivated = False Then
             fgActivated = True
             Select Case opt

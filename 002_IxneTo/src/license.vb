@@ -68,9 +68,10 @@ L0:
 
     ''' <summary>
     ''' Activated fires every time the form regains focus, for example after the terms dialog, so LD
-    ''' is cleared and these fields refreshed each time.
+    ''' is cleared and these fields refreshed each time. Shown fills them where no window manager
+    ''' activates the window (Mono under Xvfb).
     ''' </summary>
-    Private Sub license_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated
+    Private Sub license_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
         If serNo.Text = "" Then Close()
         tmp.LD = ""
         If tmp.FullVersion <> "" Then

@@ -37,7 +37,7 @@ Public Class LicenceTests
         Dim T As New Timer With {.Interval = 200}
         AddHandler T.Tick, Sub()
                                For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
-                                   If Not F.Modal OrElse Handled.Contains(F) Then Continue For
+                                   If Not F.Modal OrElse TypeOf F Is frmProcess OrElse Handled.Contains(F) Then Continue For
                                    Handled.Add(F)
                                    Seen.Add(Trim(F.Text))
                                    ' Run outside the tick, so that the tick goes on closing what the form opens.
@@ -54,6 +54,10 @@ Public Class LicenceTests
             T.Stop()
         End Try
         Return Seen
+    End Function
+
+    Private Shared Function Texts(ByVal C As Control) As String
+        Return C.Text & " " & String.Join(" ", C.Controls.Cast(Of Control).Select(AddressOf Texts))
     End Function
 
     <Fact>
@@ -95,13 +99,14 @@ Public Class LicenceTests
     <Fact>
     Public Sub CheckTestAndRevokeAreRefused()
         Lic.WriteLicenseDetails("", "NOT-A-LICENCE", "AAAAA-BBBBB-CCCCC-DDDDD-EEEEEEE", "", "", "", "", "50123")
-        ' The server's test of the licence (what the progress window runs): a refusal, which offers the
-        ' validation code (count -1), and the licence stays unlicensed.
-        Dim ErrMsg As String = "", Counts As Long = 0
-        Assert.False(Lic.InternalCheckTest(Nothing, "", "", "", "", ErrMsg, Counts, ""))
-        Assert.Contains("refused to validate this license", ErrMsg)
-        Assert.Equal(-1L, Counts)
+        ' The server's test of the licence, run by the progress window: a refusal, which the dialog
+        ' that offers a validation code shows, and the licence stays unlicensed.
+        Dim Tested As Boolean = True, Shown As String = ""
+        Dim Seen = WithDialogs(Sub() Tested = Lic.PerformCheckTest(), Sub(F) Shown &= Texts(F))
+        Assert.False(Tested)
         Assert.False(Lic.ProgramLicensed)
+        Assert.Contains("License Confirmation", Seen)
+        Assert.Contains("refused to validate this license", Shown)
         Dim Msg As New Label
         Lic.MsgTxtBox = Msg
         Dim Revoked As Boolean = True
