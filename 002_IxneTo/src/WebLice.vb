@@ -34,16 +34,17 @@ Public Module WebLice
     End Function
 
     ''' <summary>
-    ''' Posts one request. Returns the answer, or Nothing when the server refuses (its Error is shown
-    ''' to the user and in Lbl) or can't be reached; ErrMsg then holds the reason.
+    ''' Posts one request. Returns the answer, or Nothing when the server refuses (Refused; its Error
+    ''' is shown in Lbl, and with ShowErr to the user) or can't be reached; ErrMsg holds the reason.
     ''' </summary>
     Public Function LicenceRequest(ByVal WebAdd As String, ByVal UserSettingsFile As String, ByVal Lbl As Label, ByVal Caption As String, ByVal Opt As String, ByVal ParamArray NamesAndValues() As String) As XmlDocument
-        Dim ErrMsg As String = ""
-        Return LicenceRequestEx(WebAdd, UserSettingsFile, Lbl, Caption, ErrMsg, True, Opt, NamesAndValues)
+        Dim ErrMsg As String = "", Refused As Boolean
+        Return LicenceRequestEx(WebAdd, UserSettingsFile, Lbl, Caption, ErrMsg, Refused, True, Opt, NamesAndValues)
     End Function
 
-    Public Function LicenceRequestEx(ByVal WebAdd As String, ByVal UserSettingsFile As String, ByVal Lbl As Label, ByVal Caption As String, ByRef ErrMsg As String, ByVal ShowErr As Boolean, ByVal Opt As String, ByVal NamesAndValues() As String) As XmlDocument
+    Public Function LicenceRequestEx(ByVal WebAdd As String, ByVal UserSettingsFile As String, ByVal Lbl As Label, ByVal Caption As String, ByRef ErrMsg As String, ByRef Refused As Boolean, ByVal ShowErr As Boolean, ByVal Opt As String, ByVal NamesAndValues() As String) As XmlDocument
         ErrMsg = ""
+        Refused = False
         If WebAdd = "" Then
             ErrMsg = "No licensing server is set."
             If ShowErr Then MsgBox(ErrMsg, MsgBoxStyle.Exclamation, Caption)
@@ -80,6 +81,7 @@ Public Module WebLice
                 SetStatus(Lbl, "")
                 Return Ans
             End If
+            Refused = True
             SetStatus(Lbl, ErrMsg)
             If ShowErr Then MsgBox(ErrMsg, MsgBoxStyle.Exclamation, Caption)
         Catch ex As Exception

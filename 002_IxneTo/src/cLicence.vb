@@ -159,10 +159,14 @@ Public Class cLicence
         End If
         Pin = PinNo
         SerNo = SerialNumber
-        Dim Ans As XmlDocument = LicenceRequestEx(TestWebAdd, UserSettingsFile, If(Frm Is Nothing, Nothing, Frm.Label12), "   License Test", ErrMsg, False, "CHECKTEST", Request())
+        Dim Refused As Boolean
+        Dim Ans As XmlDocument = LicenceRequestEx(TestWebAdd, UserSettingsFile, If(Frm Is Nothing, Nothing, Frm.Label12), "   License Test", ErrMsg, Refused, False, "CHECKTEST", Request())
         If Ans Is Nothing Then
-            Counts = If(ErrMsg <> "" And TestWebAdd <> "" And Not ErrMsg.StartsWith("Unable"), -1, 0)
-            If Counts = 0 Then MsgBox("Unable to connect to the licensing server." & vbCrLf & ErrMsg, MsgBoxStyle.Exclamation, "   License Test")
+            If Refused Then
+                Counts = -1
+            Else
+                MsgBox("Unable to connect to the licensing server." & vbCrLf & ErrMsg, MsgBoxStyle.Exclamation, "   License Test")
+            End If
             Return False
         End If
         Counts = clngS(ReadNode(Ans, "Root/App/Counts"))
@@ -194,7 +198,7 @@ Public Class cLicence
     Public Function GetExpDate(ByVal Frm As frmProcess, ByRef TestString As String, ByRef TestCounter As Integer, ByRef KeyStr As String) As Boolean
         ReadLicenceFile()
         TestCounter += 1
-        Dim Ans As XmlDocument = LicenceRequestEx(LicWebAdd, UserSettingsFile, If(Frm Is Nothing, Nothing, Frm.Label12), "   License Expiry Date", TestString, True, "EXPDATE", Request())
+        Dim Ans As XmlDocument = LicenceRequestEx(LicWebAdd, UserSettingsFile, If(Frm Is Nothing, Nothing, Frm.Label12), "   License Expiry Date", TestString, False, True, "EXPDATE", Request())
         If Ans Is Nothing Then Return False
         KeyStr = ReadNode(Ans, "Root/App/NewExpDate")
         Return IsDate(KeyStr)
@@ -326,7 +330,7 @@ Public Class cLicence
     ''' <summary>The server's test of another licence, with no dialogs; a refusal gives False.</summary>
     Public Function InternalCheckTestNoFeedBack(ByRef Pin As String, ByRef SerNo As String, ByRef LicNo As String, ByRef FullLicNo As String, ByRef ExpDate As String) As Boolean
         Dim ErrMsg As String = ""
-        Dim Ans As XmlDocument = LicenceRequestEx(TestWebAdd, UserSettingsFile, Nothing, "", ErrMsg, False, "CHECKTEST", New String() {
+        Dim Ans As XmlDocument = LicenceRequestEx(TestWebAdd, UserSettingsFile, Nothing, "", ErrMsg, False, False, "CHECKTEST", New String() {
             "Pin", Pin, "Ref", AppRef, "Serial", SerNo, "Licence", LicNo, "FullLicence", FullLicNo, "Vers", Version, "FullVers", FullVersion})
         If Ans Is Nothing Then Return False
         Dim NT As String = ReadNode(Ans, "Root/App/NextTestDate")
