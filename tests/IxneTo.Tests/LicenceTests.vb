@@ -16,7 +16,8 @@ Public Class LicenceTests
 
     Public Sub New()
         If Server Is Nothing Then Server = LicenceServer.LicenceServer.Start("http://localhost:" & Port & "/")
-        Lic = New cLicence With {.AppRef = "PRBASIC1", .SerialRegPath = "SOFTWARE\Valvatec Software\IxneTo.Tests",
+        ' An own product (IsAPI) keeps its files in the test's folder, apart from other test runs.
+        Lic = New cLicence With {.AppRef = "IXNETOTESTS", .IsAPI = True, .SerialRegPath = "SOFTWARE\Valvatec Software\IxneTo.Tests",
                                  .AppName = "RTI Payroll Standard", .Version = "1", .AppPath = Path.GetTempPath}
         ' A new machine: the product's settings folder with only the server address in Settings.xml.
         Dir = Path.GetDirectoryName(Lic.UserSettingsFile.Replace("\", "/"))
@@ -89,11 +90,12 @@ Public Class LicenceTests
         Assert.False(Lic.ProgramLicensed)
         Assert.Contains("License", Seen)
         ' The product's PIN sits in characters 11 to 15; a Standard licence can't carry a Pensions PIN.
-        Assert.False(Lic.CheckLicenseInfo("010125", "020125", "AAAAA-BBBBB-52123-DDDDD-EEEEE"))
+        Dim Standard As New cLicence With {.AppRef = "PRBASIC1"}
+        Assert.False(Standard.CheckLicenseInfo("012501", "022501", "AAAAA-BBBBB-52123-DDDDD-EEEEE"))
         ' A serial dated after today, or an install after the serial, is refused.
         Dim Tomorrow As String = Format(Today.AddDays(1), "ddyyMM")
-        Assert.False(Lic.CheckLicenseInfo("010125", Tomorrow, "AAAAA-BBBBB-50123-DDDDD-EEEEE"))
-        Assert.False(Lic.CheckLicenseInfo("020125", "010125", "AAAAA-BBBBB-50123-DDDDD-EEEEE"))
+        Assert.False(Lic.CheckLicenseInfo("012501", Tomorrow, "AAAAA-BBBBB-50123-DDDDD-EEEEE"))
+        Assert.False(Lic.CheckLicenseInfo("022501", "012501", "AAAAA-BBBBB-50123-DDDDD-EEEEE"))
     End Sub
 
     <Fact>
