@@ -16,7 +16,8 @@ Public Class LicenceTests
 
     Public Sub New()
         If Server Is Nothing Then Server = LicenceServer.LicenceServer.Start("http://localhost:" & Port & "/")
-        Lic = New cLicence With {.AppRef = "PRBASIC1", .SerialRegPath = "SOFTWARE\Valvatec Software\IxneTo.Tests",
+        ' An own product (IsAPI) keeps its files in the test's folder, apart from other test runs.
+        Lic = New cLicence With {.AppRef = "IXNETOTESTS", .IsAPI = True, .SerialRegPath = "SOFTWARE\Valvatec Software\IxneTo.Tests",
                                  .AppName = "RTI Payroll Standard", .Version = "1", .AppPath = Path.GetTempPath}
         ' A new machine: the product's settings folder with only the server address in Settings.xml.
         Dir = Path.GetDirectoryName(Lic.UserSettingsFile.Replace("\", "/"))
@@ -37,7 +38,7 @@ Public Class LicenceTests
         Dim T As New Timer With {.Interval = 200}
         AddHandler T.Tick, Sub()
                                For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
-                                   If Not F.Modal OrElse Handled.Contains(F) Then Continue For
+                                   If Not F.Modal OrElse TypeOf F Is frmProcess OrElse Handled.Contains(F) Then Continue For
                                    Handled.Add(F)
                                    Seen.Add(Trim(F.Text))
                                    ' Run outside the tick, so that the tick goes on closing what the form opens.
@@ -54,6 +55,10 @@ Public Class LicenceTests
             T.Stop()
         End Try
         Return Seen
+    End Function
+
+    Private Shared Function Texts(ByVal C As Control) As String
+        Return C.Text & " " & String.Join(" ", C.Controls.Cast(Of Control).Select(AddressOf Texts))
     End Function
 
     <Fact>
@@ -85,23 +90,25 @@ Public Class LicenceTests
         Assert.False(Lic.ProgramLicensed)
         Assert.Contains("License", Seen)
         ' The product's PIN sits in characters 11 to 15; a Standard licence can't carry a Pensions PIN.
-        Assert.False(Lic.CheckLicenseInfo("010125", "020125", "AAAAA-BBBBB-52123-DDDDD-EEEEE"))
+        Dim Standard As New cLicence With {.AppRef = "PRBASIC1"}
+        Assert.False(Standard.CheckLicenseInfo("012501", "022501", "AAAAA-BBBBB-52123-DDDDD-EEEEE"))
         ' A serial dated after today, or an install after the serial, is refused.
         Dim Tomorrow As String = Format(Today.AddDays(1), "ddyyMM")
-        Assert.False(Lic.CheckLicenseInfo("010125", Tomorrow, "AAAAA-BBBBB-50123-DDDDD-EEEEE"))
-        Assert.False(Lic.CheckLicenseInfo("020125", "010125", "AAAAA-BBBBB-50123-DDDDD-EEEEE"))
+        Assert.False(Lic.CheckLicenseInfo("012501", Tomorrow, "AAAAA-BBBBB-50123-DDDDD-EEEEE"))
+        Assert.False(Lic.CheckLicenseInfo("022501", "012501", "AAAAA-BBBBB-50123-DDDDD-EEEEE"))
     End Sub
 
     <Fact>
     Public Sub CheckTestAndRevokeAreRefused()
         Lic.WriteLicenseDetails("", "NOT-A-LICENCE", "AAAAA-BBBBB-CCCCC-DDDDD-EEEEEEE", "", "", "", "", "50123")
-        ' The server's test of the licence (what the progress window runs): a refusal, which offers the
-        ' validation code (count -1), and the licence stays unlicensed.
-        Dim ErrMsg As String = "", Counts As Long = 0
-        Assert.False(Lic.InternalCheckTest(Nothing, "", "", "", "", ErrMsg, Counts, ""))
-        Assert.Contains("refused to validate this license", ErrMsg)
-        Assert.Equal(-1L, Counts)
+        ' The server's test of the licence, run by the progress window: a refusal, which the dialog
+        ' that offers a validation code shows, and the licence stays unlicensed.
+        Dim Tested As Boolean = True, Shown As String = ""
+        Dim Seen = WithDialogs(Sub() Tested = Lic.PerformCheckTest(), Sub(F) Shown &= Texts(F))
+        Assert.False(Tested)
         Assert.False(Lic.ProgramLicensed)
+        Assert.Contains("License Confirmation", Seen)
+        Assert.Contains("refused to validate this license", Shown)
         Dim Msg As New Label
         Lic.MsgTxtBox = Msg
         Dim Revoked As Boolean = True
