@@ -9,13 +9,20 @@ Imports IxneTo
 ''' </summary>
 Public Class LicenceTests
     Implements IDisposable
-    Private Const Port As Integer = 18732
+    Private Shared Port As Integer
     Private Shared Server As Net.HttpListener
     Private ReadOnly Lic As cLicence
     Private ReadOnly Dir As String
 
     Public Sub New()
-        If Server Is Nothing Then Server = LicenceServer.LicenceServer.Start("http://localhost:" & Port & "/")
+        If Server Is Nothing Then
+            ' A free port, so that other test runs on this machine don't meet this one.
+            Dim T As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            T.Start()
+            Port = CType(T.LocalEndpoint, Net.IPEndPoint).Port
+            T.Stop()
+            Server = LicenceServer.LicenceServer.Start("http://localhost:" & Port & "/")
+        End If
         ' An own product (IsAPI) keeps its files in the test's folder, apart from other test runs.
         Lic = New cLicence With {.AppRef = "IXNETOTESTS", .IsAPI = True, .SerialRegPath = "SOFTWARE\Valvatec Software\IxneTo.Tests",
                                  .AppName = "RTI Payroll Standard", .Version = "1", .AppPath = Path.GetTempPath}
