@@ -176,7 +176,8 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property FileFormat As XlFileFormat
         Public Event BeforeClose(ByRef Cancel As Boolean)
         Public Event BeforeSave(ByVal SaveAsUI As Boolean, ByRef Cancel As Boolean)
-        Friend ReadOnly Book As IWorkbook
+        Friend Book As IWorkbook
+        Private Stamp As Date
         Friend NewName As String = ""
         Friend ActiveSheet As Integer = 0
         Private m_FullName As String
@@ -187,6 +188,7 @@ Namespace Microsoft.Office.Interop.Excel
             Application = A
             Book = B
             m_FullName = Path
+            If Path <> "" Then Stamp = File.GetLastWriteTimeUtc(Path)
             FileFormat = Fmt
             Saved = True
             Worksheets = New Sheets(Me)
@@ -214,9 +216,20 @@ Namespace Microsoft.Office.Interop.Excel
             Application.ActiveWorkbook = Me
         End Sub
 
+        ''' <summary>
+        ''' There is no Excel window: the user edits the saved file in a spreadsheet program of their
+        ''' own. Where the file changed on disk since it was read or written here, those edits are
+        ''' what the workbook holds, so they are read in and kept rather than written over.
+        ''' </summary>
         Public Sub Save()
             If m_FullName = "" Then
                 SaveToDocuments()
+            ElseIf File.Exists(m_FullName) AndAlso File.GetLastWriteTimeUtc(m_FullName) > Stamp Then
+                Using S As New FileStream(m_FullName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+                    Book = WorkbookFactory.Create(S)
+                End Using
+                Stamp = File.GetLastWriteTimeUtc(m_FullName)
+                Saved = True
             Else
                 SaveAs(m_FullName)
             End If
@@ -235,6 +248,7 @@ Namespace Microsoft.Office.Interop.Excel
                 Me.FileFormat = If(TypeOf Book Is HSSFWorkbook, XlFileFormat.xlExcel8, XlFileFormat.xlOpenXMLWorkbook)
             End If
             m_FullName = Path
+            Stamp = File.GetLastWriteTimeUtc(Path)
             Saved = True
         End Sub
 
