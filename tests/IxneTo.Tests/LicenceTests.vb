@@ -146,4 +146,24 @@ Public Class LicenceTests
         Assert.False("0A1B2C3" Like ValMask(7))
         Assert.False("0A1B2C3G" Like ValMask(8))
     End Sub
+
+    <Fact>
+    Public Sub ProxySettingsDialogSavesAManualProxy()
+        Dim F As String = Path.Combine(Dir, "UserSettings.xml")
+        File.WriteAllText(F, "<HSDRTI><Locations /></HSDRTI>")
+        ' Its settings screen: a manual proxy is kept in the user settings, beside what they hold.
+        WithDialogs(Sub() VELROLIXProxySet.Settings.Showsettings(F),
+            Sub(D)
+                Dim Cs = D.Controls.Cast(Of Control).ToList
+                CType(Cs.First(Function(C) C.Text = "Use this proxy server:"), RadioButton).Checked = True
+                Dim Tb = Cs.OfType(Of TextBox).ToList
+                Tb(0).Text = "proxy.local"
+                Tb(1).Text = "3128"
+                CType(Cs.First(Function(C) C.Text = "OK"), Button).PerformClick()
+            End Sub)
+        Assert.Equal(VELROLIXProxySet.Settings.ProxyOptions.Manual, VELROLIXProxySet.Settings.ProxyOption(F))
+        Assert.Equal("proxy.local", VELROLIXProxySet.Settings.ProxyServer(F))
+        Assert.Equal("3128", VELROLIXProxySet.Settings.ProxyPort(F))
+        Assert.Contains("<Locations />", File.ReadAllText(F))
+    End Sub
 End Class
