@@ -5,13 +5,12 @@ Friend Class aboutVELROLIX
     End Sub
     Private Sub aboutVELROLIX_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         ' ADD IN YOUR HYPERLINK
-        Dim x As New LinkLabel.Link()
+        Dim x As New LinkLabel.Link(0, LinkLabel1.Text.Length)
         ' SET THE NAME OF WEBSITE
         x.Description = "support@samplevendor.example"
         ' SET THE .START TO POS 0
         x.Start = 0
-        ' SET THE .LENGTH TO THE LENGTH OF WEBSITE NAME
-        x.Length = LinkLabel1.Text.Length
+        ' THE LENGTH OF WEBSITE NAME IS GIVEN WITH THE LINK: MONO'S LENGTH SETTER NEEDS THE LINK ADDED
         ' SET THE LINKDATA (WHERE TO GO ON CLICK)
         x.Name = "enquiries"
         ' The click handler passes this string to Process.Start, so it must stay a full mailto

@@ -28,6 +28,10 @@ Friend Module Program
     Public Function Start() As Boolean
         If Not Started Then
             NewDataFolder()
+            ' The licence check runs and refuses as at every start; the steps behind it follow.
+            Using T As Timer = CloseDialogs()
+                RTIPayroll.Licensing.IsLicensed()
+            End Using
             Started = RTIPayroll.My.MyProject.Application.StartBehindLicence()
         End If
         Return Started
