@@ -46,7 +46,7 @@ Public Class Converter
             ' path relative to the current directory.
             Dim fle As String = m_DataFiles
             If fle <> "" And Not (fle.EndsWith("\")) Then fle &= "\"
-            fle &= "Settings\xml\usersettings.xml"
+            fle &= "Settings\xml\UserSettings.xml"
             UserSettingsFile = fle
         End Get
     End Property

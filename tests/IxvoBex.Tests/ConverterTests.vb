@@ -35,7 +35,7 @@ Public Class ConverterTests
         Dim D As String = Path.Combine(Path.GetTempPath(), "IxvoBex" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(Path.Combine(D, "Settings", "xml"))
         Directory.CreateDirectory(Path.Combine(D, "Settings", "Database"))
-        File.WriteAllText(Path.Combine(D, "Settings", "xml", "usersettings.xml"), "<HSDRTI/>")
+        File.WriteAllText(Path.Combine(D, "Settings", "xml", "UserSettings.xml"), "<HSDRTI/>")
         File.WriteAllText(Path.Combine(D, "Settings", "xml", "TaxRates.xml"),
                           "<VELROLIXTaxRates xmlns=""TaxRates.xsd""><StatPaytData>" & StatPeriods & "</StatPaytData></VELROLIXTaxRates>")
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Settings", "Database", "Blank Payrolls.mdb"),

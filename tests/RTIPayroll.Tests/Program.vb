@@ -11,15 +11,20 @@ Imports System.Reflection
 Friend Module Program
     Private Started As Boolean = False
 
-    ''' <summary>Empties the data folder and puts back the shipped files, as on a new machine.</summary>
+    ''' <summary>Empties the data folder and puts back the shipped files, as the build installs them.</summary>
     Public Sub NewDataFolder()
+        ' The program reads and writes dates and amounts as a UK computer shows them.
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("en-GB")
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
         Dim Data As String = RTIPayroll.Properties.AppDataPath.Replace("\", "/")
         If Directory.Exists(Data) Then Directory.Delete(Data, True)
-        Dim Shipped As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Settings")
-        For Each F As String In Directory.GetFiles(Shipped, "*", SearchOption.AllDirectories)
-            Dim Dest As String = Path.Combine(Data, "Settings", F.Substring(Shipped.Length + 1))
-            Directory.CreateDirectory(Path.GetDirectoryName(Dest))
-            File.Copy(F, Dest)
+        For Each Shipped As String In {"Settings", "templates"}
+            Dim From As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, Shipped)
+            For Each F As String In Directory.GetFiles(From, "*", SearchOption.AllDirectories)
+                Dim Dest As String = Path.Combine(Data, "Settings", If(Shipped = "templates", Shipped, ""), F.Substring(From.Length + 1))
+                Directory.CreateDirectory(Path.GetDirectoryName(Dest))
+                File.Copy(F, Dest)
+            Next
         Next
         Started = False
     End Sub

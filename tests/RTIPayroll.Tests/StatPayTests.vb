@@ -17,17 +17,17 @@ Public Class StatPayTests
     Public Sub SMPPaysSixWeeksAt90PercentOfAWEThenTheStandardRate()
         Assert.True(Start())
         Using F As New RTIPayroll.SMPCalc
-            F.ExpectedDOB.Text = "15/09/2026"
-            F.IntSMPStartDate.Text = "06/09/2026"
-            Assert.Equal("31/05/2026", F.QW_SUN.Text)
-            Assert.Equal("28/06/2026", F.MIN_SMP_START.Text)
+            F.ExpectedDOB.Text = "16/06/2026"
+            F.IntSMPStartDate.Text = "07/06/2026"
+            Assert.Equal("01/03/2026", F.QW_SUN.Text)
+            Assert.Equal("29/03/2026", F.MIN_SMP_START.Text)
             Calculate(F, "500.00")
             Dim S() As SolveTo.SchedRec = F.ObjData.Schedule
             Assert.Equal(39, S.Length)
-            Assert.Equal(#9/6/2026#, S(0).StartDate)
+            Assert.Equal(#6/7/2026#, S(0).StartDate)
             Assert.All(S.Take(6), Sub(W) Assert.Equal(450D, W.Amount))
             Assert.All(S.Skip(6), Sub(W) Assert.Equal(194.32D, W.Amount))
-            Assert.Equal(#10/18/2026#, S(6).StartDate)
+            Assert.Equal(#7/19/2026#, S(6).StartDate)
             Assert.Equal(9112.56D, S.Sum(Function(W) W.Amount))
             Assert.True(F.ObjData.SMPID > 0)
             F.Close()
@@ -38,10 +38,10 @@ Public Class StatPayTests
     Public Sub SMPStartsTheDayAfterAnEarlyBirth()
         Assert.True(Start())
         Using F As New RTIPayroll.SMPCalc
-            F.ExpectedDOB.Text = "15/09/2026"
-            F.IntSMPStartDate.Text = "06/09/2026"
-            F.BabyBornDate.Text = "30/08/2026"
-            Assert.Equal("31/08/2026", F.MPPStartDate.Text)
+            F.ExpectedDOB.Text = "16/06/2026"
+            F.IntSMPStartDate.Text = "07/06/2026"
+            F.BabyBornDate.Text = "01/06/2026"
+            Assert.Equal("02/06/2026", F.MPPStartDate.Text)
         End Using
     End Sub
 
@@ -49,8 +49,8 @@ Public Class StatPayTests
     Public Sub SMPBelowTheLowerEarningsLimitIsRefused()
         Assert.True(Start())
         Using T As Timer = CloseDialogs(), F As New RTIPayroll.SMPCalc
-            F.ExpectedDOB.Text = "15/09/2026"
-            F.IntSMPStartDate.Text = "06/09/2026"
+            F.ExpectedDOB.Text = "16/06/2026"
+            F.IntSMPStartDate.Text = "07/06/2026"
             Calculate(F, "100.00")
             Assert.Null(F.ObjData.Schedule)
             Assert.True(F.EntCondMet.No)
