@@ -14,9 +14,8 @@ Public Class PayrollDb
     Public Sub New()
         Directory.CreateDirectory(Path.Combine(Folder, "Settings", "xml"))
         Directory.CreateDirectory(Path.Combine(Folder, "Settings", "Database"))
-        ' The Converter names the settings file in lower case.
         For Each F As String In {"xml/UserSettings.xml", "xml/TaxRates.xml", "Database/Blank Payrolls.mdb"}
-            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Settings", F), Path.Combine(Folder, "Settings", F.Replace("UserSettings", "usersettings")))
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Settings", F), Path.Combine(Folder, "Settings", F))
         Next
         Dim Made As Boolean
         Within(Sub() Made = New IxvoBex.Converter(Folder, True, "PAYROLL_DB_PASSWORD").Begin())

@@ -51,7 +51,7 @@ Public Class PayrollTests
             Dim PrID As Long = Db.NewPayroll("Main")
             Dim EmpID As Long = Db.NewEmployee(PrID, "Jones")
             Dim B As New HSDRTIBackUp.cBackUp With {.AppDataPath = Db.Folder, .AppName = "RTIPayroll",
-                .UserSettings = Path.Combine(Db.Folder, "Settings", "xml", "usersettings.xml")}
+                .UserSettings = Path.Combine(Db.Folder, "Settings", "xml", "UserSettings.xml")}
             Db.Data.Close()
             Assert.True(B.BackUpProcess())
             Db.Data.Open()
