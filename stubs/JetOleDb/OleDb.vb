@@ -3,7 +3,7 @@
 ' members the program calls, and hands the work on to SQLite through Mono.Data.Sqlite: the Data Source
 ' (an .mdb name) is a SQLite file at that path. The Jet SQL that SQLite does not take is translated in
 ' JetSql.vb (each rule is listed at its top).
-' - Provider and Mode (e.g. Share Exclusive) are read and have no effect.
+' - Provider and Mode (e.g. Share Exclusive) are accepted and have no effect.
 ' - Jet's database password ("Jet OLEDB:Database Password") is accepted and has no effect: the file is
 '   not encrypted.
 ' - Opening a file that does not exist fails, as Jet does; SQLite would create it.
@@ -79,13 +79,9 @@ Namespace Global.System.Data.OleDb
                 m_B.ConnectionString = value
             End Set
         End Property
-        Public Overrides Function ToString() As String
-            Return ConnectionString
-        End Function
     End Class
 
     Public Class OleDbConnection
-        Implements IDisposable
         Private m_Sqlite As SqliteConnection
         Public Property ConnectionString As String = ""
 
@@ -140,9 +136,6 @@ Namespace Global.System.Data.OleDb
                 m_Sqlite = Nothing
             End If
         End Sub
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
-        End Sub
 
         Friend ReadOnly Property Sqlite As SqliteConnection
             Get
@@ -181,8 +174,6 @@ Namespace Global.System.Data.OleDb
     Public Class OleDbParameter
         Public Property ParameterName As String
         Public Property Value As Object
-        Public Sub New()
-        End Sub
         Public Sub New(name As String, value As Object)
             ParameterName = name
             Me.Value = value
@@ -199,7 +190,6 @@ Namespace Global.System.Data.OleDb
     End Class
 
     Public Class OleDbCommand
-        Implements IDisposable
         Public Property CommandText As String
         Public Property Connection As OleDbConnection
         Public ReadOnly Property Parameters As New OleDbParameterCollection
@@ -220,14 +210,6 @@ Namespace Global.System.Data.OleDb
         Public Function ExecuteNonQuery() As Integer
             Return Run(Function(c) c.ExecuteNonQuery())
         End Function
-        Public Function ExecuteScalar() As Object
-            Using R As OleDbDataReader = ExecuteReader()
-                If R.Read() AndAlso R.FieldCount > 0 Then Return R.GetValue(0)
-            End Using
-            Return Nothing
-        End Function
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
 
         ''' <summary>
         ''' Translates the Jet SQL and runs it. A name that SQLite finds in no table is a parameter
@@ -296,11 +278,6 @@ Namespace Global.System.Data.OleDb
                 Return m_R.IsClosed
             End Get
         End Property
-        Public ReadOnly Property HasRows As Boolean
-            Get
-                Return m_R.HasRows
-            End Get
-        End Property
         Public ReadOnly Property FieldCount As Integer
             Get
                 Return m_R.FieldCount
@@ -356,26 +333,14 @@ Namespace Global.System.Data.OleDb
             End Try
             Return v
         End Function
-        Public Function GetString(i As Integer) As String
-            Return CStr(GetValue(i))
-        End Function
         Public Function GetBoolean(i As Integer) As Boolean
             Return CBool(GetValue(i))
         End Function
         Public Function GetDateTime(i As Integer) As Date
             Return JetSql.ToDate(GetValue(i))
         End Function
-        Public Function GetDecimal(i As Integer) As Decimal
-            Return CDec(GetValue(i))
-        End Function
-        Public Function GetDouble(i As Integer) As Double
-            Return CDbl(GetValue(i))
-        End Function
         Public Function GetInt32(i As Integer) As Integer
             Return CInt(GetValue(i))
-        End Function
-        Public Function GetInt16(i As Integer) As Short
-            Return CShort(GetValue(i))
         End Function
     End Class
 End Namespace

@@ -47,18 +47,18 @@ Public Class ConverterTests
     Public Sub BeginMakesTheDatabaseFromTheBlankOneAtTheLastVersion()
         Dim Conv As New TestConverter(NewDataFolder(""))
         Assert.True(Conv.Begin())
-        Using Con As OleDbConnection = Conv.Open()
-            Assert.Equal(21L, Conv.Version(Con))
-            ' The saved query of step 2 totals the NI rows of each payment; the column of step 21 is there.
-            Conv.Exec(Con, "INSERT INTO Employees (Sur, WorkPlacePC) VALUES (?, ?)", "Sur", "Sur", "PC", "AB1 2CD")
-            Conv.Exec(Con, "INSERT INTO NILettersV (paymentID, EmrConts, EmeConts) VALUES (?, ?, ?)", "ID", 7, "Emr", 10.5D, "Eme", 4D)
-            Conv.Exec(Con, "INSERT INTO NILettersV (paymentID, EmrConts, EmeConts) VALUES (?, ?, ?)", "ID", 7, "Emr", 1.25D, "Eme", 1D)
-            Using R As OleDbDataReader = Conv.Read(Con, "SELECT SumOfEmrConts, SumOfEmeConts FROM q_SumNIContsForPayment WHERE paymentID=?", "ID", 7)
-                Assert.True(R.Read())
-                Assert.Equal(11.75D, CDec(R("SumOfEmrConts")))
-                Assert.Equal(5D, CDec(R("SumOfEmeConts")))
-            End Using
-        End Using
+        Dim Con As OleDbConnection = Conv.Open()
+        Assert.Equal(21L, Conv.Version(Con))
+        ' The saved query of step 2 totals the NI rows of each payment; the column of step 21 is there.
+        Conv.Exec(Con, "INSERT INTO Employees (Sur, WorkPlacePC) VALUES (?, ?)", "Sur", "Sur", "PC", "AB1 2CD")
+        Conv.Exec(Con, "INSERT INTO NILettersV (paymentID, EmrConts, EmeConts) VALUES (?, ?, ?)", "ID", 7, "Emr", 10.5D, "Eme", 4D)
+        Conv.Exec(Con, "INSERT INTO NILettersV (paymentID, EmrConts, EmeConts) VALUES (?, ?, ?)", "ID", 7, "Emr", 1.25D, "Eme", 1D)
+        Dim R As OleDbDataReader = Conv.Read(Con, "SELECT SumOfEmrConts, SumOfEmeConts FROM q_SumNIContsForPayment WHERE paymentID=?", "ID", 7)
+        Assert.True(R.Read())
+        Assert.Equal(11.75D, CDec(R("SumOfEmrConts")))
+        Assert.Equal(5D, CDec(R("SumOfEmeConts")))
+        R.Close()
+        Con.Close()
     End Sub
 
     <Fact>
@@ -69,26 +69,26 @@ Public Class ConverterTests
             "<Period><StartDate>" & Format(NewStart, "yyyy-MM-dd") & "</StartDate><SMP><SMPStandardRate>187.18</SMPStandardRate></SMP></Period>"
         Dim Conv As New TestConverter(NewDataFolder(Periods))
         Assert.True(Conv.Begin())
-        Using Con As OleDbConnection = Conv.Open()
-            Conv.SetVers(Con, 17)
-            Conv.Exec(Con, "INSERT INTO Statutory (StatType) VALUES (?)", "Typ", "SMP")
-            ' Unpaid at the old rate from the new rate's start; paid; before the start; not at the old rate.
-            For Each Row As Object() In {New Object() {NewStart, False, 184.03D}, New Object() {NewStart.AddDays(7), True, 184.03D},
-                                        New Object() {NewStart.AddDays(-7), False, 184.03D}, New Object() {NewStart.AddDays(14), False, 90D}}
-                Conv.Exec(Con, "INSERT INTO SchedRec (StatID, StartDate, IsPaid, Amount) VALUES (1, ?, ?, ?)", "SD", Row(0), "Paid", Row(1), "Amt", Row(2))
-            Next
-        End Using
+        Dim Con As OleDbConnection = Conv.Open()
+        Conv.SetVers(Con, 17)
+        Conv.Exec(Con, "INSERT INTO Statutory (StatType) VALUES (?)", "Typ", "SMP")
+        ' Unpaid at the old rate from the new rate's start; paid; before the start; not at the old rate.
+        For Each Row As Object() In {New Object() {NewStart, False, 184.03D}, New Object() {NewStart.AddDays(7), True, 184.03D},
+                                    New Object() {NewStart.AddDays(-7), False, 184.03D}, New Object() {NewStart.AddDays(14), False, 90D}}
+            Conv.Exec(Con, "INSERT INTO SchedRec (StatID, StartDate, IsPaid, Amount) VALUES (1, ?, ?, ?)", "SD", Row(0), "Paid", Row(1), "Amt", Row(2))
+        Next
+        Con.Close()
         Assert.True(Conv.Begin())
-        Using Con As OleDbConnection = Conv.Open()
-            Assert.Equal(21L, Conv.Version(Con))
-            Dim Amounts As New List(Of Decimal)
-            Using R As OleDbDataReader = Conv.Read(Con, "SELECT Amount FROM SchedRec ORDER BY schRecID")
-                While R.Read()
-                    Amounts.Add(R.GetDecimal(0))
-                End While
-            End Using
-            Assert.Equal({187.18D, 184.03D, 184.03D, 90D}, Amounts.ToArray())
-        End Using
+        Con = Conv.Open()
+        Assert.Equal(21L, Conv.Version(Con))
+        Dim Amounts As New List(Of Decimal)
+        Dim R As OleDbDataReader = Conv.Read(Con, "SELECT Amount FROM SchedRec ORDER BY schRecID")
+        While R.Read()
+            Amounts.Add(CDec(R(0)))
+        End While
+        R.Close()
+        Assert.Equal({187.18D, 184.03D, 184.03D, 90D}, Amounts.ToArray())
+        Con.Close()
     End Sub
 
     <Fact>
@@ -107,12 +107,12 @@ Public Class ConverterTests
         Assert.Equal("2026-05-01", DC.GetPRDefDate(PR.ID))
         Assert.True(DC.ClearDefDatePR("123/AB456"))
         Assert.Equal("", DC.GetPRDefDate(PR.ID))
-        Using Con As OleDbConnection = Conv.Open()
-            Conv.Exec(Con, "INSERT INTO Employees (payrollID, Sur, Fore1) VALUES (?, ?, ?)", "PR", PR.ID, "Sur", "Smith", "Fore", "Jo")
-            Conv.Exec(Con, "INSERT INTO Payments (employeeID, PmtDate, GrossPay, TaxDeductedOrRefunded, SMPYTD) VALUES (1, ?, ?, ?, ?)",
-                      "Dt", #5/29/2026#, "Gross", 1000D, "Tax", 150.4D, "SMP", 20D)
-            Conv.Exec(Con, "INSERT INTO NILettersV (paymentID, EmrConts, EmeConts) VALUES (1, ?, ?)", "Emr", 60D, "Eme", 40D)
-        End Using
+        Dim Con As OleDbConnection = Conv.Open()
+        Conv.Exec(Con, "INSERT INTO Employees (payrollID, Sur, Fore1) VALUES (?, ?, ?)", "PR", PR.ID, "Sur", "Smith", "Fore", "Jo")
+        Conv.Exec(Con, "INSERT INTO Payments (employeeID, PmtDate, GrossPay, TaxDeductedOrRefunded, SMPYTD) VALUES (1, ?, ?, ?, ?)",
+                  "Dt", #5/29/2026#, "Gross", 1000D, "Tax", 150.4D, "SMP", 20D)
+        Conv.Exec(Con, "INSERT INTO NILettersV (paymentID, EmrConts, EmeConts) VALUES (1, ?, ?)", "Emr", 60D, "Eme", 40D)
+        Con.Close()
         ' PARAMETERS with its DateTime values given as text, IIf and IsNull, + joining text, and the
         ' saved query of the upgrade.
         Dim Rpt As SolveTo.PaytSumRpt = DC.PaymentSummaryReport(PR.ID, "2026-04-06", "2027-04-05")
