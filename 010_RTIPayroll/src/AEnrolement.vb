@@ -24,6 +24,8 @@ Public Class AEnrolement
     Friend cboCalcBasis As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Width = 250}
     Friend cboTaxRelief As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Width = 250}
     Friend WithEvents CloseBtn As New Button With {.Text = "Close", .Anchor = AnchorStyles.Right}
+    Friend WithEvents NESTDetailsBtn As New Button With {.Text = "Get NEST Details", .AutoSize = True}
+    Friend WithEvents ApproveBtn As New Button With {.Text = "NEST Schedules", .AutoSize = True}
 
     ' Each list pairs the text shown with the code the payroll record keeps.
     Private ReadOnly ProviderTypes(,) As String = {{"", "None"}, {"NEST", "NEST"}, {"OTHER", "Other provider"}}
@@ -47,6 +49,8 @@ Public Class AEnrolement
             T.Controls.Add(New Label With {.Text = Rows(i, 0), .AutoSize = True, .Anchor = AnchorStyles.Left})
             T.Controls.Add(Rows(i, 1))
         Next
+        T.Controls.Add(NESTDetailsBtn)
+        T.Controls.Add(ApproveBtn)
         T.Controls.Add(New Label)
         T.Controls.Add(CloseBtn)
         Controls.Add(T)
@@ -110,6 +114,17 @@ Public Class AEnrolement
 
     Private Sub AEnrolement_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         SaveData()
+    End Sub
+
+    Private Sub NESTDetailsBtn_Click(sender As Object, e As EventArgs) Handles NESTDetailsBtn.Click
+        If cboPayroll.SelectedIndex < 0 Then Exit Sub
+        SaveData()
+        NESTMods.GetSubmitDetails(Me, NestEmpref.Text, NESTUserID.Text, NESTPassword.Text, VB6.GetItemData(cboPayroll, cboPayroll.SelectedIndex), cboPayroll.Text)
+    End Sub
+
+    Private Sub ApproveBtn_Click(sender As Object, e As EventArgs) Handles ApproveBtn.Click
+        Dim Rpt As New reportNstApprove
+        Rpt.ShowDialog(Me)
     End Sub
 
     Private Sub CloseBtn_Click(sender As Object, e As EventArgs) Handles CloseBtn.Click

@@ -131,6 +131,11 @@ Public Class reportNstApprove
                 Dim UBS As Long = UBound(SchIDs)
 
                 VELROLIXSubmitter.cNESTSubmit.SubmitFile(NESTMods.NESTSERVER, NESTMods.NESTApprovePayment, FNs, ValFlds, ValFldSIDs, Properties.PRODNM, Properties.PRODVER, GenFNs, IsVista, FromCDG, BaseSize, NIX, Licensing.LicNo, Licensing.SerNo, My.Application.AppRef(), Properties.SERVSTAT = "1", Properties.StatServer, Properties.xmlPath, EmpNames, TYRNames, "NstApprPyt", AddressOf PFW.ProcessNESTFileOwner, MustReadValStatus, True, Amounts, AddressOf PFW.ProcessExceptions, SchIDs, SubSTs, ValFldSts, SubSIDs, ErList, Properties.UserSettingsFile, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {}, New String(UBS) {})
+                If ErList IsNot Nothing AndAlso ErList.Count > 0 Then
+                    Dim Exc As New frmNestExc
+                    Exc.lvExcs.Items.AddRange(ErList.ToArray)
+                    Exc.ShowDialog(Me)
+                End If
                 ' Reload and refilter so the statuses reflect the submission.
                 My.Application.DataCon.ListContSchedules(lvRpt, NESTStat, EmpID, fromDt.Text, toDt.Text)
                 FilterLV()

@@ -50,7 +50,7 @@ Public Class cNESTSubmit
                                  ByVal LicNo As String, ByVal SerNo As String, ByVal AppRef As String, ByVal Test As Boolean,
                                  ByVal StatServer As String, ByVal xmlPath As String, ByVal EmpNames() As String, ByVal TYRNames() As String,
                                  ByVal Typ As String, ByVal ProcessFile As ProcessFileOwner, ByVal MustReadValStatus() As Boolean,
-                                 ByVal ShowExceptions As Boolean, ByVal Amounts() As Long, ByVal ProcessExc As ProcessExceptions,
+                                 ByVal ProcessReplies As Boolean, ByVal Amounts() As Long, ByVal ProcessExc As ProcessExceptions,
                                  ByVal SchIDs() As Long, ByRef SubSTs() As String, ByRef ValFldSts() As String, ByRef SubSIDs() As String,
                                  ByRef ErList As List(Of ListViewItem), ByVal UserSettingsFile As String,
                                  ByRef RespFNs() As String, ByRef ErrFNs() As String, ByRef S3() As String, ByRef S4() As String,
@@ -68,13 +68,12 @@ Public Class cNESTSubmit
             ErrFNs(I) = Base & "_err.xml"
             If Post(URL(Server, Service), GenFNs(I), RespFNs(I), ErrFNs(I)) Then
                 SubSTs(I) = "SUBMITTED"
-                ProcessFile(Typ, RespFNs(I), Owner)
+                If ProcessReplies Then ProcessFile(Typ, RespFNs(I), Owner)
             Else
                 SubSTs(I) = "ERROR"
             End If
             ErList.AddRange(ProcessExc(Typ, Owner, RespFNs(I), ErrFNs(I), Owner, EmpName, "", CStr(Owner)))
         Next
-        If ShowExceptions AndAlso ErList.Count > 0 Then ShowErrors(ErList)
     End Sub
 
     ''' <summary>
