@@ -33,24 +33,11 @@ Public Class AEnrolement
     Private ReadOnly TaxReliefs(,) As String = {{"", ""}, {"SOURCE", "Relief at source"}, {"NETPAY", "Net pay arrangement"}, {"NO", "No tax relief"}}
 
     Public Sub New()
-        Text = "   Auto Enrolment"
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        MaximizeBox = False
-        MinimizeBox = False
-        StartPosition = FormStartPosition.CenterParent
-        AutoSize = True
-        AutoSizeMode = AutoSizeMode.GrowAndShrink
-        Dim T As New TableLayoutPanel With {.ColumnCount = 2, .AutoSize = True, .Padding = New Padding(8)}
-        Dim Rows As Object(,) = {{"Payroll", cboPayroll}, {"Pension provider", cboProviderType}, {"Provider name", ProviderName},
+        AsDialog(Me, "   Auto Enrolment")
+        Dim T As TableLayoutPanel = LabelledRows({{"Payroll", cboPayroll}, {"Pension provider", cboProviderType}, {"Provider name", ProviderName},
                                  {"NEST employer reference", NestEmpref}, {"NEST user ID", NESTUserID}, {"NEST password", NESTPassword},
                                  {"Payment source", PaytSrc}, {"Contribution schedule", ContSchedule},
-                                 {"Default contribution basis", cboCalcBasis}, {"Default tax relief", cboTaxRelief}}
-        For i As Integer = 0 To Rows.GetUpperBound(0)
-            T.Controls.Add(New Label With {.Text = Rows(i, 0), .AutoSize = True, .Anchor = AnchorStyles.Left})
-            T.Controls.Add(Rows(i, 1))
-        Next
-        T.Controls.Add(NESTDetailsBtn)
-        T.Controls.Add(ApproveBtn)
+                                 {"Default contribution basis", cboCalcBasis}, {"Default tax relief", cboTaxRelief}})
         T.Controls.Add(New Label)
         T.Controls.Add(CloseBtn)
         Controls.Add(T)

@@ -10,12 +10,7 @@ Public Class GetDates
     Private WithEvents CancelBtn As New Button With {.Text = "Cancel", .Location = New Point(135, 78), .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
-        Text = "   Select Dates"
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        MaximizeBox = False
-        MinimizeBox = False
-        StartPosition = FormStartPosition.CenterParent
-        ClientSize = New Size(230, 115)
+        AsDialog(Me, "   Select Dates", New Size(230, 115))
         Controls.AddRange(New Control() {New Label With {.Text = "Start Date", .Location = New Point(12, 15), .AutoSize = True}, dtpStart,
                                          New Label With {.Text = "End Date", .Location = New Point(12, 45), .AutoSize = True}, dtpEnd, OKBtn, CancelBtn})
         AcceptButton = OKBtn

@@ -16,12 +16,7 @@ Public Class SSPSchedRec
     Friend WithEvents CancelBtn As New Button With {.Text = "Cancel", .Location = New Point(175, 76)}
 
     Public Sub New()
-        Text = "   SSP Schedule"
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        MaximizeBox = False
-        MinimizeBox = False
-        StartPosition = FormStartPosition.CenterParent
-        ClientSize = New Size(264, 112)
+        AsDialog(Me, "   SSP Schedule", New Size(264, 112))
         Controls.AddRange(New Control() {New Label With {.Text = "Date of SSP", .Location = New Point(12, 15), .AutoSize = True}, SchDate,
                                          New Label With {.Text = "SSP due to employee", .Location = New Point(12, 43), .AutoSize = True}, SchAmount, OKBtn, CancelBtn})
         AcceptButton = OKBtn

@@ -46,12 +46,7 @@ Public MustInherit Class StatCalcForm
     Protected MustOverride Sub CalcSchedule(ByVal FAWE As Decimal, ByVal O As StatRates)
 
     Protected Sub New()
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        MaximizeBox = False
-        MinimizeBox = False
-        StartPosition = FormStartPosition.CenterParent
-        AutoSize = True
-        AutoSizeMode = AutoSizeMode.GrowAndShrink
+        AsDialog(Me, "")
         lvSchedule.Columns.Add("Week", 60)
         lvSchedule.Columns.Add("Period", 180)
         lvSchedule.Columns.Add("Amount", 100, HorizontalAlignment.Right)

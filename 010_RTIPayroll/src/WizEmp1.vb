@@ -39,26 +39,16 @@ Public Class WizEmp1
     Friend WithEvents NextBtn As New Button With {.Text = "Next >"}
 
     Public Sub New()
-        Text = "   Add New Employee"
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        MaximizeBox = False
-        MinimizeBox = False
+        AsDialog(Me, "   Add New Employee")
         StartPosition = FormStartPosition.CenterScreen
-        AutoSize = True
-        AutoSizeMode = AutoSizeMode.GrowAndShrink
         Dim G As New FlowLayoutPanel With {.AutoSize = True}
         G.Controls.AddRange(New Control() {optM, optF})
         Dim B As New FlowLayoutPanel With {.AutoSize = True}
         B.Controls.AddRange(New Control() {NextBtn, CancelBtn})
-        Dim T As New TableLayoutPanel With {.ColumnCount = 2, .AutoSize = True, .Padding = New Padding(8)}
-        Dim Rows As Object(,) = {{"Title", Ttl}, {"Forename 1", Fore1}, {"Forename 2", Fore2}, {"Initials", Init}, {"Surname", Surname},
+        Dim T As TableLayoutPanel = LabelledRows({{"Title", Ttl}, {"Forename 1", Fore1}, {"Forename 2", Fore2}, {"Initials", Init}, {"Surname", Surname},
                                  {"Gender", G}, {"Date of Birth", DOB}, {"NI Number", NINO}, {"Works Number", WorkNo}, {"Passport Number", PassportNo},
                                  {"Address Line 1", Add1}, {"Address Line 2", Add2}, {"Address Line 3", Add3}, {"Address Line 4", Add4},
-                                 {"UK Post code", PostCode}, {"Non UK Country", Country}, {"", B}}
-        For i As Integer = 0 To Rows.GetUpperBound(0)
-            T.Controls.Add(New Label With {.Text = Rows(i, 0), .AutoSize = True, .Anchor = AnchorStyles.Left})
-            T.Controls.Add(Rows(i, 1))
-        Next
+                                 {"UK Post code", PostCode}, {"Non UK Country", Country}, {"", B}})
         Controls.Add(T)
         AcceptButton = NextBtn
         CancelButton = CancelBtn

@@ -9,12 +9,7 @@ Public Class frmCapEA
     Private CancelBtn As New Button With {.Text = "Cancel", .Location = New Point(217, 62), .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
-        Text = "   Test Email"
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        MaximizeBox = False
-        MinimizeBox = False
-        StartPosition = FormStartPosition.CenterParent
-        ClientSize = New Size(304, 97)
+        AsDialog(Me, "   Test Email", New Size(304, 97))
         Controls.AddRange(New Control() {New Label With {.Text = "Send the test email to:", .Location = New Point(12, 10), .AutoSize = True}, EmailAddr, OKBtn, CancelBtn})
         AcceptButton = OKBtn
         CancelButton = CancelBtn
