@@ -107,8 +107,14 @@ Public Class SubForm
             If MoveReceipt IsNot Nothing Then MoveReceipt(Typ)
             RecFiles.Add(Rec)
             Submitted = True
-        ElseIf ClearSubOnError AndAlso ClearSub IsNot Nothing AndAlso SubID > 0 Then
-            ClearSub(CStr(SubID))
+        Else
+            If ClearSubOnError AndAlso ClearSub IsNot Nothing AndAlso SubID > 0 Then ClearSub(CStr(SubID))
+            If UpdStats IsNot Nothing Then
+                Try
+                    UpdStats(CorrID, Status, Msg)
+                Catch ex As Exception
+                End Try
+            End If
         End If
         Dim DA As New VELROLIXSubmissions.cDataAccess(AppDataPath)
         DA.AddSubmission(Typ, CorrID, Status, F)

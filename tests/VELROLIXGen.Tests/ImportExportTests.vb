@@ -26,6 +26,41 @@ Public Class ImportExportTests
         Assert.Equal({3}, ColMatching.GetDateCols(DCols, SCols))
     End Sub
 
+    ''' <summary>
+    ''' An EYU sheet whose columns are in an order of their own is read into the right fields; a row
+    ''' without a surname is reported and the sheet is not accepted.
+    ''' </summary>
+    <Fact>
+    Public Sub EYUSheetIsReadByItsHeadingsAndItsFaultsReported()
+        Dim F As String = Path.Combine(Path.GetTempPath(), "eyu-" & Guid.NewGuid.ToString("N") & ".xls")
+        Dim XA As New Microsoft.Office.Interop.Excel.Application
+        Dim WS As Microsoft.Office.Interop.Excel.Worksheet = XA.Workbooks.Add.Worksheets(1)
+        Dim Rows()() As Object = {New Object() {"Tax", "surname", "NINO", "Taxable Pay", "Forename", "NI Letter"},
+                                  New Object() {"-120.50", "Smith", "AB123456C", "-600", "Anne", "a"},
+                                  New Object() {"10", "", "CD654321A", "50", "Bob", "A"}}
+        For R As Integer = 0 To 2
+            For C As Integer = 0 To 5
+                WS.Cells(R + 1, C + 1) = Rows(R)(C)
+            Next
+        Next
+        WS.SaveAs(F)
+        XA.Quit()
+        Try
+            Dim Imp As New VELROLIXGen.cEYUImport With {.UseTaxYearEnd = 2024}
+            Assert.False(Imp.ProcessSheet2013(F, False, False))
+            Assert.Equal("3", Imp.Excs.Single.R)
+            Assert.Contains("[Surname]", Imp.Excs.Single.Msg)
+            Dim Smith As VELROLIXGen.EYURow = Imp.Rows.First
+            Assert.Equal("AB123456C", Smith.NINO)
+            Assert.Equal("Anne", Smith.Fore)
+            Assert.Equal(-600D, Smith.TaxablePay)
+            Assert.Equal(-120.5D, Smith.TotalTax)
+            Assert.Equal("A", Smith.NILetter)
+        Finally
+            File.Delete(F)
+        End Try
+    End Sub
+
     ''' <summary>The pay run's list export makes a workbook file whose cells hold the list.</summary>
     <Fact>
     Public Sub PayRunExportMakesAWorkbookOfTheList()
