@@ -97,7 +97,10 @@ Public Class cLicence
             F.ShowDialog()
             Return True
         End If
-        If Not CheckLicenseInfo(InstDate, Setting("LD", IsAddIn), LicenseNumber) Then
+        ' The serial's date as licensed, else the date the serial carries itself.
+        Dim SerialDt As String = Setting("LD", IsAddIn)
+        If SerialDt = "" Then GetDatesFromSerial(SerialNumber, "", SerialDt)
+        If Not CheckLicenseInfo(InstDate, SerialDt, LicenseNumber) Then
             MsgBox("The license held on this computer is not valid for it.", MsgBoxStyle.Exclamation, "   License")
             ShowAbout = False
             Return True
@@ -262,12 +265,12 @@ Public Class cLicence
             ClearLicenseDetails()
         Else
             WriteLicenseDetails(FullLicenseNumber, LicenseNumber, SerialNumber, UserNo, "", "", "", PinNo)
+            WriteLicenseDate(AppRef, "", LD, "", IsAddIn)
         End If
     End Sub
 
     Public Sub WriteSerialNoToINI()
         License("SerialNo") = SerialNumber
-        If LD <> "" Then Setting("LD", IsAddIn) = LD
     End Sub
 
     ''' <summary>The licence request file sent to the vendor when there is no internet.</summary>
