@@ -96,8 +96,8 @@ Public Class PayDetailsTests
         Dim Paid As SolveTo.Employment = DC.GetEmployment(PrID, EmpID, PayID)
         Assert.True(Paid.Refunded)
         Dim Refund As SolveTo.Employment = DC.GetEmployment(PrID, EmpID, CLng(Paid.RefundID))
-        Assert.Equal("-2000.00", Refund.BasicPay)
-        Assert.Equal("-2000.00", Refund.GrossPay)
+        Assert.Equal(-2000D, CDec(Refund.BasicPay))
+        Assert.Equal(-2000D, CDec(Refund.GrossPay))
         Assert.Equal(CStr(PayID), Refund.RefundID)
     End Sub
 
@@ -116,6 +116,8 @@ Public Class PayDetailsTests
                                    Next
                                End Sub
             T.Start()
+            ' The statutory payments are among the NI details.
+            F.btnNIDets.PerformClick()
             F.CalcSSPBtn.PerformClick()
             T.Dispose()
             Assert.Equal("118.75", F.TotalSSP.Text)
