@@ -105,9 +105,9 @@ Public Class cLicence
             ShowAbout = False
             Return True
         End If
-        If Extract.ExtractNTD(LicenseNumber, FullLicenseNumber, SerialNumber) <= Today Then
-            If Not PerformCheckTest() Then Return True
-        End If
+        ' The key itself can't be verified on this machine, so the server tests every licence at
+        ' every start rather than only from its next test date.
+        If Not PerformCheckTest() Then Return True
         ProgramLicensed = Not IsExpired()
         Return True
     End Function
