@@ -217,7 +217,7 @@ Partial Public Class DataConnection
             ' An exception from the query or the conversion is swallowed and also gives 0. So 0
             ' means either no record or a failed lookup.
             Try
-                Dim cmd As New OleDb.OleDbCommand("SELECT yearEndID FROM YearEndes WHERE payrollID=? AND taxYearEndDate=?", DB)
+                Dim cmd As New OleDb.OleDbCommand("SELECT yearEndID FROM yearEnds WHERE payrollID=? AND taxYearEndDate=?", DB)
                 cmd.Parameters.AddWithValue("[prID]", prID)
                 cmd.Parameters.AddWithValue("[TYED]", FormatXD(TaxYrEndDate))
                 Dim DR As OleDbDataReader = cmd.ExecuteReader

@@ -482,7 +482,7 @@ Module Queries
     ''' </summary>
     Public Const PAYDETSFORPRUN As String = "SELECT Payments.EmpeeContribnsPaid, Payments.ItemsSubjectToClass1NIC, Payments.StudentLoanRecovered, Payments.DednsFromNetPay, Payments.EmpeeContribnsNotPaid, Payments.PayAfterStatDedns, Payments.NonTaxOrNICPmt, Payments.DEA, Payments.GrossPay, Payments.TaxDeductedOrRefunded, Payments.PayFreq, Payments.PaymentID, Sum(NILettersV.EmeConts) AS SumOfEmeConts FROM payments INNER JOIN NILettersV ON payments.paymentID = NILettersV.paymentID WHERE (((payments.employeeID)=?) AND ((payments.FPSSubmitted) Is Null Or (payments.FPSSubmitted)=False)) GROUP BY  Payments.EmpeeContribnsPaid, Payments.ItemsSubjectToClass1NIC, Payments.StudentLoanRecovered, Payments.DednsFromNetPay, Payments.EmpeeContribnsNotPaid, Payments.PayAfterStatDedns, Payments.NonTaxOrNICPmt, Payments.DEA, Payments.GrossPay, Payments.TaxDeductedOrRefunded, Payments.PayFreq, Payments.PaymentID;"
 
-    Public Const GETYEID As String = "SELECT yearEndID FROM YearEndes WHERE payrollID=? AND taxYearEndDate=?"
+    Public Const GETYEID As String = "SELECT yearEndID FROM yearEnds WHERE payrollID=? AND taxYearEndDate=?"
     ''' <summary>
     ''' Values: payrollID, then taxYearEndDate.
     ''' </summary>
