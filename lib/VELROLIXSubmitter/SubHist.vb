@@ -1,10 +1,9 @@
 Imports System.Net
 
 ''' <summary>
-''' Submission history: the files in the Submission History folder (under the DOCS folder of the
-''' user settings, else AppDataPath\UserDocs), newest first. A file can be viewed, or sent again to
-''' the submission server; the reply is kept beside it as name_receipt.xml and filed through
-''' MoveReceipt.
+''' Submission history: the submissions recorded on this machine (VELROLIXSubmissions), newest
+''' first. A submission can be viewed with its receipt, or sent again to the submission server; the
+''' reply is kept beside it as name_receipt.xml and filed through MoveReceipt.
 ''' </summary>
 Public Class SubHist
     Inherits Form
@@ -37,27 +36,12 @@ Public Class SubHist
         Height = 500
         Dim Btns As New Panel With {.Dock = DockStyle.Bottom, .Height = 30}
         Btns.Controls.AddRange({btnView, btnResend, btnClose})
-        lvSubs.Columns.Add("File", 360)
-        lvSubs.Columns.Add("Type", 80)
-        lvSubs.Columns.Add("Date", 140)
+        For Each C In {("File", 260), ("Type", 60), ("Date", 140), ("Status", 80), ("Correlation ID", 220)}
+            lvSubs.Columns.Add(C.Item1, C.Item2)
+        Next
         Controls.AddRange({lvSubs, cbPayroll, Btns})
         CancelButton = btnClose
     End Sub
-
-    Public ReadOnly Property SubHistFolder As String
-        Get
-            Dim Docs As String = ""
-            Try
-                Dim Doc As New XmlDocument
-                Doc.Load(Path.Combine(AppDataPath, "Settings", "xml", "UserSettings.xml"))
-                Dim Nd As XmlNode = Doc.SelectSingleNode("HSDRTI/Folders/DOCS")
-                If Nd IsNot Nothing Then Docs = Nd.InnerText
-            Catch ex As Exception
-            End Try
-            If Docs = "" Then Docs = Path.Combine(AppDataPath, "UserDocs")
-            Return Path.Combine(Docs, "Submission History")
-        End Get
-    End Property
 
     Private Sub SubHist_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If PopulatePRCB IsNot Nothing Then PopulatePRCB(cbPayroll, True)
@@ -66,18 +50,23 @@ Public Class SubHist
 
     Public Sub RefreshList()
         lvSubs.Items.Clear()
-        If Not Directory.Exists(SubHistFolder) Then Exit Sub
-        For Each F As FileInfo In New DirectoryInfo(SubHistFolder).GetFiles("*.xml").OrderByDescending(Function(x) x.LastWriteTime)
-            Dim Li As ListViewItem = lvSubs.Items.Add(F.Name)
-            Li.SubItems.Add(F.Name.Split("-"c)(0))
-            Li.SubItems.Add(F.LastWriteTime.ToString("dd/MM/yyyy HH:mm"))
-            Li.Tag = F.FullName
+        Dim Recs As List(Of String()) = New VELROLIXSubmissions.cDataAccess(AppDataPath).Records()
+        Recs.Reverse()
+        For Each R As String() In Recs
+            Dim Li As ListViewItem = lvSubs.Items.Add(Path.GetFileName(R(5)))
+            Li.SubItems.AddRange({R(1), R(0), R(3), R(2)})
+            Li.Tag = R(5)
         Next
     End Sub
 
+    Private Shared Function ReceiptOf(ByVal F As String) As String
+        Return Path.Combine(Path.GetDirectoryName(F), Path.GetFileNameWithoutExtension(F) & "_receipt.xml")
+    End Function
+
     Private Sub btnView_Click(sender As Object, e As EventArgs) Handles btnView.Click, lvSubs.DoubleClick
         If lvSubs.SelectedItems.Count = 0 Then Exit Sub
-        VELROLIXXmlViewer.HSDXMLViewer.ShowXML({CStr(lvSubs.SelectedItems(0).Tag)}, True)
+        Dim F As String = CStr(lvSubs.SelectedItems(0).Tag)
+        VELROLIXXmlViewer.HSDXMLViewer.ShowXML({F, ReceiptOf(F)}.Where(Function(X) File.Exists(X)).ToArray, True)
     End Sub
 
     Private Sub btnResend_Click(sender As Object, e As EventArgs) Handles btnResend.Click
@@ -87,8 +76,7 @@ Public Class SubHist
         Try
             Using WC As New WebClient
                 WC.Headers(HttpRequestHeader.ContentType) = "text/xml"
-                File.WriteAllText(Path.Combine(Path.GetDirectoryName(F), Path.GetFileNameWithoutExtension(F) & "_receipt.xml"),
-                                  WC.UploadString(SubServer, "POST", File.ReadAllText(F)))
+                File.WriteAllText(ReceiptOf(F), WC.UploadString(SubServer, "POST", File.ReadAllText(F)))
             End Using
             If MoveReceipt IsNot Nothing Then MoveReceipt(Typ)
             MsgBox("The submission was sent again and its receipt filed.", MsgBoxStyle.Information, Text)
