@@ -136,6 +136,8 @@ Public Class RTITests
                 Dim Receipt As String = File.ReadAllText(F.RecFile.Single)
                 Assert.Contains("IRmarkReceipt", Receipt)
                 Assert.Contains("AB456", Receipt)
+                ' The submission history lists what was sent.
+                Assert.Single(Directory.GetFiles(Path.Combine(P.Db.Folder, "UserDocs", "Submission History"), "FPS-*.xml"))
             End Using
             For Each ID As Long In P.EmpIDs
                 Dim Pays() As Employment = Nothing
