@@ -107,11 +107,6 @@ Public Class SubForm
             If MoveReceipt IsNot Nothing Then MoveReceipt(Typ)
             RecFiles.Add(Rec)
             Submitted = True
-            ' The submission history lists, and can send again, what was sent.
-            Using H As New VELROLIXSubmitter.SubHist With {.AppDataPath = AppDataPath}
-                Directory.CreateDirectory(H.SubHistFolder)
-                File.Copy(F, Path.Combine(H.SubHistFolder, Path.GetFileName(F.Replace("\", "/"))), True)
-            End Using
         Else
             If ClearSubOnError AndAlso ClearSub IsNot Nothing AndAlso SubID > 0 Then ClearSub(CStr(SubID))
             If UpdStats IsNot Nothing Then

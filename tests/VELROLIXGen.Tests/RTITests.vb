@@ -137,7 +137,8 @@ Public Class RTITests
                 Assert.Contains("IRmarkReceipt", Receipt)
                 Assert.Contains("AB456", Receipt)
                 ' The submission history lists what was sent.
-                Assert.Single(Directory.GetFiles(Path.Combine(P.Db.Folder, "UserDocs", "Submission History"), "FPS-*.xml"))
+                Dim Rec As String() = New VELROLIXSubmissions.cDataAccess(P.Db.Folder).Records.Single
+                Assert.Equal({"FPS", "SUCCESS"}, {Rec(1), Rec(3)})
             End Using
             For Each ID As Long In P.EmpIDs
                 Dim Pays() As Employment = Nothing
