@@ -137,8 +137,11 @@ Public Class RTITests
                 Assert.Contains("IRmarkReceipt", Receipt)
                 Assert.Contains("AB456", Receipt)
                 ' The submission history lists what was sent.
-                Dim Rec As String() = New VELROLIXSubmissions.cDataAccess(P.Db.Folder).Records.Single
-                Assert.Equal({"FPS", "SUCCESS"}, {Rec(1), Rec(3)})
+                Using H As New VELROLIXSubmitter.SubHist With {.AppDataPath = P.Db.Folder}
+                    H.RefreshList()
+                    Dim Row As ListViewItem = H.Controls.OfType(Of ListView).Single.Items.Cast(Of ListViewItem).Single
+                    Assert.Equal({"FPS", "SUCCESS"}, {Row.SubItems(1).Text, Row.SubItems(3).Text})
+                End Using
             End Using
             For Each ID As Long In P.EmpIDs
                 Dim Pays() As Employment = Nothing
