@@ -136,6 +136,12 @@ Public Class RTITests
                 Dim Receipt As String = File.ReadAllText(F.RecFile.Single)
                 Assert.Contains("IRmarkReceipt", Receipt)
                 Assert.Contains("AB456", Receipt)
+                ' The submission history lists what was sent.
+                Using H As New VELROLIXSubmitter.SubHist With {.AppDataPath = P.Db.Folder}
+                    H.RefreshList()
+                    Dim Row As ListViewItem = H.Controls.OfType(Of ListView).Single.Items.Cast(Of ListViewItem).Single
+                    Assert.Equal({"FPS", "SUCCESS"}, {Row.SubItems(1).Text, Row.SubItems(3).Text})
+                End Using
             End Using
             For Each ID As Long In P.EmpIDs
                 Dim Pays() As Employment = Nothing
