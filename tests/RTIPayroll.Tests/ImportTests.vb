@@ -1,0 +1,76 @@
+Imports Excel = Microsoft.Office.Interop.Excel
+
+Public Class ImportTests
+    ''' <summary>Writes a spreadsheet with a header row and the given rows, as a user fills the template.</summary>
+    Private Function Sheet(F As String, ParamArray Rows()() As Object) As String
+        Dim EA As New Excel.Application
+        Dim WB As Excel.Workbook = EA.Workbooks.Add()
+        Dim WS As Excel.Worksheet = WB.Worksheets(1)
+        For R As Integer = 0 To Rows.Length - 1
+            For C As Integer = 0 To Rows(R).Length - 1
+                WS.Cells(R + 1, C + 1).Value = Rows(R)(C)
+            Next
+        Next
+        WB.SaveAs(F)
+        WB.Close(False)
+        Return F
+    End Function
+
+    ''' <summary>
+    ''' Runs Action while a timer answers the modal forms it opens. A timer does not tick again while
+    ''' its handler runs, so OnForm posts a click that opens another dialog rather than making it.
+    ''' </summary>
+    Private Sub Driving(Action As Action, OnForm As Action(Of Form))
+        Dim T As New Timer With {.Interval = 300}
+        AddHandler T.Tick, Sub()
+                               For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
+                                   If F.Modal Then OnForm(F)
+                               Next
+                           End Sub
+        T.Start()
+        Try
+            Action()
+        Finally
+            T.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnEmployeeImportReportsTheFaultyRowAndSavesTheValidOne()
+        Assert.True(Start())
+        Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
+        Dim PR As New SolveTo.Payroll With {.payrollName = "Imports"}
+        DC.SavePayroll(PR)
+        Dim Hdr As Object() = {"NINO", "Title", "Forename 1", "Surname", "Address 1", "Address 2", "Gender", "Tax Code", "Frequency", "NI Letter", "Birthdate", "Hours Worked"}
+        Dim Good As Object() = {"AB123456C", "Mrs", "Ann", "Smith", "1 High Street", "Leeds", "F", "1257L", "M1", "A", New Date(1980, 5, 1), "C"}
+        Dim Menu As New RTIPayroll.EmpDataMenu With {.AutoSelectPayrollID = PR.ID, .Refs = New RTIPayroll.RefsCol With {.Typ = "EMP"}}
+        Menu.Show()
+        Dim Faults As New List(Of String)
+        Dim Imported As Boolean = False
+        Dim Answer = Sub(F As Form)
+                         If TypeOf F Is RTIPayroll.frmExc Then
+                             For Each I As ListViewItem In CType(F, RTIPayroll.frmExc).lvExcs.Items
+                                 Faults.Add(I.Text & ": " & I.SubItems(1).Text)
+                             Next
+                         ElseIf TypeOf F Is RTIPayroll.ImportEmpData Then
+                             If Not Imported Then Imported = True : F.BeginInvoke(New Action(AddressOf CType(F, RTIPayroll.ImportEmpData).ProcBtn.PerformClick))
+                             Return
+                         End If
+                         F.Close()
+                     End Sub
+        ' The second employee has no surname: the validation reports row 3 and nothing is imported.
+        Dim File As String = Sheet(Path.Combine(Path.GetTempPath(), "import-" & Guid.NewGuid.ToString("N") & ".xls"), Hdr, Good, New Object() {"AB123457C", "Mr", "Bob", "", "2 High Street", "Leeds", "M", "1257L", "M1", "A", New Date(1980, 5, 1), "C"})
+        Menu.Refs.OpenDoc(File)
+        Driving(Sub() Menu.EmpValidateBtn.PerformClick(), Answer)
+        Assert.Equal({"3: Invalid [Surname] field."}, Faults)
+        ' With the faulty row taken out of the sheet, it validates and the import saves one employee.
+        Menu.Refs.OpenDoc(Sheet(File, Hdr, Good))
+        Driving(Sub()
+                    Menu.EmpValidateBtn.PerformClick()
+                    Menu.EmpImportBtn.PerformClick()
+                End Sub, Answer)
+        Menu.Close()
+        Dim Emps = DC.GetEmployees(PR.ID)
+        Assert.Equal("Smith", Assert.Single(Emps).Sur)
+    End Sub
+End Class
