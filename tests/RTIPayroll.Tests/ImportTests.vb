@@ -16,25 +16,6 @@ Public Class ImportTests
         Return F
     End Function
 
-    ''' <summary>
-    ''' Runs Action while a timer answers the modal forms it opens. A timer does not tick again while
-    ''' its handler runs, so OnForm posts a click that opens another dialog rather than making it.
-    ''' </summary>
-    Private Sub Driving(Action As Action, OnForm As Action(Of Form))
-        Dim T As New Timer With {.Interval = 300}
-        AddHandler T.Tick, Sub()
-                               For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
-                                   If F.Modal Then OnForm(F)
-                               Next
-                           End Sub
-        T.Start()
-        Try
-            Action()
-        Finally
-            T.Stop()
-        End Try
-    End Sub
-
     <Fact>
     Public Sub AnEmployeeImportReportsTheFaultyRowAndSavesTheValidOne()
         Assert.True(Start())
