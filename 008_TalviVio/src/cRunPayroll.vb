@@ -1808,7 +1808,7 @@ Public Class cRunPayroll
                 ' "S" in either case. For example, regime "C" and code "1257L" give "C1257L",
                 ' while "S1257L" is left alone.
                 If PR.TaxRegime <> "" AndAlso UCase(Left(TC, 1)) <> "S" Then TC = PR.TaxRegime & TC
-                PaymentID = CreateEmplPayment(DataCon, RatesFile, PRID, i, CDec(PR.SSP), CDecS(PR.SMP), CDecS(PR.SPP),
+                PaymentID = CreateEmplPayment(DataCon, RatesFile, PRID, i, CDecS(PR.SSP), CDecS(PR.SMP), CDecS(PR.SPP),
                         CDecS(PR.SAP), 0, CDecS(PR.ShPP), Emp.DirectorsNIC, Emp.PayId, SToB(Emp.IsDirector),
                         GrossPayYTD, GrossTD, TaxTD, SLTD, BTBPRTD, EPCPTD, EPCNPTD, EmpeeContYTD,
                         SSPTD, SMPTD, OSPPTD, SAPTD, ASPPTD, ShPPTD,
