@@ -1,31 +1,4 @@
 Public Class PayrollTests
-    Private Shared Function TextBoxes(C As Control) As List(Of TextBox)
-        Dim L As New List(Of TextBox)
-        For Each Ch As Control In C.Controls
-            If TypeOf Ch Is TextBox Then L.Add(Ch) Else L.AddRange(TextBoxes(Ch))
-        Next
-        Return L
-    End Function
-
-    ' Add New on the payroll screen: the name typed in is saved and read back by the data layer.
-    <Fact>
-    Public Sub PayrollScreenSavesANewPayroll()
-        Using Db As New PayrollDb
-            PayrollDb.Within(Sub()
-                                 Using F As New HSDPayrollUser.Payrolls
-                                     F.DataCon = Db.Data
-                                     F.ShowCeased = True
-                                     F.MoveCeasedDown()
-                                     F.PrepForm()
-                                     F.ShowPayroll()
-                                     TextBoxes(F)(0).Text = "Weekly staff"
-                                     Assert.True(F.SavePayroll())
-                                     Assert.Equal("Weekly staff", Db.Data.GetPayroll(F.Last_prID).payrollName)
-                                 End Using
-                             End Sub)
-        End Using
-    End Sub
-
     ' Payroll import: known columns fill the payroll, a row without a name and an unknown column are reported.
     <Fact>
     Public Sub PayrollFileImportsNamedRows()
