@@ -17,23 +17,10 @@ Public Class NESTTests
         DC.SaveContSchedule(PR.ID, "EMP12345", "SCH0001", 125.5D, "AWAITING_APPROVAL", "2026-11-30", "2026-11-01", "2026-12-22", "Main", "Monthly")
         DC.CloseNestDBCon()
 
-        Dim L As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        L.Start()
-        Dim URL As String = "http://127.0.0.1:" & CType(L.LocalEndpoint, Net.IPEndPoint).Port & "/"
-        L.Stop()
-        Dim Server As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory,
-            "../../../../stubs/NESTServer/bin/Debug/NESTServer.exe")) & """ " & URL & " """ & Path.GetTempPath() & """") With {.UseShellExecute = False})
+        Dim URL As String = ""
+        Dim Server As Process = StandIn("NESTServer", "http://127.0.0.1:{0}/", """" & Path.GetTempPath() & """", URL,
+                                        "NESTMAIN=nest", "NESTTEST=nest", "ApprovePayment=nest/approvepayment")
         Try
-            Threading.Thread.Sleep(1500)
-            Dim Settings As String = RTIPayroll.Properties.SettingsFile.Replace("\", "/")
-            Dim Doc As New Xml.XmlDocument
-            Doc.Load(Settings)
-            For Each N As String In {"NESTMAIN", "NESTTEST"}
-                Doc.SelectSingleNode("HSDRTI/Servers/" & N).InnerText = URL & "nest"
-            Next
-            Doc.SelectSingleNode("HSDRTI/Servers/ApprovePayment").InnerText = URL & "nest/approvepayment"
-            Doc.Save(Settings)
-
             Using Rpt As New RTIPayroll.reportNstApprove
                 Rpt.Show()
                 Rpt.listBtn.PerformClick()

@@ -16,20 +16,9 @@ Public Class NoticeTests
         Directory.CreateDirectory(Path.Combine(Notices, "P6"))
         File.WriteAllText(Path.Combine(Notices, "P6", "0001.xml"), "<CodingNoticesP6P6B><EmployerRef>123/AB456</EmployerRef><Name><Forename>Ann</Forename>" &
             "<Surname>Smith</Surname></Name><NINO>AB123456C</NINO><EffectiveDate>2026-12-01</EffectiveDate><CodingUpdate><TaxCode>1100L</TaxCode></CodingUpdate></CodingNoticesP6P6B>")
-        Dim L As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        L.Start()
-        Dim URL As String = "http://127.0.0.1:" & CType(L.LocalEndpoint, Net.IPEndPoint).Port & "/dps/"
-        L.Stop()
-        Dim Server As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory,
-            "../../../../stubs/HMRCNotices/bin/Debug/HMRCNotices.exe")) & """ " & URL & " """ & Notices & """") With {.UseShellExecute = False})
+        Dim URL As String = ""
+        Dim Server As Process = StandIn("HMRCNotices", "http://127.0.0.1:{0}/dps/", """" & Notices & """", URL, "DPS=")
         Try
-            Threading.Thread.Sleep(1500)
-            Dim Settings As String = RTIPayroll.Properties.SettingsFile.Replace("\", "/")
-            Dim Doc As New Xml.XmlDocument
-            Doc.Load(Settings)
-            Doc.SelectSingleNode("HSDRTI/Servers/DPS").InnerText = URL
-            Doc.Save(Settings)
-
             Dim DPSs As New HSDDPS.frmDPS With {.AppSettingsFile = RTIPayroll.Properties.SettingsFile, ._DataCon = DC,
                 .VENDORID = RTIPayroll.Properties.VENDORID, .SERVSTAT = "1", .AutosetPR = PR.ID,
                 .LoadPRDataForDPS = AddressOf RTIPayroll.PayrollsData.LoadPRDataForDPS, .TaxCodeUpd = AddressOf RTIPayroll.DPS_Updates.TaxCodesUpd}

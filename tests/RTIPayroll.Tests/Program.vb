@@ -72,4 +72,33 @@ Friend Module Program
             T.Stop()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Starts the stand-in stubs/Name on a free port of this machine at the address Prefix gives
+    ''' ({0} is the port), with Args after it, and points the settings file's servers at it: each
+    ''' "Entry=path" of Servers is set to the address followed by its path. The test ends the process.
+    ''' </summary>
+    Public Function StandIn(Name As String, Prefix As String, Args As String, ByRef URL As String, ParamArray Servers() As String) As Process
+        Dim L As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        L.Start()
+        URL = String.Format(Prefix, CType(L.LocalEndpoint, Net.IPEndPoint).Port)
+        L.Stop()
+        Dim Server As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory,
+            "../../../../stubs/" & Name & "/bin/Debug/" & Name & ".exe")) & """ " & URL & " " & Args) With {.UseShellExecute = False})
+        Try
+            Threading.Thread.Sleep(1500)
+            Dim Settings As String = RTIPayroll.Properties.SettingsFile.Replace("\", "/")
+            Dim Doc As New Xml.XmlDocument
+            Doc.Load(Settings)
+            For Each S As String In Servers
+                Dim P() As String = S.Split("="c)
+                Doc.SelectSingleNode("HSDRTI/Servers/" & P(0)).InnerText = URL & P(1)
+            Next
+            Doc.Save(Settings)
+        Catch
+            Server.Kill()
+            Throw
+        End Try
+        Return Server
+    End Function
 End Module

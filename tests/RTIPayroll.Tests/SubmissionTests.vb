@@ -20,21 +20,9 @@ Public Class SubmissionTests
             .PayAfterStatDedns = "1700", .FTD_TaxablePay = "4000", .FTD_TotalTax = "600"}
         DC.SaveEmployment(Pay, PR.ID, Emp.ID)
 
-        Dim L As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        L.Start()
-        Dim URL As String = "http://localhost:" & CType(L.LocalEndpoint, Net.IPEndPoint).Port & "/submission/"
-        L.Stop()
-        Dim Server As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory,
-            "../../../../stubs/HMRCGateway/bin/Debug/HMRCGateway.exe")) & """ " & URL) With {.UseShellExecute = False})
+        Dim URL As String = ""
+        Dim Server As Process = StandIn("HMRCGateway", "http://localhost:{0}/submission/", "", URL, "Test=", "Main=")
         Try
-            Threading.Thread.Sleep(1500)
-            Dim Settings As String = RTIPayroll.Properties.SettingsFile.Replace("\", "/")
-            Dim Doc As New Xml.XmlDocument
-            Doc.Load(Settings)
-            Doc.SelectSingleNode("HSDRTI/Servers/Test").InnerText = URL
-            Doc.SelectSingleNode("HSDRTI/Servers/Main").InnerText = URL
-            Doc.Save(Settings)
-
             Dim M As RTIPayroll.PRMenu = RTIPayroll.My.MyProject.Forms.PRMenu
             M.Show()
             RTIPayroll.LiteFunctions.SetLstOnID(M.lstPayroll, PR.ID)
