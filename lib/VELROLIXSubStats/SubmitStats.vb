@@ -6,13 +6,6 @@ Imports System.Net
 ''' update).
 ''' </summary>
 Public Class SubmitStats
-    Private Shared Function El(ByVal Doc As XmlDocument, ByVal Parent As XmlElement, ByVal Name As String, ByVal Value As Object) As XmlElement
-        Dim E As XmlElement = Doc.CreateElement(Name)
-        E.InnerText = CStr(Value)
-        Parent.AppendChild(E)
-        Return E
-    End Function
-
     Public Shared Function BuildXML(ByVal PRODNM As String, ByVal PRODVER As String, ByVal Typ As String, ByVal AppRef As String,
                                    ByVal LicNo As String, ByVal SerNo As String, ByVal TON As Integer, ByVal TOR As Integer,
                                    ByVal RC As Integer, ByVal W1C As Integer, ByVal W2C As Integer, ByVal W4C As Integer,
@@ -20,43 +13,22 @@ Public Class SubmitStats
                                    ByVal IOC As Integer, ByVal IRC As Integer, ByVal TESTINLIVE As Boolean, ByVal SERVSTAT As String,
                                    ByVal Success As Boolean, ByVal Status As String, ByVal CorrID As String, ByVal PinNo As String,
                                    ByVal ErrMsg As String) As String
-        Dim Doc As New XmlDocument
-        Dim R As XmlElement = Doc.CreateElement("SubmissionStats")
-        Doc.AppendChild(R)
-        El(Doc, R, "Product", PRODNM)
-        El(Doc, R, "Version", PRODVER)
-        El(Doc, R, "Type", Typ)
-        El(Doc, R, "AppRef", AppRef)
-        El(Doc, R, "LicNo", LicNo)
-        El(Doc, R, "SerNo", SerNo)
-        El(Doc, R, "PinNo", PinNo)
-        Dim C As XmlElement = El(Doc, R, "Counts", "")
-        For Each N In {("Employees", TON), ("Records", TOR), ("RC", RC), ("W1", W1C), ("W2", W2C), ("W4", W4C),
-                       ("M1", M1C), ("M3", M3C), ("M6", M6C), ("MA", MAC), ("IO", IOC), ("IR", IRC)}
-            El(Doc, C, N.Item1, N.Item2)
-        Next
-        El(Doc, R, "TestInLive", If(TESTINLIVE, "1", "0"))
-        El(Doc, R, "ServStat", SERVSTAT)
-        El(Doc, R, "Success", If(Success, "1", "0"))
-        El(Doc, R, "Status", Status)
-        El(Doc, R, "CorrID", CorrID)
-        El(Doc, R, "ErrMsg", ErrMsg)
-        Return Doc.OuterXml
+        Return New XElement("SubmissionStats",
+            New XElement("Product", PRODNM), New XElement("Version", PRODVER), New XElement("Type", Typ),
+            New XElement("AppRef", AppRef), New XElement("LicNo", LicNo), New XElement("SerNo", SerNo), New XElement("PinNo", PinNo),
+            New XElement("Counts", New XElement("Employees", TON), New XElement("Records", TOR), New XElement("RC", RC),
+                         New XElement("W1", W1C), New XElement("W2", W2C), New XElement("W4", W4C), New XElement("M1", M1C),
+                         New XElement("M3", M3C), New XElement("M6", M6C), New XElement("MA", MAC), New XElement("IO", IOC), New XElement("IR", IRC)),
+            New XElement("TestInLive", If(TESTINLIVE, "1", "0")), New XElement("ServStat", SERVSTAT),
+            New XElement("Success", If(Success, "1", "0")), New XElement("Status", Status), New XElement("CorrID", CorrID),
+            New XElement("ErrMsg", ErrMsg)).ToString(SaveOptions.DisableFormatting)
     End Function
 
     Public Shared Function BuildUpdXML(ByVal AppRef As String, ByVal LicNo As String, ByVal SerNo As String, ByVal Status As String,
                                        ByVal CorrID As String, ByVal PinNo As String, ByVal ErrMsg As String) As String
-        Dim Doc As New XmlDocument
-        Dim R As XmlElement = Doc.CreateElement("StatusUpdate")
-        Doc.AppendChild(R)
-        El(Doc, R, "AppRef", AppRef)
-        El(Doc, R, "LicNo", LicNo)
-        El(Doc, R, "SerNo", SerNo)
-        El(Doc, R, "PinNo", PinNo)
-        El(Doc, R, "Status", Status)
-        El(Doc, R, "CorrID", CorrID)
-        El(Doc, R, "ErrMsg", ErrMsg)
-        Return Doc.OuterXml
+        Return New XElement("StatusUpdate",
+            New XElement("AppRef", AppRef), New XElement("LicNo", LicNo), New XElement("SerNo", SerNo), New XElement("PinNo", PinNo),
+            New XElement("Status", Status), New XElement("CorrID", CorrID), New XElement("ErrMsg", ErrMsg)).ToString(SaveOptions.DisableFormatting)
     End Function
 
     ''' <summary>
