@@ -24,7 +24,6 @@ Public Class SubHist
     Public ClearSub As ClearSubDelegate
     Public UpdStats As UpdStatsDelegate
 
-    Friend WithEvents cbPayroll As New ComboBox With {.Dock = DockStyle.Top, .DropDownStyle = ComboBoxStyle.DropDownList}
     Friend WithEvents lvSubs As New ListView With {.Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True, .MultiSelect = False}
     Friend WithEvents btnView As New Button With {.Text = "View", .Dock = DockStyle.Right}
     Friend WithEvents btnResend As New Button With {.Text = "Resend", .Dock = DockStyle.Right}
@@ -39,12 +38,11 @@ Public Class SubHist
         For Each C In {("File", 260), ("Type", 60), ("Date", 140), ("Status", 80), ("Correlation ID", 220)}
             lvSubs.Columns.Add(C.Item1, C.Item2)
         Next
-        Controls.AddRange({lvSubs, cbPayroll, Btns})
+        Controls.AddRange({lvSubs, Btns})
         CancelButton = btnClose
     End Sub
 
     Private Sub SubHist_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        If PopulatePRCB IsNot Nothing Then PopulatePRCB(cbPayroll, True)
         RefreshList()
     End Sub
 
