@@ -1,3 +1,6 @@
+' Windows Forms under Mono is not safe to use from two test threads at once, so the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class FormsTests
 
     ''' <summary>
