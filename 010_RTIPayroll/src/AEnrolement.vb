@@ -34,8 +34,10 @@ Public Class AEnrolement
 
     Public Sub New()
         AsDialog(Me, "   Auto Enrolment")
+        Dim N As New FlowLayoutPanel With {.AutoSize = True}
+        N.Controls.AddRange(New Control() {ApproveBtn, NESTDetailsBtn})
         Dim T As TableLayoutPanel = LabelledRows({{"Payroll", cboPayroll}, {"Pension provider", cboProviderType}, {"Provider name", ProviderName},
-                                 {"NEST employer reference", NestEmpref}, {"NEST user ID", NESTUserID}, {"NEST password", NESTPassword},
+                                 {"NEST employer reference", NestEmpref}, {"NEST user ID", NESTUserID}, {"NEST password", NESTPassword}, {"", N},
                                  {"Payment source", PaytSrc}, {"Contribution schedule", ContSchedule},
                                  {"Default contribution basis", cboCalcBasis}, {"Default tax relief", cboTaxRelief}})
         T.Controls.Add(New Label)
