@@ -41,7 +41,7 @@ End Class
 ''' kind (FPS, EPS, NVR, EYU), the IRmark over the Body, the post to the server and its answer.
 ''' </summary>
 Public Class RTIDoc
-    Public Shared ReadOnly GovTalk As XNamespace = "http://www.govtalk.gov.uk/CM/envelope"
+    Public Shared ReadOnly GovTalk As XNamespace = VELROLIXSubmitter.GatewayReply.GovTalk
     Public Const NSBase As String = "http://www.govtalk.gov.uk/taxation/PAYE/RTI/"
 
     ''' <summary>The document's namespace for the tax year ending in TaxYearEnd, e.g. .../FullPaymentSubmission/24-25/1.</summary>
@@ -147,14 +147,6 @@ Public Class RTIDoc
             Return False
         End Try
         File.WriteAllText(RecFile, Reply)
-        Dim R As XDocument = XDocument.Parse(Reply)
-        Dim MD As XElement = R.Root.Element(GovTalk + "Header").Element(GovTalk + "MessageDetails")
-        CorrID = MD.Element(GovTalk + "CorrelationID").Value
-        If MD.Element(GovTalk + "Qualifier").Value = "response" Then
-            Msg = R.Descendants.Where(Function(X) X.Name.LocalName = "Message").Select(Function(X) X.Value).FirstOrDefault
-            Return True
-        End If
-        Msg = String.Join(vbCrLf, R.Descendants(GovTalk + "Text").Select(Function(X) X.Value))
-        Return False
+        Return VELROLIXSubmitter.GatewayReply.Read(Reply, CorrID, Msg)
     End Function
 End Class

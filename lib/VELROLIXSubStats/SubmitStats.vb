@@ -10,7 +10,7 @@ Public Class SubmitStats
                                    ByVal LicNo As String, ByVal SerNo As String, ByVal TON As Integer, ByVal TOR As Integer,
                                    ByVal RC As Integer, ByVal W1C As Integer, ByVal W2C As Integer, ByVal W4C As Integer,
                                    ByVal M1C As Integer, ByVal M6C As Integer, ByVal M3C As Integer, ByVal MAC As Integer,
-                                   ByVal IOC As Integer, ByVal IRC As Integer, ByVal TESTINLIVE As Boolean, ByVal SERVSTAT As String,
+                                   ByVal IOC As Integer, ByVal IRC As Integer, ByVal TESTINLIVE As String, ByVal SERVSTAT As String,
                                    ByVal Success As Boolean, ByVal Status As String, ByVal CorrID As String, ByVal PinNo As String,
                                    ByVal ErrMsg As String) As String
         Return New XElement("SubmissionStats",
@@ -19,7 +19,7 @@ Public Class SubmitStats
             New XElement("Counts", New XElement("Employees", TON), New XElement("Records", TOR), New XElement("RC", RC),
                          New XElement("W1", W1C), New XElement("W2", W2C), New XElement("W4", W4C), New XElement("M1", M1C),
                          New XElement("M3", M3C), New XElement("M6", M6C), New XElement("MA", MAC), New XElement("IO", IOC), New XElement("IR", IRC)),
-            New XElement("TestInLive", If(TESTINLIVE, "1", "0")), New XElement("ServStat", SERVSTAT),
+            New XElement("TestInLive", TESTINLIVE), New XElement("ServStat", SERVSTAT),
             New XElement("Success", If(Success, "1", "0")), New XElement("Status", Status), New XElement("CorrID", CorrID),
             New XElement("ErrMsg", ErrMsg)).ToString(SaveOptions.DisableFormatting)
     End Function

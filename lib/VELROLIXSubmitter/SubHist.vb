@@ -2,8 +2,9 @@ Imports System.Net
 
 ''' <summary>
 ''' Submission history: the submissions recorded on this machine (VELROLIXSubmissions), newest
-''' first. A submission can be viewed with its receipt, or sent again to the submission server; the
-''' reply is kept beside it as name_receipt.xml and filed through MoveReceipt.
+''' first. A submission can be viewed with its receipt, or sent again to the submission server; an
+''' accepted reply is kept beside it as name_receipt.xml and filed through MoveReceipt, a refusal is
+''' shown and the earlier receipt kept.
 ''' </summary>
 Public Class SubHist
     Inherits Form
@@ -72,12 +73,19 @@ Public Class SubHist
         Dim F As String = CStr(lvSubs.SelectedItems(0).Tag)
         Dim Typ As String = lvSubs.SelectedItems(0).SubItems(1).Text
         Try
+            Dim Reply As String, CorrID As String = "", Msg As String = ""
             Using WC As New WebClient
                 WC.Headers(HttpRequestHeader.ContentType) = "text/xml"
-                File.WriteAllText(ReceiptOf(F), WC.UploadString(SubServer, "POST", File.ReadAllText(F)))
+                Reply = WC.UploadString(SubServer, "POST", File.ReadAllText(F))
             End Using
-            If MoveReceipt IsNot Nothing Then MoveReceipt(Typ)
-            MsgBox("The submission was sent again and its receipt filed.", MsgBoxStyle.Information, Text)
+            If GatewayReply.Read(Reply, CorrID, Msg) Then
+                File.WriteAllText(ReceiptOf(F), Reply)
+                If MoveReceipt IsNot Nothing Then MoveReceipt(Typ)
+                MsgBox("The submission was sent again and its receipt filed.", MsgBoxStyle.Information, Text)
+            Else
+                If UpdStats IsNot Nothing Then UpdStats(CorrID, "ERROR", Msg)
+                MsgBox("The submission was not accepted; its earlier receipt is kept." & vbCrLf & Msg, MsgBoxStyle.Exclamation, Text)
+            End If
         Catch ex As Exception
             If UpdStats IsNot Nothing Then UpdStats("", "ERROR", ex.Message)
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, Text)

@@ -3,7 +3,7 @@
 ''' this machine and the settings pointed at it; the submission screen's Submit sends it.
 ''' </summary>
 Public Class SubmissionTests
-    Private Function Submit(Click As Func(Of RTIPayroll.PRMenu, Button)) As VELROLIXGen.SubForm
+    Friend Shared Function Submit(Click As Func(Of RTIPayroll.PRMenu, Button)) As VELROLIXGen.SubForm
         Assert.True(Start())
         Dim App = RTIPayroll.My.MyProject.Application
         Dim DC As AlveNia.DataConnection = App.DataCon
