@@ -136,12 +136,21 @@ Public Class Payrolls
         PR = If(ID > 0, DataCon.GetPayroll(ID), New Payroll(TestMode))
         Last_prID = PR.ID
         For Each F As String() In Fields
-            Boxes(F(1)).Text = CStr(CallByName(PR, F(1), CallType.Get))
+            Boxes(F(1)).Text = Crypt(F(1), CStr(CallByName(PR, F(1), CallType.Get)), False)
         Next
         chkDoNotSubmit.Checked = PR.DoNotSubmit
         If ALAllowance IsNot Nothing Then lblAL.Text = "Apprenticeship Levy allowance: " & Format(ALAllowance(Format(CurrentTaxYearStartDate, "dd/MM/yyyy")), "#,##0.00")
         DeleteBtn.Enabled = PR.ID > 0
     End Sub
+
+    ''' <summary>
+    ''' Outside test mode the sender ID and password are kept encrypted, as the submissions read them:
+    ''' V goes through the program's StringEnc (Encrypt) or StringDec; any other field stays as it is.
+    ''' </summary>
+    Private Function Crypt(P As String, V As String, Encrypt As Boolean) As String
+        If TestMode OrElse (P <> "SenderID" AndAlso P <> "SenderPassword") Then Return V
+        Return If(Encrypt, AdvSetting.StringEnc(V), AdvSetting.StringDec(V))
+    End Function
 
     ''' <summary>
     ''' Saves the record shown; False, with the reason shown, when it can't be saved.
@@ -156,7 +165,7 @@ Public Class Payrolls
             Return False
         End If
         For Each F As String() In Fields
-            If CStr(CallByName(PR, F(1), CallType.Get)) <> Boxes(F(1)).Text Then CallByName(PR, F(1), CallType.Let, Boxes(F(1)).Text)
+            If Crypt(F(1), CStr(CallByName(PR, F(1), CallType.Get)), False) <> Boxes(F(1)).Text Then CallByName(PR, F(1), CallType.Let, Crypt(F(1), Boxes(F(1)).Text, True))
         Next
         PR.DoNotSubmit = chkDoNotSubmit.Checked
         DataCon.SavePayroll(PR)

@@ -3,29 +3,55 @@
 ''' this machine and the settings pointed at it; the submission screen's Submit sends it.
 ''' </summary>
 Public Class SubmissionTests
+    ''' <summary>
+    ''' Makes a payroll as a user does, through PRMenu's Add New: on the payroll screen each caption's
+    ''' box gets the text after it (a check box, True or False), then Save, which shows the record
+    ''' again as read back. Returns the screen, closed.
+    ''' </summary>
+    Friend Shared Function AddPayroll(ParamArray Typed() As String) As HSDPayrollUser.Payrolls
+        Dim M As RTIPayroll.PRMenu = RTIPayroll.My.MyProject.Forms.PRMenu
+        M.Show()
+        Dim Screen As HSDPayrollUser.Payrolls = Nothing
+        Driving(Sub() M.AddPRBtn.PerformClick(),
+                Sub(F As Form)
+                    If TypeOf F Is HSDPayrollUser.Payrolls AndAlso Screen Is Nothing Then
+                        Screen = F
+                        Dim Boxes As Control.ControlCollection = F.Controls.OfType(Of TableLayoutPanel).Single.Controls
+                        For I As Integer = 0 To Typed.Length - 1 Step 2
+                            Dim C As Control = Boxes.Cast(Of Control).First(Function(X) X.Text = Typed(I))
+                            If TypeOf C Is CheckBox Then CType(C, CheckBox).Checked = CBool(Typed(I + 1)) Else Boxes(Boxes.IndexOf(C) + 1).Text = Typed(I + 1)
+                        Next
+                        Dim Save As Button = F.Controls.OfType(Of Panel).SelectMany(Function(P) P.Controls.OfType(Of Button)).First(Function(B) B.Text = "Save")
+                        F.BeginInvoke(New Action(AddressOf Save.PerformClick))
+                    Else
+                        F.Close()
+                    End If
+                End Sub)
+        Return Screen
+    End Function
+
     Private Function Submit(Click As Func(Of RTIPayroll.PRMenu, Button)) As VELROLIXGen.SubForm
         Assert.True(Start())
-        Dim App = RTIPayroll.My.MyProject.Application
-        Dim DC As AlveNia.DataConnection = App.DataCon
-        ' As the payroll screen keeps it: this tax year's, the sender's details encrypted, submissions allowed.
+        Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
+        ' This tax year's, with the sender's details, submissions allowed.
         Dim YearStart As Date = SolveTo.GlobalProcs.GetTaxYrStartDate(Today)
-        Dim PR As New SolveTo.Payroll With {.payrollName = "RTI", .CurrTaxYrEndDate = Format(YearStart.AddYears(1).AddDays(-1), "yyyy-MM-dd"), .HMRCOfficeNo = "123", .HMRCOfficeRef = "AB456", .TaxRef = "123PA00045678",
-                                            .SenderID = App.AdvSetting.StringEnc("SENDER1"), .SenderPassword = App.AdvSetting.StringEnc("pw"), .DoNotSubmit = False}
-        DC.SavePayroll(PR)
+        Dim PR As HSDPayrollUser.Payrolls = AddPayroll("Payroll name", "RTI", "Tax year end", Format(YearStart.AddYears(1).AddDays(-1), "yyyy-MM-dd"), "Tax office number", "123",
+            "Tax office reference", "AB456", "Accounts office reference", "123PA00045678", "Sender ID", "SENDER1", "Sender password", "pw", "Do not submit to HMRC", "False")
+        Assert.Contains(PR.Controls.OfType(Of TableLayoutPanel).Single.Controls.OfType(Of TextBox), Function(T) T.Text = "SENDER1")
         Dim Emp As New SolveTo.Employee With {.Fore1 = "Ann", .Sur = "Smith", .NINO = "AB123456C", .TaxCode = "1257L", .PayFreq = "M1",
                                               .BirthDate = "1980-01-02", .Gender = "F", .Line1 = "1 High St", .UKPostcode = "AB1 2CD"}
-        DC.SaveEmployee(Emp, PR.ID)
+        DC.SaveEmployee(Emp, PR.Last_prID)
         Dim Pay As New SolveTo.Employment With {.PmtDate = Format(YearStart.AddMonths(1).AddDays(24), "dd/MM/yyyy"),
             .PayFreq = "M1", .MonthNo = "2", .TaxCode = "1257L", .GrossPay = "2000", .TaxablePay = "2000", .TaxDeductedOrRefunded = "300",
             .PayAfterStatDedns = "1700", .FTD_TaxablePay = "4000", .FTD_TotalTax = "600"}
-        DC.SaveEmployment(Pay, PR.ID, Emp.ID)
+        DC.SaveEmployment(Pay, PR.Last_prID, Emp.ID)
 
         Dim URL As String = ""
         Dim Server As Process = StandIn("HMRCGateway", "http://localhost:{0}/submission/", "", URL, "Test=", "Main=")
         Try
             Dim M As RTIPayroll.PRMenu = RTIPayroll.My.MyProject.Forms.PRMenu
             M.Show()
-            RTIPayroll.LiteFunctions.SetLstOnID(M.lstPayroll, PR.ID)
+            RTIPayroll.LiteFunctions.SetLstOnID(M.lstPayroll, PR.Last_prID)
             Dim Screen As VELROLIXGen.SubForm = Nothing
             Driving(Sub() Click(M).PerformClick(),
                     Sub(F As Form)
