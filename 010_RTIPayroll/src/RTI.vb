@@ -141,11 +141,11 @@ Module RTI
         If E = True Then
             TB.ReadOnly = False
             TB.TabStop = True
-            TB.BackColor = ColorTranslator.FromOle(&H80000005) 'ColorConstants.vbWindowBackground 
+            TB.BackColor = SystemColors.Window
         Else
             TB.ReadOnly = True
             TB.TabStop = False
-            TB.BackColor = ColorTranslator.FromOle(&H8000000F) 'ColorConstants.vbButtonFace 
+            TB.BackColor = SystemColors.Control
         End If
     End Sub
     ''' <summary>
