@@ -6,7 +6,7 @@ Public Class GetDates
 
     Private WithEvents dtpStart As New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Location = New Point(100, 12), .Width = 110}
     Private WithEvents dtpEnd As New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Location = New Point(100, 42), .Width = 110}
-    Private WithEvents OKBtn As New Button With {.Text = "OK", .Location = New Point(54, 78), .DialogResult = DialogResult.OK}
+    Private WithEvents OKBtn As New Button With {.Text = "OK", .Location = New Point(54, 78)}
     Private WithEvents CancelBtn As New Button With {.Text = "Cancel", .Location = New Point(135, 78), .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
@@ -32,7 +32,8 @@ Public Class GetDates
     Private Sub OKBtn_Click(sender As Object, e As EventArgs) Handles OKBtn.Click
         If dtpEnd.Value.Date < dtpStart.Value.Date Then
             MsgBox("The [End Date] cannot be before the [Start Date]", MsgBoxStyle.Exclamation, Text)
-            DialogResult = DialogResult.None
+        Else
+            DialogResult = DialogResult.OK
         End If
     End Sub
 End Class

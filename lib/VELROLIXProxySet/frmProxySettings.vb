@@ -8,7 +8,7 @@ Friend Class frmProxySettings
     Private TxtServer As New TextBox With {.Left = 85, .Top = 87, .Width = 190}
     Private LblPort As New Label With {.Text = "Port", .Left = 30, .Top = 118, .Width = 50}
     Private TxtPort As New TextBox With {.Left = 85, .Top = 115, .Width = 60}
-    Private WithEvents OKBtn As New Button With {.Text = "OK", .Left = 119, .Top = 150, .DialogResult = DialogResult.OK}
+    Private WithEvents OKBtn As New Button With {.Text = "OK", .Left = 119, .Top = 150}
     Private CancelBtn As New Button With {.Text = "Cancel", .Left = 200, .Top = 150, .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
@@ -59,7 +59,8 @@ Friend Class frmProxySettings
         ' A manual proxy needs a server and a port number.
         If OptManual.Checked AndAlso (ServerText = "" OrElse Not IsNumeric(PortText)) Then
             MsgBox("Please enter the proxy server and its port number.", MsgBoxStyle.Exclamation, "   Proxy Server Settings")
-            DialogResult = DialogResult.None
+        Else
+            DialogResult = DialogResult.OK
         End If
     End Sub
 End Class
