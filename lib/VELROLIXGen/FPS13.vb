@@ -33,7 +33,7 @@ Public Class FPS13
         For Each R As cFPSImport.FPSRow In ExtImporter.Rows
             Dim Li As ListViewItem = lvData.Items.Add(CStr(R.prID))
             Li.SubItems.AddRange({R.Emp.Sur & ", " & R.Emp.Fore1, R.Emp.NINO, R.Payt.PmtDate, R.Payt.TaxablePay, R.Payt.TaxDeductedOrRefunded,
-                                  R.Payt.FTD_TaxablePay, R.Payt.FTD_TotalTax})
+                                  RTIDoc.Amt(R.YTD(Function(P) P.TaxablePay)), RTIDoc.Amt(R.YTD(Function(P) P.TaxDeductedOrRefunded))})
         Next
         btnSubmit.Enabled = ExtImporter.Rows.Count > 0
     End Sub

@@ -21,6 +21,18 @@ Public Class cFPSImport
         Public prID As Long
         Public Emp As Employee
         Public Payt As Employment
+        ''' <summary>The employee's payments in Payt's tax year up to and including Payt.</summary>
+        Public PaytsToDate As Employment()
+
+        ''' <summary>A payment figure added up over PaytsToDate.</summary>
+        Public Function YTD(ByVal Fig As Func(Of Employment, String)) As Decimal
+            Return PaytsToDate.Sum(Function(P) GlobalProcs.CDecS(Fig(P)))
+        End Function
+
+        ''' <summary>An NI figure of letter L added up over PaytsToDate.</summary>
+        Public Function NIYTD(ByVal L As String, ByVal Fig As Func(Of NILettersV, Decimal)) As Decimal
+            Return PaytsToDate.Where(Function(P) P.NILV IsNot Nothing).SelectMany(Function(P) P.NILV).Where(Function(V) V IsNot Nothing AndAlso V.Letter = L).Sum(Fig)
+        End Function
     End Class
 
     Public Rows As New List(Of FPSRow)
@@ -50,9 +62,11 @@ Public Class cFPSImport
             For Each E As Employee In Emps
                 Dim Pays() As Employment = DataCon.GetEmployments(ID, E.ID)
                 If Pays Is Nothing Then Continue For
-                For Each P As Employment In Pays
+                For I As Integer = 0 To Pays.Length - 1
+                    Dim P As Employment = Pays(I)
                     If P.FPSSubmitted OrElse P.Refunded OrElse Not InYear(P.PmtDate) Then Continue For
-                    Rows.Add(New FPSRow With {.prID = ID, .Emp = E, .Payt = P})
+                    Rows.Add(New FPSRow With {.prID = ID, .Emp = E, .Payt = P,
+                        .PaytsToDate = Pays.Take(I + 1).Where(Function(Q) TaxYr(Q.PmtDate) = TaxYr(P.PmtDate)).ToArray})
                 Next
             Next
         Next
@@ -65,6 +79,12 @@ Public Class cFPSImport
         Dim D As Date
         If Not ToDate(PmtDate, D) Then Return False
         Return D >= New Date(UseTaxYearEnd - 1, 4, 6) AndAlso D <= New Date(UseTaxYearEnd, 4, 5)
+    End Function
+
+    ''' <summary>The year in which the tax year of a payment date starts.</summary>
+    Private Shared Function TaxYr(ByVal PmtDate As String) As Integer
+        Dim D As Date
+        Return If(ToDate(PmtDate, D), GlobalProcs.GetTaxYrStartDate(D).Year, 0)
     End Function
 
     Private ReadOnly Property TaxYearEnd As Integer
@@ -125,7 +145,7 @@ Public Class cFPSImport
                 New XElement(N + "AORef", E.AORef)),
             New XElement(N + "RelatedTaxYear", RTIDoc.YearSpan(TaxYearEnd)))
         For Each R As FPSRow In Rows.Where(Function(X) X.prID = prID)
-            FPS.Add(EmployeeEl(N, R.Emp, R.Payt))
+            FPS.Add(EmployeeEl(N, R))
         Next
         Return RTIDoc.Build("HMRC-PAYE-RTI-FPS", E, Test, PRODNM, PRODVER,
                             New XElement(N + "IRenvelope", RTIDoc.IRheader(N, E, TaxYearEnd), FPS))
@@ -151,7 +171,8 @@ Public Class cFPSImport
         Return D
     End Function
 
-    Private Shared Function EmployeeEl(ByVal N As XNamespace, ByVal Em As Employee, ByVal P As Employment) As XElement
+    Private Shared Function EmployeeEl(ByVal N As XNamespace, ByVal R As FPSRow) As XElement
+        Dim Em As Employee = R.Emp, P As Employment = R.Payt
         Dim Emt As New XElement(N + "Employment")
         If YesNo(Em.IsDirector) AndAlso Em.DirectorsNIC <> "" Then Emt.Add(New XElement(N + "DirectorsNIC", Em.DirectorsNIC))
         If Not YesNo(Em.NoStarter) AndAlso Em.StartDate <> "" Then
@@ -162,11 +183,12 @@ Public Class cFPSImport
         If P.PayId <> "" Then Emt.Add(New XElement(N + "PayId", P.PayId))
         If Em.LeavingDate <> "" Then Emt.Add(New XElement(N + "LeavingDate", XDate(Em.LeavingDate)))
         Dim FTD As New XElement(N + "FiguresToDate",
-            New XElement(N + "TaxablePay", RTIDoc.Amt(P.FTD_TaxablePay)),
-            New XElement(N + "TotalTax", RTIDoc.Amt(P.FTD_TotalTax)))
-        If Val(P.FTD_StudentLoansTD) <> 0 Then FTD.Add(New XElement(N + "StudentLoansTD", CInt(Val(P.FTD_StudentLoansTD))))
-        If Val(P.FTD_BenefitsTaxedViaPayrollYTD) <> 0 Then FTD.Add(New XElement(N + "BenefitsTaxedViaPayrollYTD", RTIDoc.Amt(P.FTD_BenefitsTaxedViaPayrollYTD)))
-        If Val(P.FTD_EmpeeContribnsPaidYTD) <> 0 Then FTD.Add(New XElement(N + "EmpeePenContribnsPaidYTD", RTIDoc.Amt(P.FTD_EmpeeContribnsPaidYTD)))
+            New XElement(N + "TaxablePay", RTIDoc.Amt(R.YTD(Function(X) X.TaxablePay))),
+            New XElement(N + "TotalTax", RTIDoc.Amt(R.YTD(Function(X) X.TaxDeductedOrRefunded))))
+        Dim SL As Decimal = R.YTD(Function(X) X.StudentLoanRecovered), BIK As Decimal = R.YTD(Function(X) X.BenefitsTaxedViaPayroll), Pen As Decimal = R.YTD(Function(X) X.EmpeeContribnsPaid)
+        If SL <> 0 Then FTD.Add(New XElement(N + "StudentLoansTD", CInt(SL)))
+        If BIK <> 0 Then FTD.Add(New XElement(N + "BenefitsTaxedViaPayrollYTD", RTIDoc.Amt(BIK)))
+        If Pen <> 0 Then FTD.Add(New XElement(N + "EmpeePenContribnsPaidYTD", RTIDoc.Amt(Pen)))
         Emt.Add(FTD)
         Dim Code As String = UCase(Trim(P.TaxCode))
         Dim TC As New XElement(N + "TaxCode")
@@ -194,14 +216,14 @@ Public Class cFPSImport
                 El.Add(New XElement(N + "NIlettersAndValues",
                     New XElement(N + "NIletter", V.Letter),
                     New XElement(N + "GrossEarningsForNICsInPd", RTIDoc.Amt(V.GrossForNI)),
-                    New XElement(N + "GrossEarningsForNICsYTD", RTIDoc.Amt(V.GrossForNIYTD)),
-                    New XElement(N + "AtLELYTD", RTIDoc.Amt(V.LEL)),
-                    New XElement(N + "LELtoPTYTD", RTIDoc.Amt(V.LELtoPT)),
-                    New XElement(N + "PTtoUELYTD", RTIDoc.Amt(V.UAP + V.UEL)),
+                    New XElement(N + "GrossEarningsForNICsYTD", RTIDoc.Amt(R.NIYTD(V.Letter, Function(X) X.GrossForNI))),
+                    New XElement(N + "AtLELYTD", RTIDoc.Amt(R.NIYTD(V.Letter, Function(X) X.LEL))),
+                    New XElement(N + "LELtoPTYTD", RTIDoc.Amt(R.NIYTD(V.Letter, Function(X) X.LELtoPT))),
+                    New XElement(N + "PTtoUELYTD", RTIDoc.Amt(R.NIYTD(V.Letter, Function(X) X.UAP + X.UEL))),
                     New XElement(N + "TotalEmpNICInPd", RTIDoc.Amt(V.EmrConts + V.EmeConts)),
-                    New XElement(N + "TotalEmpNICYTD", RTIDoc.Amt(V.EmrContsYTD + V.EmeContsYTD)),
+                    New XElement(N + "TotalEmpNICYTD", RTIDoc.Amt(R.NIYTD(V.Letter, Function(X) X.EmrConts + X.EmeConts))),
                     New XElement(N + "EmpeeContribnsInPd", RTIDoc.Amt(V.EmeConts)),
-                    New XElement(N + "EmpeeContribnsYTD", RTIDoc.Amt(V.EmeContsYTD))))
+                    New XElement(N + "EmpeeContribnsYTD", RTIDoc.Amt(R.NIYTD(V.Letter, Function(X) X.EmeConts)))))
             Next
         End If
         Return El

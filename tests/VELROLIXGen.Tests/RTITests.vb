@@ -102,15 +102,16 @@ Public Class RTITests
             Assert.Equal("HMRC-PAYE-RTI-FPS", Doc.Descendants(RTIDoc.GovTalk + "Class").Single.Value)
             Assert.Equal("24-25", Doc.Descendants.Single(Function(X) X.Name.LocalName = "RelatedTaxYear").Value)
             Assert.Equal("AB456", Doc.Descendants.Single(Function(X) X.Name.LocalName = "PayeRef").Value)
-            Assert.Equal("4000.00", Pick(Doc, "Smith", "Employment/FiguresToDate/TaxablePay"))
-            Assert.Equal("600.00", Pick(Doc, "Smith", "Employment/FiguresToDate/TotalTax"))
+            ' The figures to date are what the payments on record add up to, this one included.
+            Assert.Equal("2000.00", Pick(Doc, "Smith", "Employment/FiguresToDate/TaxablePay"))
+            Assert.Equal("300.00", Pick(Doc, "Smith", "Employment/FiguresToDate/TotalTax"))
             Assert.Equal("2000.00", Pick(Doc, "Smith", "Employment/Payment/TaxablePay"))
             Assert.Equal("300.00", Pick(Doc, "Smith", "Employment/Payment/TaxDeductedOrRefunded"))
             Assert.Equal("2024-05-31", Pick(Doc, "Smith", "Employment/Payment/PmtDate"))
-            Assert.Equal("3000.00", Pick(Doc, "Jones", "Employment/FiguresToDate/TaxablePay"))
-            Assert.Equal("200.00", Pick(Doc, "Jones", "Employment/FiguresToDate/TotalTax"))
+            Assert.Equal("1500.00", Pick(Doc, "Jones", "Employment/FiguresToDate/TaxablePay"))
+            Assert.Equal("100.00", Pick(Doc, "Jones", "Employment/FiguresToDate/TotalTax"))
             Assert.Equal("CD654321A", Pick(Doc, "Jones", "EmployeeDetails/NINO"))
-            Assert.Equal("3000.00", Pick(Doc, "Jones", "NIlettersAndValues/GrossEarningsForNICsYTD"))
+            Assert.Equal("1500.00", Pick(Doc, "Jones", "NIlettersAndValues/GrossEarningsForNICsYTD"))
             Assert.Equal(RTIDoc.IRmark(Doc), Doc.Descendants.Single(Function(X) X.Name.LocalName = "IRmark").Value)
         End Using
     End Sub
