@@ -36,14 +36,29 @@ Public Class cEYUImport
         Next
     End Sub
 
+    ''' <summary>Each heading's element in an EYU document as EYU.BuildEYU writes it, in the order of Captions.</summary>
+    Private Shared ReadOnly Elements() As String = {"PayeRef", "NINO", "Ttl", "Fore", "Sur", "BirthDate", "Gender", "PayId",
+        "TaxablePay", "TotalTax", "StudentLoanRecovered", "NIletter", "GrossEarningsForNICsYTD", "TotalEmpNICYTD", "EmpeeContribnsYTD"}
+
     ''' <summary>
-    ''' Reads sheet Sheet of File (IsXML: not a spreadsheet, which this importer does not read).
-    ''' True when every row passed its checks; the rows are then in Rows, else the messages in Excs.
+    ''' Reads the EYU rows of File: sheet Sheet of a workbook or, with IsXML, an EYU document as the
+    ''' program's EYU submission writes it (the third argument is not read). True when every row passed
+    ''' its checks; the rows are then in Rows, else the messages in Excs, which ShowExcs shows.
     ''' </summary>
-    Public Function ProcessSheet2013(ByVal File As String, ByVal IsXML As Boolean, ByVal ShowExcs As Boolean) As Boolean
+    Public Function ProcessSheet2013(ByVal File As String, ByVal IsXML As Boolean, ByVal Unused As Boolean) As Boolean
         Rows.Clear() : Excs.Clear()
-        If IsXML Then Return False
         If PB IsNot Nothing Then InitPB(True)
+        If IsXML Then ReadXML(File) Else ReadSheet(File)
+        If Excs.Count > 0 Then ShowExcs()
+        Return Excs.Count = 0 AndAlso Rows.Count > 0
+    End Function
+
+    ''' <summary>The rows that failed and why, in a message; the program's importer lists them in its exceptions form.</summary>
+    Protected Overridable Sub ShowExcs()
+        SubForm.Say(String.Join(vbCrLf, Excs.Select(Function(E) "Row " & E.R & ": " & E.Msg)), "Earlier Year Update")
+    End Sub
+
+    Private Sub ReadSheet(ByVal File As String)
         LoadFormats()
         Dim XA As New Microsoft.Office.Interop.Excel.Application
         Try
@@ -59,19 +74,30 @@ Public Class cEYUImport
             Next
             ColMatching.FormatDateSSCol(WS, ColMatching.GetDateCols(DCols, SCols))
             For R As Integer = 2 To NR
-                Dim Row As EYURow = ReadRow(WS, R)
-                If Row IsNot Nothing Then Rows.Add(Row)
-                If PB IsNot Nothing Then IncPB()
+                Dim RowNo As Integer = R
+                ReadRow(Function(Name) Cell(WS, RowNo, Name), R)
             Next
             WB.Close(False)
         Finally
             XA.Quit()
         End Try
-        If ShowExcs AndAlso Excs.Count > 0 Then
-            SubForm.Say(String.Join(vbCrLf, Excs.Select(Function(E) "Row " & E.R & ": " & E.Msg)), "Earlier Year Update")
-        End If
-        Return Excs.Count = 0 AndAlso Rows.Count > 0
-    End Function
+    End Sub
+
+    ''' <summary>
+    ''' One row an Employee of the EarlierYearUpdate, counted from 1; its PAYE Ref the document's
+    ''' office number and reference.
+    ''' </summary>
+    Private Sub ReadXML(ByVal File As String)
+        Dim Doc As XDocument = XDocument.Load(File)
+        Dim Value = Function(X As XContainer, Name As String) If(X.Descendants.FirstOrDefault(Function(E) E.Name.LocalName = Name)?.Value, "")
+        Dim Ref As String = Value(Doc, "OfficeNo") & "/" & Value(Doc, "PayeRef")
+        Dim Emps As List(Of XElement) = Doc.Descendants.Where(Function(E) E.Name.LocalName = "Employee" AndAlso E.Parent.Name.LocalName = "EarlierYearUpdate").ToList
+        If PB IsNot Nothing Then IncPBMax(Emps.Count)
+        For R As Integer = 1 To Emps.Count
+            Dim Emp As XElement = Emps(R - 1)
+            ReadRow(Function(Name) If(Name = "PAYE Ref", Ref, Value(Emp, Elements(Array.IndexOf(Captions, Name)))), R)
+        Next
+    End Sub
 
     Private Function Cell(ByVal WS As Microsoft.Office.Interop.Excel.Worksheet, ByVal R As Integer, ByVal Name As String) As String
         Dim F As ColMatching.Frmts = DCols(Keys(UCase(Name)))
@@ -79,14 +105,18 @@ Public Class cEYUImport
         Return Trim(WS.Cells(R, SCols(F.SrcCol).ColId).Text)
     End Function
 
-    ''' <summary>Nothing for an empty row; a row without a NINO needs the name and birth date.</summary>
-    Private Function ReadRow(ByVal WS As Microsoft.Office.Interop.Excel.Worksheet, ByVal R As Integer) As EYURow
-        Dim Row As New EYURow With {.PAYERef = Cell(WS, R, "PAYE Ref"), .NINO = UCase(Cell(WS, R, "NINO")), .Ttl = Cell(WS, R, "Title"),
-            .Fore = Cell(WS, R, "Forename"), .Sur = Cell(WS, R, "Surname"), .BirthDate = Cell(WS, R, "Birthdate"), .Gender = Cell(WS, R, "Gender"),
-            .PayId = Cell(WS, R, "PayID"), .NILetter = UCase(Cell(WS, R, "NI Letter"))}
-        If Row.NINO & Row.Sur & Row.Fore = "" Then Return Nothing
+    ''' <summary>
+    ''' Row R, its value under each heading as Cell gives it: kept in Rows, its faults in Excs; an
+    ''' empty row is passed over. A row without a NINO needs the name and birth date.
+    ''' </summary>
+    Private Sub ReadRow(ByVal Cell As Func(Of String, String), ByVal R As Integer)
+        If PB IsNot Nothing Then IncPB()
+        Dim Row As New EYURow With {.PAYERef = Cell("PAYE Ref"), .NINO = UCase(Cell("NINO")), .Ttl = Cell("Title"),
+            .Fore = Cell("Forename"), .Sur = Cell("Surname"), .BirthDate = Cell("Birthdate"), .Gender = Cell("Gender"),
+            .PayId = Cell("PayID"), .NILetter = UCase(Cell("NI Letter"))}
+        If Row.NINO & Row.Sur & Row.Fore = "" Then Return
         For Each F In {("Taxable Pay", 0), ("Tax", 1), ("Student Loan", 2), ("Gross for NIC", 3), ("Total NIC", 4), ("Employee NIC", 5)}
-            Dim V As String = Cell(WS, R, F.Item1).Replace(",", "").Replace("£", "")
+            Dim V As String = Cell(F.Item1).Replace(",", "").Replace("£", "")
             If V <> "" AndAlso Not IsNumeric(V) Then Excs.Add(New Exceptions With {.R = CStr(R), .Msg = "Invalid [" & F.Item1 & "] value."}) : Continue For
             Dim D As Decimal = Val(V)
             Select Case F.Item2
@@ -100,8 +130,8 @@ Public Class cEYUImport
         Next
         If Row.Sur = "" Then Excs.Add(New Exceptions With {.R = CStr(R), .Msg = "The [Surname] is required."})
         If Row.NINO = "" AndAlso Not IsDate(Row.BirthDate) Then Excs.Add(New Exceptions With {.R = CStr(R), .Msg = "Without a [NINO] the [Birthdate] is required."})
-        Return Row
-    End Function
+        Rows.Add(Row)
+    End Sub
 
     ''' <summary>The pairings made in the heading dialog: each item's Tag is its field, its sub-item's Tag the heading.</summary>
     Public Overrides Sub GetResData(ByRef lv As ListView)

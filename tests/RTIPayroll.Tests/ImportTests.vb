@@ -1,21 +1,4 @@
-Imports Excel = Microsoft.Office.Interop.Excel
-
 Public Class ImportTests
-    ''' <summary>Writes a spreadsheet with a header row and the given rows, as a user fills the template.</summary>
-    Private Function Sheet(F As String, ParamArray Rows()() As Object) As String
-        Dim EA As New Excel.Application
-        Dim WB As Excel.Workbook = EA.Workbooks.Add()
-        Dim WS As Excel.Worksheet = WB.Worksheets(1)
-        For R As Integer = 0 To Rows.Length - 1
-            For C As Integer = 0 To Rows(R).Length - 1
-                WS.Cells(R + 1, C + 1).Value = Rows(R)(C)
-            Next
-        Next
-        WB.SaveAs(F)
-        WB.Close(False)
-        Return F
-    End Function
-
     <Fact>
     Public Sub AnEmployeeImportReportsTheFaultyRowAndSavesTheValidOne()
         Assert.True(Start())

@@ -73,6 +73,21 @@ Friend Module Program
         End Try
     End Sub
 
+    ''' <summary>Writes a spreadsheet with a header row and the given rows, as a user fills the template.</summary>
+    Public Function Sheet(F As String, ParamArray Rows()() As Object) As String
+        Dim EA As New Microsoft.Office.Interop.Excel.Application
+        Dim WB As Microsoft.Office.Interop.Excel.Workbook = EA.Workbooks.Add()
+        Dim WS As Microsoft.Office.Interop.Excel.Worksheet = WB.Worksheets(1)
+        For R As Integer = 0 To Rows.Length - 1
+            For C As Integer = 0 To Rows(R).Length - 1
+                WS.Cells(R + 1, C + 1).Value = Rows(R)(C)
+            Next
+        Next
+        WB.SaveAs(F)
+        WB.Close(False)
+        Return F
+    End Function
+
     ''' <summary>
     ''' Starts the stand-in stubs/Name on a free port of this machine at the address Prefix gives
     ''' ({0} is the port), with Args after it, and points the settings file's servers at it: each
