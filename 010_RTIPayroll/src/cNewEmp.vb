@@ -373,7 +373,7 @@ Public Class cNewEmp
             Return False
         End If
         ' Commas are removed before the number check, so "1,250.00" is checked as "1250.00".
-        If WizardValidation.ValidNumber(Replace(m_regPayAmount, ",", ""), 9, 2, True) = False Then
+        If WizardValidation.ValidNumber(Replace(m_regPayAmount, ",", ""), 9, 2, False, True) = False Then
             MsgBox("Please enter a valid [Regular Pay Amount]", MsgBoxStyle.Exclamation, "   Invalid Value")
             Return False
         End If
