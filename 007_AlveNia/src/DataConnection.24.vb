@@ -334,9 +334,9 @@ Partial Public Class DataConnection
                         Cdm = New OleDbCommand(SQLB.BuildStatements, Cn)
                         SQLB.SetParameters(Cdm)
                         Cdm.ExecuteNonQuery()
-                        ' The ID is written back after both inserts and updates, so saving again
-                        ' updates these rows instead of adding them a second time.
-                        R.Schedule(I).ID = CInt(Me(Cn))
+                        ' A new row's ID is written back, so saving again updates it instead of
+                        ' adding it a second time.
+                        If SQLB.IsInsert Then R.Schedule(I).ID = CInt(Me(Cn))
                     End If
                 Next
             End If

@@ -275,7 +275,7 @@ Partial Public Class DataConnection
                             Dim C As New OleDbCommand(SB.BuildStatements, Connection1)
                             SB.SetParameters(C)
                             C.ExecuteNonQuery()
-                            R.Schedule(Ctr).ID = CInt(Me(Connection1))
+                            If Inst2 Then R.Schedule(Ctr).ID = CInt(Me(Connection1))
 
                         End If
                     Next

@@ -102,7 +102,7 @@ Partial Public Class DataConnection
                             Dim CMis As New OleDbCommand(SchedSQL.BuildStatements(), Con)
                             SchedSQL.SetParameters(CMis)
                             CMis.ExecuteNonQuery()
-                            R.Schedule(i).ID = CInt(Me(Con))
+                            If SchedIns Then R.Schedule(i).ID = CInt(Me(Con))
                         End If
                     Next
                     ' Working days are not tracked by ID. All rows for this record are removed,
@@ -363,7 +363,7 @@ Partial Public Class DataConnection
                             Dim CMis As New OleDbCommand(SchedSQL.BuildStatements(), Con)
                             SchedSQL.SetParameters(CMis)
                             CMis.ExecuteNonQuery()
-                            R.Schedule(i).ID = CInt(Me(Con))
+                            If SchedIns Then R.Schedule(i).ID = CInt(Me(Con))
                         End If
                     Next
                     ' All working days for the record are removed, then every entry not flagged

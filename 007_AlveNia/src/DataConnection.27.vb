@@ -279,7 +279,7 @@ Partial Public Class DataConnection
                             Dim cmd As New System.Data.OleDb.OleDbCommand(S.BuildStatements, Connection1)
                             S.SetParameters(cmd)
                             cmd.ExecuteNonQuery()
-                            R.Schedule(i).ID = CInt(Me(Connection1))
+                            If IsNewSched Then R.Schedule(i).ID = CInt(Me(Connection1))
                         End If
                     Next
 

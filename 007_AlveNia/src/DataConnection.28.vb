@@ -111,10 +111,10 @@ Partial Public Class DataConnection
                 Dim comm As New OleDbCommand(.BuildStatements, conn)
                 .SetParameters(comm)
                 comm.ExecuteNonQuery()
-                ' The row's ID is written back into the caller's array after each statement, so
+                ' A new row's ID is written back into the caller's array after its insert, so
                 ' later saves of the same array update these rows instead of inserting them
                 ' again.
-                S(i).ID = CInt(Me(conn))
+                If .IsInsert Then S(i).ID = CInt(Me(conn))
               End If
             End With
           Next
