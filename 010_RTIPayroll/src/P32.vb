@@ -483,6 +483,7 @@ Public Class P32
         'Undo changes (rereads the original data back into the "P32Objs" array and updates the screen)
 
         LoadData(CDecI(MonthNo.Text), CDateS(TYStartDate.Text))
+        UpdateItem(P32Objs(SelectedMonthNo))
     End Sub
 
     ''' <summary>
