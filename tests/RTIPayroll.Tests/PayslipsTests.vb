@@ -24,10 +24,7 @@ Public Class PayslipsTests
                                For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
                                    Dim Dlg = TryCast(F, FensaVio.frmPrtDlg)
                                    If Dlg IsNot Nothing Then
-                                       DirectCast(Dlg.Controls.Find("optPDF", True)(0), RadioButton).Checked = True
-                                       DirectCast(Dlg.Controls.Find("chkViewPDF", True)(0), CheckBox).Checked = False
-                                       DirectCast(Dlg.Controls.Find("OKBtn", True)(0), Button).PerformClick()
-                                       Dlg.PrintersSettings.PDFFolder = Folder
+                                       PrintToPDF(Dlg, Folder)
                                    ElseIf F.Modal Then
                                        F.Close()
                                    End If

@@ -73,6 +73,14 @@ Friend Module Program
         End Try
     End Sub
 
+    ''' <summary>Answers the print dialog: to PDF, into Folder, not opened for viewing.</summary>
+    Public Sub PrintToPDF(Dlg As FensaVio.frmPrtDlg, Folder As String)
+        DirectCast(Dlg.Controls.Find("optPDF", True)(0), RadioButton).Checked = True
+        DirectCast(Dlg.Controls.Find("chkViewPDF", True)(0), CheckBox).Checked = False
+        DirectCast(Dlg.Controls.Find("OKBtn", True)(0), Button).PerformClick()
+        Dlg.PrintersSettings.PDFFolder = Folder
+    End Sub
+
     ''' <summary>
     ''' Starts the stand-in stubs/Name on a free port of this machine at the address Prefix gives
     ''' ({0} is the port), with Args after it, and points the settings file's servers at it: each
