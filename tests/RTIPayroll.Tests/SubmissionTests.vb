@@ -30,33 +30,36 @@ Public Class SubmissionTests
         Return Screen
     End Function
 
-    Friend Shared Function Submit(Click As Func(Of RTIPayroll.PRMenu, Button)) As VELROLIXGen.SubForm
-        Assert.True(Start())
-        Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
-        ' This tax year's, with the sender's details, submissions allowed.
+    ''' <summary>
+    ''' A payroll made for submissions through the payroll screen (this tax year's, with the sender's
+    ''' details, submissions allowed), shown again as typed; returns its ID.
+    ''' </summary>
+    Friend Shared Function SubmittingPayroll(Name As String) As Long
         Dim YearStart As Date = SolveTo.GlobalProcs.GetTaxYrStartDate(Today)
-        Dim PR As HSDPayrollUser.Payrolls = AddPayroll("Payroll name", "RTI", "Tax year end", Format(YearStart.AddYears(1).AddDays(-1), "yyyy-MM-dd"), "Tax office number", "123",
+        Dim PR As HSDPayrollUser.Payrolls = AddPayroll("Payroll name", Name, "Tax year end", Format(YearStart.AddYears(1).AddDays(-1), "yyyy-MM-dd"), "Tax office number", "123",
             "Tax office reference", "AB456", "Accounts office reference", "123PA00045678", "Sender ID", "SENDER1", "Sender password", "pw", "Do not submit to HMRC", "False")
         Assert.Contains(PR.Controls.OfType(Of TableLayoutPanel).Single.Controls.OfType(Of TextBox), Function(T) T.Text = "SENDER1")
-        Dim Emp As New SolveTo.Employee With {.Fore1 = "Ann", .Sur = "Smith", .NINO = "AB123456C", .TaxCode = "1257L", .PayFreq = "M1",
-                                              .BirthDate = "1980-01-02", .Gender = "F", .Line1 = "1 High St", .UKPostcode = "AB1 2CD"}
-        DC.SaveEmployee(Emp, PR.Last_prID)
-        Dim Pay As New SolveTo.Employment With {.PmtDate = Format(YearStart.AddMonths(1).AddDays(24), "dd/MM/yyyy"),
-            .PayFreq = "M1", .MonthNo = "2", .TaxCode = "1257L", .GrossPay = "2000", .TaxablePay = "2000", .TaxDeductedOrRefunded = "300",
-            .PayAfterStatDedns = "1700", .FTD_TaxablePay = "4000", .FTD_TotalTax = "600"}
-        DC.SaveEmployment(Pay, PR.Last_prID, Emp.ID)
+        Return PR.Last_prID
+    End Function
 
+    ''' <summary>
+    ''' Sends from PRMenu, for payroll PRID, the submission screen that Click opens, to the gateway
+    ''' stand-in (which keeps what it accepts in Kept, where given): Ready runs on the screen, then its
+    ''' Submit is pressed. Returns the screen.
+    ''' </summary>
+    Friend Shared Function Send(PRID As Long, Click As Action(Of RTIPayroll.PRMenu), Optional Kept As String = "", Optional Ready As Action(Of Form) = Nothing) As VELROLIXGen.SubForm
         Dim URL As String = ""
-        Dim Server As Process = StandIn("HMRCGateway", "http://localhost:{0}/submission/", "", URL, "Test=", "Main=")
+        Dim Server As Process = StandIn("HMRCGateway", "http://localhost:{0}/submission/", If(Kept = "", "", """" & Kept & """"), URL, "Test=", "Main=")
         Try
             Dim M As RTIPayroll.PRMenu = RTIPayroll.My.MyProject.Forms.PRMenu
             M.Show()
-            RTIPayroll.LiteFunctions.SetLstOnID(M.lstPayroll, PR.Last_prID)
+            RTIPayroll.LiteFunctions.SetLstOnID(M.lstPayroll, PRID)
             Dim Screen As VELROLIXGen.SubForm = Nothing
-            Driving(Sub() Click(M).PerformClick(),
+            Driving(Sub() Click(M),
                     Sub(F As Form)
                         If TypeOf F Is VELROLIXGen.SubForm AndAlso Screen Is Nothing Then
                             Screen = F
+                            If Ready IsNot Nothing Then Ready(F)
                             Dim Btn As Button = F.Controls.OfType(Of Panel).SelectMany(Function(P) P.Controls.OfType(Of Button)).First(Function(B) B.Text = "Submit")
                             F.BeginInvoke(New Action(AddressOf Btn.PerformClick))
                         Else
@@ -68,6 +71,21 @@ Public Class SubmissionTests
         Finally
             Server.Kill()
         End Try
+    End Function
+
+    Friend Shared Function Submit(Click As Func(Of RTIPayroll.PRMenu, Button)) As VELROLIXGen.SubForm
+        Assert.True(Start())
+        Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
+        Dim YearStart As Date = SolveTo.GlobalProcs.GetTaxYrStartDate(Today)
+        Dim PRID As Long = SubmittingPayroll("RTI")
+        Dim Emp As New SolveTo.Employee With {.Fore1 = "Ann", .Sur = "Smith", .NINO = "AB123456C", .TaxCode = "1257L", .PayFreq = "M1",
+                                              .BirthDate = "1980-01-02", .Gender = "F", .Line1 = "1 High St", .UKPostcode = "AB1 2CD"}
+        DC.SaveEmployee(Emp, PRID)
+        Dim Pay As New SolveTo.Employment With {.PmtDate = Format(YearStart.AddMonths(1).AddDays(24), "dd/MM/yyyy"),
+            .PayFreq = "M1", .MonthNo = "2", .TaxCode = "1257L", .GrossPay = "2000", .TaxablePay = "2000", .TaxDeductedOrRefunded = "300",
+            .PayAfterStatDedns = "1700", .FTD_TaxablePay = "4000", .FTD_TotalTax = "600"}
+        DC.SaveEmployment(Pay, PRID, Emp.ID)
+        Return Send(PRID, Sub(M) Click(M).PerformClick())
     End Function
 
     <Fact>
