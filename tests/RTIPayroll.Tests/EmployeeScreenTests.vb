@@ -1,5 +1,3 @@
-Imports UglyToad.PdfPig
-
 ''' <summary>
 ''' The employee screen as PRMenu's View / Edit opens it, on employees that the data layer saved in
 ''' a payroll of this tax year, and the jobs started from it.
@@ -157,12 +155,9 @@ Public Class EmployeeScreenTests
         Edit(Leaver, Sub(F)
                          If TypeOf F Is FensaVio.frmPrtDlg Then PrintToPDF(F, Folder) Else F.Close()
                      End Sub, Function(S) S.PrintP45Btn)
-        Using Doc = PdfDocument.Open(Directory.GetFiles(Folder, "*.pdf").Single)
-            Dim Txt As String = String.Join(" ", Doc.GetPages().Select(Function(Pg) Pg.Text))
-            Assert.Contains(Format(YearStart, "dd MM yyyy"), Txt)
-            Assert.Contains("Total pay to date7,000.00", Txt)
-            Assert.Contains("Total tax to date900.00", Txt)
-        End Using
-        Directory.Delete(Folder, True)
+        Dim Txt As String = PDFText(Folder)
+        Assert.Contains(Format(YearStart, "dd MM yyyy"), Txt)
+        Assert.Contains("Total pay to date7,000.00", Txt)
+        Assert.Contains("Total tax to date900.00", Txt)
     End Sub
 End Class

@@ -3,21 +3,8 @@ Public Class PayrollScreenTests
     <Fact>
     Public Sub AddNewFromPRMenuSavesAPayroll()
         Assert.True(Start())
+        SubmissionTests.AddPayroll("Payroll name", "Added from the menu")
         Dim M As RTIPayroll.PRMenu = RTIPayroll.My.MyProject.Forms.PRMenu
-        M.Show()
-        Driving(Sub() M.AddPRBtn.PerformClick(),
-                Sub(F As Form)
-                    If TypeOf F Is HSDPayrollUser.Payrolls Then
-                        Dim P As HSDPayrollUser.Payrolls = F
-                        If P.Last_prID <= 0 Then
-                            P.Controls.OfType(Of TableLayoutPanel).Single.Controls.OfType(Of TextBox).First.Text = "Added from the menu"
-                            P.SavePayroll()
-                        End If
-                        P.Close()
-                    Else
-                        F.Close()
-                    End If
-                End Sub)
         Assert.Contains("Added from the menu", M.lstPayroll.Items.Cast(Of Object).Select(Function(X) X.ToString))
         M.Close()
     End Sub

@@ -1,5 +1,3 @@
-Imports UglyToad.PdfPig
-
 Public Class PayslipsTests
 
     ''' <summary>
@@ -43,12 +41,9 @@ Public Class PayslipsTests
             S.Close()
         End Using
 
-        Using Doc = PdfDocument.Open(Directory.GetFiles(Folder, "*.pdf").Single)
-            Dim Txt As String = String.Join(" ", Doc.GetPages().Select(Function(Pg) Pg.Text))
-            Assert.Contains("Anne", Txt)
-            Assert.Contains("Smith", Txt)
-            Assert.Contains("1,653.80", Txt)
-        End Using
-        Directory.Delete(Folder, True)
+        Dim Txt As String = PDFText(Folder)
+        Assert.Contains("Anne", Txt)
+        Assert.Contains("Smith", Txt)
+        Assert.Contains("1,653.80", Txt)
     End Sub
 End Class

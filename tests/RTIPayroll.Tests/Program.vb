@@ -96,6 +96,14 @@ Friend Module Program
         Dlg.PrintersSettings.PDFFolder = Folder
     End Sub
 
+    ''' <summary>The text of the one PDF in Folder, which is then removed.</summary>
+    Public Function PDFText(Folder As String) As String
+        Using Doc = UglyToad.PdfPig.PdfDocument.Open(Directory.GetFiles(Folder, "*.pdf").Single)
+            PDFText = String.Join(" ", Doc.GetPages().Select(Function(Pg) Pg.Text))
+        End Using
+        Directory.Delete(Folder, True)
+    End Function
+
     ''' <summary>
     ''' Starts the stand-in stubs/Name on a free port of this machine at the address Prefix gives
     ''' ({0} is the port), with Args after it, and points the settings file's servers at it: each
