@@ -118,7 +118,7 @@ CREATE TABLE [PayrolledCars] (
   [prcID] INTEGER PRIMARY KEY AUTOINCREMENT, [Amendment] BIT, [AvailFrom] DATETIME, [AvailTo] DATETIME,
   [CashEquiv] CURRENCY, [CO2] TEXT COLLATE NOCASE, [EmpID] LONG, [FPSComplete] BIT, [FPSSubID] LONG,
   [FreeFuelCashEquiv] CURRENCY, [FreeFuelProvided] DATETIME, [FreeFuelWithdrawn] DATETIME,
-  [Fuel] TEXT COLLATE NOCASE, [ID] LONG, [Make] TEXT COLLATE NOCASE, [Price] CURRENCY);
+  [Fuel] TEXT COLLATE NOCASE, [ID] TEXT COLLATE NOCASE, [Make] TEXT COLLATE NOCASE, [Price] CURRENCY);
 CREATE TABLE [Payrolls] (
   [PayrollID] INTEGER PRIMARY KEY AUTOINCREMENT, [ALConCompLevyAll] CURRENCY, [ALNotReq] BIT, [Ceased] BIT,
   [ContactFore1] TEXT COLLATE NOCASE, [ContactFore2] TEXT COLLATE NOCASE, [ContactSur] TEXT COLLATE NOCASE,
@@ -246,7 +246,7 @@ CREATE TABLE [ArcPayments] (
 CREATE TABLE [ArcPayrolledCars] (
   [ArcID] LONG, [Amendment] BIT, [AvailFrom] DATETIME, [AvailTo] DATETIME, [CashEquiv] CURRENCY,
   [CO2] TEXT COLLATE NOCASE, [empID] LONG, [FPSComplete] BIT, [FPSSubID] LONG, [FreeFuelCashEquiv] CURRENCY,
-  [FreeFuelProvided] DATETIME, [FreeFuelWithdrawn] DATETIME, [Fuel] TEXT COLLATE NOCASE, [ID] LONG,
+  [FreeFuelProvided] DATETIME, [FreeFuelWithdrawn] DATETIME, [Fuel] TEXT COLLATE NOCASE, [ID] TEXT COLLATE NOCASE,
   [Make] TEXT COLLATE NOCASE, [prcID] LONG, [Price] CURRENCY);
 CREATE TABLE [ArcPrevFigures] (
   [ArcID] LONG, [empID] LONG, [pfID] LONG, [PFTDBenTaxedViaPR] CURRENCY, [PFTDEmpeePenContsNUPNA] CURRENCY,
