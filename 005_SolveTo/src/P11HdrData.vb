@@ -39,7 +39,19 @@ Public Class P11HdrData
     Public STARTDATE As String = ""
     Public LEAVEDATE As String = ""
     Public TAXCD As String = ""
-    Public W1M1 As String = ""
+    Private m_W1M1 As String = ""
+    ''' <summary>
+    ''' The week 1 / month 1 mark beside the tax code: set from the employee's non-cumulative flag
+    ''' ("True", "1", "X" ...), it reads "X" for such a code and "" otherwise.
+    ''' </summary>
+    Public Property W1M1 As String
+        Get
+            Return m_W1M1
+        End Get
+        Set(value As String)
+            m_W1M1 = IIf(SToB(value), "X", "")
+        End Set
+    End Property
     Public AOREF As String = ""
     Public OFFNO As String = ""
     Public OFFREF As String = ""
