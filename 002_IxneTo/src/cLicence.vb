@@ -297,8 +297,14 @@ Public Class cLicence
         Dim P As String = AppPath
         If Right(P, 1) <> "\" Then P &= "\"
         If Not My.Computer.FileSystem.FileExists(P & "tmp.ser") Then Return False
-        Dim Req As XmlDocument = GetXMLObj(P & "tmp.ser")
-        Dim Doc As XmlDocument = GetXMLObj(File)
+        Dim Req As XmlDocument, Doc As XmlDocument
+        Try
+            Req = GetXMLObj(P & "tmp.ser")
+            Doc = GetXMLObj(File)
+        Catch ex As Exception
+            ' A file that isn't a licence (plain text, or not written by the vendor) can't be read.
+            Return False
+        End Try
         SN = GetVal(Doc, "SerialNo", "", False)
         If SN = "" OrElse SN <> GetVal(Req, "SerialNo", "", False) Then Return False
         CD = GetVal(Doc, "License", "", False)
