@@ -121,7 +121,7 @@ Public Class EmployeeScreenTests
                           C.Make.Text = "Ford Focus"
                           C.CO2.Text = "120"
                           C.cboFuel.SelectedIndex = 0
-                          C.ID.Text = "42"
+                          C.ID.Text = "CAR1"
                           C.Price.Text = "20000.00"
                           C.AvailFrom.Text = Format(YearStart, "dd/MM/yyyy")
                           C.CashEquiv.Text = "3456.78"
@@ -135,7 +135,7 @@ Public Class EmployeeScreenTests
                       F.BeginInvoke(New Action(AddressOf F.Close))
                   End Sub, Function(S) S.CarDetsBtn)
         Dim Car As ListViewItem = Assert.Single(Listed)
-        Assert.Equal("42", Car.SubItems(1).Text)
+        Assert.Equal("CAR1", Car.SubItems(1).Text)
         Dim Saved As SolveTo.PayrolledCar = DC.GetPayrolledCar(PrID, Emp.ID, CLng(Car.Tag))
         Assert.Equal("Ford Focus", Saved.Make)
         Assert.Equal(3456.78D, CDec(Saved.CashEquiv))
