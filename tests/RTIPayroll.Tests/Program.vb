@@ -96,6 +96,12 @@ Friend Module Program
         Dlg.PrintersSettings.PDFFolder = Folder
     End Sub
 
+    ''' <summary>Posts a click on the button captioned Caption in F's button panel, so the click's dialogs don't hold up the caller.</summary>
+    Public Sub PostClick(F As Form, Caption As String)
+        Dim Btn As Button = F.Controls.OfType(Of Panel).SelectMany(Function(P) P.Controls.OfType(Of Button)).First(Function(B) B.Text = Caption)
+        F.BeginInvoke(New Action(AddressOf Btn.PerformClick))
+    End Sub
+
     ''' <summary>The text of the one PDF in Folder, which is then removed.</summary>
     Public Function PDFText(Folder As String) As String
         Using Doc = UglyToad.PdfPig.PdfDocument.Open(Directory.GetFiles(Folder, "*.pdf").Single)

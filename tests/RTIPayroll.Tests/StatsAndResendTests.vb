@@ -40,8 +40,7 @@ Public Class StatsAndResendTests
                             ElseIf Not Resent Then
                                 Resent = True
                                 F.Controls.OfType(Of ListView).Single.Items.Cast(Of ListViewItem).First(Function(I) CStr(I.Tag).Replace("\", "/") = Sent).Selected = True
-                                Dim Btn As Button = F.Controls.OfType(Of Panel).SelectMany(Function(P) P.Controls.OfType(Of Button)).First(Function(B) B.Text = "Resend")
-                                F.BeginInvoke(New Action(AddressOf Btn.PerformClick))
+                                PostClick(F, "Resend")
                             End If
                         Else
                             Shown = CStr(F.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F))

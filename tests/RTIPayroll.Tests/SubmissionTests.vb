@@ -21,8 +21,7 @@ Public Class SubmissionTests
                             Dim C As Control = Boxes.Cast(Of Control).First(Function(X) X.Text = Typed(I))
                             If TypeOf C Is CheckBox Then CType(C, CheckBox).Checked = CBool(Typed(I + 1)) Else Boxes(Boxes.IndexOf(C) + 1).Text = Typed(I + 1)
                         Next
-                        Dim Save As Button = F.Controls.OfType(Of Panel).SelectMany(Function(P) P.Controls.OfType(Of Button)).First(Function(B) B.Text = "Save")
-                        F.BeginInvoke(New Action(AddressOf Save.PerformClick))
+                        PostClick(F, "Save")
                     Else
                         F.Close()
                     End If
@@ -60,8 +59,7 @@ Public Class SubmissionTests
                         If TypeOf F Is VELROLIXGen.SubForm AndAlso Screen Is Nothing Then
                             Screen = F
                             If Ready IsNot Nothing Then Ready(F)
-                            Dim Btn As Button = F.Controls.OfType(Of Panel).SelectMany(Function(P) P.Controls.OfType(Of Button)).First(Function(B) B.Text = "Submit")
-                            F.BeginInvoke(New Action(AddressOf Btn.PerformClick))
+                            PostClick(F, "Submit")
                         Else
                             F.Close()
                         End If
