@@ -977,7 +977,7 @@ Public Class SSPCalc
         If Me.lvSchedule.SelectedItems.Count = 1 Then
             Dim Ind As Integer = CDecI(CStr(lvSchedule.SelectedItems(0).Tag))
             ' Entries already tied to a payment cannot be removed.
-            If My.Application.DataCon.IsLinkedToSSPayment(Me.PayrollID, Me.EmployeeID, Me.Rec.Schedule(Ind).ID) = True Then
+            If My.Application.DataCon.IsLinkedToSRPayment("SSP", Me.PayrollID, Me.EmployeeID, Me.Rec.Schedule(Ind).ID) = True Then
                 MsgBox("This record cannot be deleted because it has already been linked to a payment.", MsgBoxStyle.Exclamation, "   Delete SSP Schedule")
             Else
                 If MsgBox("Are you sure that you wish to delete?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, "   Delete") = MsgBoxResult.Yes Then

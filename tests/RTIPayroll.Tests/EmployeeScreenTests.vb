@@ -160,4 +160,38 @@ Public Class EmployeeScreenTests
         Assert.Contains("Total pay to date7,000.00", Txt)
         Assert.Contains("Total tax to date900.00", Txt)
     End Sub
+
+    <Fact>
+    Public Sub AnSSPDayPaidInAPayRunIsNotDeletedFromItsScheduleButAnUnpaidDayIs()
+        Dim Emp As SolveTo.Employee = NewEmployee(), Paid As Date = YearStart.AddDays(7), Unpaid As Date = YearStart.AddDays(14)
+        ' The unpaid day is saved first, so the paid day's row ID is not the record's own ID.
+        Dim SSP As New SolveTo.SSPRec With {.PIWFrom = Format(Paid, "yyyy-MM-dd"), .PIWTo = Format(Unpaid, "yyyy-MM-dd"),
+                                            .Schedule = {New SolveTo.SchedRec(Unpaid, 118.75D), New SolveTo.SchedRec(Paid, 118.75D)}}
+        DC.SaveSSP(SSP, PrID, Emp.ID)
+        Dim PaidID As Integer = DC.GetSSP(PrID, Emp.ID, SSP.RecID).Schedule.Single(Function(D) D.Date = Paid).ID
+        DC.SaveEmployment(New SolveTo.Employment With {.PmtDate = Format(Unpaid, "yyyy-MM-dd"), .PayFreq = "M1", .MonthNo = "1", .SSPID = {CStr(PaidID)}}, PrID, Emp.ID)
+        ' Statutory ▸ SSP ▸ View ▸ Schedule: Delete on the paid day, then on the unpaid day, each answered Yes.
+        Dim Deletes As New Queue(Of Date)({Paid, Unpaid}), Refused As Boolean = False, Viewed As Boolean = False
+        Edit(Emp, Sub(F)
+                      Dim S = TryCast(F, RTIPayroll.StatPayt), C = TryCast(F, RTIPayroll.SSPCalc)
+                      If S IsNot Nothing AndAlso Not Viewed Then
+                          Viewed = True
+                          S.optSSP.Checked = True
+                          S.lvRecs.Items(0).Selected = True
+                          S.BeginInvoke(New Action(AddressOf S.ViewBtn.PerformClick))
+                      ElseIf C IsNot Nothing AndAlso Deletes.Count > 0 Then
+                          C.SchBtn.PerformClick()
+                          Dim Day As String = Format(Deletes.Dequeue, "dd/MM/yyyy")
+                          C.lvSchedule.Items.Cast(Of ListViewItem).Single(Function(I) I.SubItems(1).Text = Day).Selected = True
+                          C.BeginInvoke(New Action(AddressOf C.DeleteSBtn.PerformClick))
+                      ElseIf S Is Nothing AndAlso C Is Nothing Then
+                          Refused = Refused Or F.Text.Contains("Delete SSP Schedule")
+                          F.DialogResult = DialogResult.Yes
+                      Else
+                          F.BeginInvoke(New Action(AddressOf F.Close))
+                      End If
+                  End Sub, Function(E) E.StatBtn)
+        Assert.True(Refused)
+        Assert.Equal({Paid}, DC.GetSSP(PrID, Emp.ID, SSP.RecID).Schedule.Select(Function(D) D.Date))
+    End Sub
 End Class
