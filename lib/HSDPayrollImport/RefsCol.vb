@@ -57,10 +57,15 @@ Public Class RefsCol
     End Function
 
     ''' <summary>
-    ''' Saves each payroll as a new one; returns how many were saved.
+    ''' Saves each payroll as a new one; returns how many were saved. Outside test mode the sender ID
+    ''' and password are stored encrypted, as the payroll screen stores them and the submissions read them.
     ''' </summary>
     Public Function ImportPayrolls(ByVal PRs As List(Of Payroll)) As Integer
         For Each PR As Payroll In PRs
+            If Not DataCon.TestMode Then
+                PR.SenderID = AdvSetting.StringEnc(PR.SenderID)
+                PR.SenderPassword = AdvSetting.StringEnc(PR.SenderPassword)
+            End If
             DataCon.SavePayroll(PR)
         Next
         Return PRs.Count

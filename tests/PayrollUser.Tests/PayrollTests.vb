@@ -5,7 +5,7 @@ Public Class PayrollTests
         Using Db As New PayrollDb
             Dim Csv As String = Path.Combine(Db.Folder, "payrolls.csv")
             File.WriteAllLines(Csv, {"PAYROLLNAME,empName,HMRCOfficeNo,Colour", """Shop, monthly"",Shop Ltd,123,red", ",No Name Ltd,456,blue"})
-            Dim Refs As New HSDPayrollImport.RefsCol("", "", Nothing, Db.Folder, Db.Data, "", "")
+            Dim Refs As New HSDPayrollImport.RefsCol("", "", New VELROLIXAdvancedSettings.AdvSettings("", "", "", False), Db.Folder, Db.Data, "", "")
             Dim Errs As New List(Of String)
             Dim PRs = Refs.ReadPayrollFile(Csv, Errs)
             Assert.Equal(2, Errs.Count)

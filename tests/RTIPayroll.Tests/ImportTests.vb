@@ -79,4 +79,40 @@ Public Class ImportTests
         Dim Pays = DC.GetEmployments(PR.ID, Emp.ID)
         Assert.Equal(2000D, CDec(Assert.Single(Pays).GrossPay))
     End Sub
+
+    ''' <summary>
+    ''' A payroll file with the sender's ID and password, imported through the Import of PRMenu's payroll
+    ''' screen: Setup > Payrolls opens the payroll showing them as typed, and its FPS reaches the gateway
+    ''' stand-in with that sender.
+    ''' </summary>
+    <Fact>
+    Public Sub AnImportedPayrollKeepsItsSenderForThePayrollScreenAndTheFPS()
+        Assert.True(Start())
+        Dim Csv As String = Path.Combine(Path.GetTempPath(), "payrolls-" & Guid.NewGuid.ToString("N") & ".csv")
+        File.WriteAllLines(Csv, {"payrollName,CurrTaxYrEndDate,HMRCOfficeNo,HMRCOfficeRef,TaxRef,SenderID,SenderPassword",
+            "Imported," & Format(SolveTo.GlobalProcs.GetTaxYrStartDate(Today).AddYears(1).AddDays(-1), "yyyy-MM-dd") & ",123,AB456,123PA00045678,IMPSENDER,imppw"})
+        Dim M As RTIPayroll.PRMenu = RTIPayroll.My.MyProject.Forms.PRMenu
+        M.Show()
+        ' Add New, the payroll screen's Import, the import screen's Import with the file read; the topmost
+        ' form is answered, each closed once clicked.
+        Dim Clicked As New List(Of Form)
+        Driving(Sub() M.AddPRBtn.PerformClick(),
+                Sub(F As Form)
+                    If F IsNot Application.OpenForms.Cast(Of Form).Last(Function(X) X.Modal) Then Return
+                    If TypeOf F Is HSDPayrollImport.PRDataMenu AndAlso Not Clicked.Contains(F) Then CType(F, HSDPayrollImport.PRDataMenu).LoadFile(Csv)
+                    If Clicked.Contains(F) OrElse Not (TypeOf F Is HSDPayrollImport.PRDataMenu OrElse TypeOf F Is HSDPayrollUser.Payrolls) Then F.Close() Else PostClick(F, "Import")
+                    Clicked.Add(F)
+                End Sub)
+        M.lstPayroll.SelectedIndex = M.lstPayroll.FindStringExact("Imported")
+        Dim Screen As HSDPayrollUser.Payrolls = SubmissionTests.EditPayroll(Sub(X) X.ViewEditEmloyerDetailsToolStripMenuItem.PerformClick(), "Do not submit to HMRC", "False")
+        Dim Boxes = Screen.Controls.OfType(Of TableLayoutPanel).Single.Controls.OfType(Of TextBox)
+        Assert.Contains(Boxes, Function(T) T.Text = "IMPSENDER")
+        Assert.Contains(Boxes, Function(T) T.Text = "imppw")
+
+        Dim Kept As String = Path.Combine(Path.GetTempPath(), "imported-" & Guid.NewGuid.ToString("N"))
+        Assert.True(SubmissionTests.Submit(Function(X) X.FPSBtn, Screen.Last_prID, Kept).Submitted)
+        Dim Sent As Xml.Linq.XElement = Xml.Linq.XElement.Load(Assert.Single(Directory.GetFiles(Kept)))
+        Assert.Equal("IMPSENDER", Sent.Descendants.Single(Function(X) X.Name.LocalName = "SenderID").Value)
+        Directory.Delete(Kept, True)
+    End Sub
 End Class

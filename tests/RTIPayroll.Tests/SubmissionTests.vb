@@ -9,10 +9,15 @@ Public Class SubmissionTests
     ''' again as read back. Returns the screen, closed.
     ''' </summary>
     Friend Shared Function AddPayroll(ParamArray Typed() As String) As HSDPayrollUser.Payrolls
+        Return EditPayroll(Sub(M) M.AddPRBtn.PerformClick(), Typed)
+    End Function
+
+    ''' <summary>As AddPayroll, on the payroll screen that Open opens from PRMenu.</summary>
+    Friend Shared Function EditPayroll(Open As Action(Of RTIPayroll.PRMenu), ParamArray Typed() As String) As HSDPayrollUser.Payrolls
         Dim M As RTIPayroll.PRMenu = RTIPayroll.My.MyProject.Forms.PRMenu
         M.Show()
         Dim Screen As HSDPayrollUser.Payrolls = Nothing
-        Driving(Sub() M.AddPRBtn.PerformClick(),
+        Driving(Sub() Open(M),
                 Sub(F As Form)
                     If TypeOf F Is HSDPayrollUser.Payrolls AndAlso Screen Is Nothing Then
                         Screen = F
@@ -71,11 +76,12 @@ Public Class SubmissionTests
         End Try
     End Function
 
-    Friend Shared Function Submit(Click As Func(Of RTIPayroll.PRMenu, Button)) As VELROLIXGen.SubForm
+    ''' <summary>Pays an employee of payroll PRID (one made by SubmittingPayroll where none is given) and sends as Send does.</summary>
+    Friend Shared Function Submit(Click As Func(Of RTIPayroll.PRMenu, Button), Optional PRID As Long = 0, Optional Kept As String = "") As VELROLIXGen.SubForm
         Assert.True(Start())
         Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
         Dim YearStart As Date = SolveTo.GlobalProcs.GetTaxYrStartDate(Today)
-        Dim PRID As Long = SubmittingPayroll("RTI")
+        If PRID = 0 Then PRID = SubmittingPayroll("RTI")
         Dim Emp As New SolveTo.Employee With {.Fore1 = "Ann", .Sur = "Smith", .NINO = "AB123456C", .TaxCode = "1257L", .PayFreq = "M1",
                                               .BirthDate = "1980-01-02", .Gender = "F", .Line1 = "1 High St", .UKPostcode = "AB1 2CD"}
         DC.SaveEmployee(Emp, PRID)
@@ -83,7 +89,7 @@ Public Class SubmissionTests
             .PayFreq = "M1", .MonthNo = "2", .TaxCode = "1257L", .GrossPay = "2000", .TaxablePay = "2000", .TaxDeductedOrRefunded = "300",
             .PayAfterStatDedns = "1700", .FTD_TaxablePay = "4000", .FTD_TotalTax = "600"}
         DC.SaveEmployment(Pay, PRID, Emp.ID)
-        Return Send(PRID, Sub(M) Click(M).PerformClick())
+        Return Send(PRID, Sub(M) Click(M).PerformClick(), Kept)
     End Function
 
     <Fact>
