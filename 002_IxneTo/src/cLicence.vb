@@ -360,9 +360,9 @@ Public Class cLicence
 
     ''' <summary>The code that tells the vendor, offline, that this licence was revoked today.</summary>
     Public Function GenerateRevokeCode(ByVal SerNo As String, ByVal Pin As String) As String
-        Dim I As Date, S As Date, ValA As String = ""
+        Dim I As Date, S As Date, D As Date = Today, ValA As String = ""
         mGenValCode.ProcessSerNon(SerNo, I, S, ValA)
-        Return mGenValCode.GenerateValidationCode(Today, S, ValA, Pin)
+        Return mGenValCode.GenerateValidationCode(D, S, ValA, Pin)
     End Function
 
     ''' <summary>Revokes the licence with the server; its answer shows in MsgTxtBox.</summary>
