@@ -38,19 +38,22 @@ Public Class FPS13
         btnSubmit.Enabled = ExtImporter.Rows.Count > 0
     End Sub
 
-    ''' <summary>Builds and sends one FPS for each payroll the importer holds; True when all were accepted.</summary>
+    ''' <summary>
+    ''' Builds and sends one FPS for each payroll the importer holds, dropping the rows of each one
+    ''' accepted; True when all were accepted.
+    ''' </summary>
     Public Function SubmitAll() As Boolean
         Dim All As Boolean = True
         If MoveFPS IsNot Nothing Then MoveFPS()
         For Each ID As Long In ExtImporter.Payrolls
             Dim E As EmployerDetails = EmployerDetails.Load(LoadPRData, CInt(ID))
-            If Not SendDoc("FPS", CInt(ID), ExtImporter.BuildFPS(ID, E, Test), ExtImporter.Stats(ID)) Then All = False
+            If SendDoc("FPS", CInt(ID), ExtImporter.BuildFPS(ID, E, Test), ExtImporter.Stats(ID)) Then ExtImporter.Rows.RemoveAll(Function(R) R.prID = ID) Else All = False
         Next
         Return All
     End Function
 
     Private Sub btnSubmit_Click(sender As Object, e As EventArgs) Handles btnSubmit.Click
-        If SubmitAll() Then Close()
+        If SubmitAll() Then Close() Else ListRows()
     End Sub
 End Class
 

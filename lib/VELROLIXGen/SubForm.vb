@@ -147,8 +147,8 @@ Public Class SubForm
             Return ""
         End Try
     End Function
-    ''' <summary>A message in the running program; nothing when there is no message loop (tests).</summary>
+    ''' <summary>A message in the running program.</summary>
     Friend Shared Sub Say(ByVal Msg As String, ByVal Title As String)
-        If Application.MessageLoop Then MsgBox(Msg, MsgBoxStyle.Information, Title)
+        MsgBox(Msg, MsgBoxStyle.Information, Title)
     End Sub
 End Class

@@ -33,11 +33,11 @@ Public Class SubmissionTests
     ''' A payroll made for submissions through the payroll screen (this tax year's, with the sender's
     ''' details, submissions allowed), shown again as typed; returns its ID.
     ''' </summary>
-    Friend Shared Function SubmittingPayroll(Name As String) As Long
+    Friend Shared Function SubmittingPayroll(Name As String, Optional Sender As String = "SENDER1") As Long
         Dim YearStart As Date = SolveTo.GlobalProcs.GetTaxYrStartDate(Today)
         Dim PR As HSDPayrollUser.Payrolls = AddPayroll("Payroll name", Name, "Tax year end", Format(YearStart.AddYears(1).AddDays(-1), "yyyy-MM-dd"), "Tax office number", "123",
-            "Tax office reference", "AB456", "Accounts office reference", "123PA00045678", "Sender ID", "SENDER1", "Sender password", "pw", "Do not submit to HMRC", "False")
-        Assert.Contains(PR.Controls.OfType(Of TableLayoutPanel).Single.Controls.OfType(Of TextBox), Function(T) T.Text = "SENDER1")
+            "Tax office reference", "AB456", "Accounts office reference", "123PA00045678", "Sender ID", Sender, "Sender password", "pw", "Do not submit to HMRC", "False")
+        Assert.Contains(PR.Controls.OfType(Of TableLayoutPanel).Single.Controls.OfType(Of TextBox), Function(T) T.Text = Sender)
         Return PR.Last_prID
     End Function
 
@@ -71,27 +71,83 @@ Public Class SubmissionTests
         End Try
     End Function
 
-    Friend Shared Function Submit(Click As Func(Of RTIPayroll.PRMenu, Button)) As VELROLIXGen.SubForm
-        Assert.True(Start())
+    ''' <summary>An employee Ann Sur of payroll PRID with one payment of this tax year, not yet sent.</summary>
+    Private Shared Sub Paid(PRID As Long, Sur As String)
         Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
         Dim YearStart As Date = SolveTo.GlobalProcs.GetTaxYrStartDate(Today)
-        Dim PRID As Long = SubmittingPayroll("RTI")
-        Dim Emp As New SolveTo.Employee With {.Fore1 = "Ann", .Sur = "Smith", .NINO = "AB123456C", .TaxCode = "1257L", .PayFreq = "M1",
+        Dim Emp As New SolveTo.Employee With {.Fore1 = "Ann", .Sur = Sur, .NINO = "AB123456C", .TaxCode = "1257L", .PayFreq = "M1",
                                               .BirthDate = "1980-01-02", .Gender = "F", .Line1 = "1 High St", .UKPostcode = "AB1 2CD"}
         DC.SaveEmployee(Emp, PRID)
         Dim Pay As New SolveTo.Employment With {.PmtDate = Format(YearStart.AddMonths(1).AddDays(24), "dd/MM/yyyy"),
             .PayFreq = "M1", .MonthNo = "2", .TaxCode = "1257L", .GrossPay = "2000", .TaxablePay = "2000", .TaxDeductedOrRefunded = "300",
             .PayAfterStatDedns = "1700", .FTD_TaxablePay = "4000", .FTD_TotalTax = "600"}
         DC.SaveEmployment(Pay, PRID, Emp.ID)
+    End Sub
+
+    Friend Shared Function Submit(Click As Func(Of RTIPayroll.PRMenu, Button)) As VELROLIXGen.SubForm
+        Assert.True(Start())
+        Dim PRID As Long = SubmittingPayroll("RTI")
+        Paid(PRID, "Smith")
         Return Send(PRID, Sub(M) Click(M).PerformClick())
     End Function
 
+    ''' <summary>
+    ''' An FPS from PRMenu, on a data folder of its own; then, with FPS for all payrolls set, RTI
+    ''' Submissions ▸ Full Payment Submission for two payrolls, one refused for its missing sender ID:
+    ''' the screen then lists the refused payroll alone and, once its sender ID is entered, Submit
+    ''' sends it alone. Each acceptance is told in a message, after the licence dialog closed.
+    ''' </summary>
     <Fact>
     Public Sub AnFPSFromPRMenuIsSentAndItsReceiptFiled()
+        NewDataFolder()
         Dim FPS As VELROLIXGen.SubForm = Submit(Function(M) M.FPSBtn)
         Assert.IsType(Of VELROLIXGen.FPS13)(FPS)
         Assert.True(FPS.Submitted)
         Assert.Contains("IRmarkReceipt", File.ReadAllText(Assert.Single(FPS.RecFile).Replace("\", "/")))
+
+        Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
+        Dim Ready As Long = SubmittingPayroll("RTI Ready"), NoSender As Long = SubmittingPayroll("RTI No Sender", "")
+        Paid(Ready, "Ashby")
+        Paid(NoSender, "Brown")
+        Dim Kept As String = Path.Combine(RTIPayroll.Properties.AppDataPath.Replace("\", "/"), "Gateway All")
+        Dim URL As String = "", Screen As Form = Nothing, Listed As String() = Nothing, Shown As New List(Of String)
+        Dim Server As Process = StandIn("HMRCGateway", "http://localhost:{0}/submission/", """" & Kept & """", URL, "Test=", "Main=")
+        RTIPayroll.Properties.MultiFPS = True
+        Try
+            Dim M As RTIPayroll.PRMenu = RTIPayroll.My.MyProject.Forms.PRMenu
+            M.Show()
+            Driving(Sub() M.FullPaymentSubmissionToolStripMenuItem.PerformClick(),
+                    Sub(F As Form)
+                        If Not TypeOf F Is VELROLIXGen.MPFPS13 Then
+                            Shown.Add(CStr(F.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(F)))
+                            F.Close()
+                        ElseIf Application.OpenForms.Cast(Of Form).Count(Function(X) X.Modal) > 1 Then
+                            ' A Submit is under way: its messages are answered first.
+                        ElseIf Screen Is Nothing Then
+                            Screen = F
+                            PostClick(F, "Submit")
+                        ElseIf Listed Is Nothing Then
+                            Listed = F.Controls.OfType(Of ListView).Single.Items.Cast(Of ListViewItem).Select(Function(I) I.SubItems(1).Text).ToArray
+                            Dim PR As SolveTo.Payroll = DC.GetPayroll(NoSender)
+                            PR.SenderID = DC.GetPayroll(Ready).SenderID
+                            DC.SavePayroll(PR)
+                            PostClick(F, "Submit")
+                        Else
+                            F.Close()
+                        End If
+                    End Sub)
+            M.Close()
+        Finally
+            RTIPayroll.Properties.MultiFPS = False
+            Server.Kill()
+        End Try
+        Assert.Equal({"Brown, Ann"}, Listed)
+        Assert.Contains(Shown, Function(S) S.Contains("missing a sender ID"))
+        Assert.Equal(2, Shown.Where(Function(S) S.StartsWith("The FPS was accepted")).Count)
+        Dim Sent As String() = Directory.GetFiles(Kept).Select(Function(D) File.ReadAllText(D)).ToArray
+        Assert.Equal(2, Sent.Length)
+        Assert.Single(Sent, Function(D) D.Contains("Ashby"))
+        Assert.Single(Sent, Function(D) D.Contains("Brown"))
     End Sub
 
     <Fact>

@@ -47,7 +47,9 @@ Public Class ImportExportTests
         XA.Quit()
         Try
             Dim Imp As New VELROLIXGen.cEYUImport With {.UseTaxYearEnd = 2024}
-            Assert.False(Imp.ProcessSheet2013(F, False, False))
+            Dim Read As Boolean = True
+            Answered(Sub() Read = Imp.ProcessSheet2013(F, False, False))
+            Assert.False(Read)
             Assert.Equal("3", Imp.Excs.Single.R)
             Assert.Contains("[Surname]", Imp.Excs.Single.Msg)
             Dim Smith As VELROLIXGen.EYURow = Imp.Rows.First
