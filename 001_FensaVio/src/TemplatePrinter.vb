@@ -421,6 +421,7 @@ Public Class TemplatePrinter
                 m_Printer.PSets.ShowProgress(NoDocs)
                 RV = True
             End If
+            f.Dispose()
         Else ' PDF
             m_Printer.PSets = New cPrintSettings
             m_Printer.PSets.IsPDF = True
@@ -463,6 +464,7 @@ Public Class TemplatePrinter
                 m_Printer.PSets.ShowProgress(NoDocs)
                 RV = True
             End If
+            f.Dispose()
         End If
         Return RV
     End Function
@@ -1647,7 +1649,7 @@ Public Class TemplatePrinter
         m_Printer.DPgCnt = m_Printer.PGCount
         ' The whole P32 is one document named "P32 - " followed by the payroll name.
         m_Printer.Init(TemplateFolder, BuildPayrollName(PayrollName, "P32"), False, cPrintDocWrapper.enum_Offsets.None, "", False)
-        PrepP32DocData(TYSD, PayrollName, TaxRef, PAYERef, V)
+        PrepP32DocData(TYSD, EmpName, TaxRef, PAYERef, V)
         m_Printer.EndPrint(False, False, "", True, False, "")
     End Sub
 
@@ -1657,6 +1659,9 @@ Public Class TemplatePrinter
         m_Printer.DPgCnt = m_Printer.Tmplt.PageCount
         Dim s As String = VRN
         If Not m_Printer.PSets.IsPDF Then
+            If s <> "" Then
+                s &= " "
+            End If
             s &= Format(Now, "yyyy-MM-dd")
         End If
         m_Printer.Init(TemplateFolder, BuildPayrollName(s, "RET"), True, cPrintDocWrapper.enum_Offsets.Alt, "", False)
