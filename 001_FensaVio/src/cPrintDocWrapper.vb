@@ -18,7 +18,7 @@ Public Class cPrintDocWrapper
     Protected SingleDoc As Boolean
     ''' <summary>
     ''' Each axis offset is the sum of two parts. Part 1 is set by LoadOffsets and part 2 by
-    ''' LoadOffsetsAlt2. All are in millimetres.
+    ''' LoadOffsets2 or LoadOffsetsAlt2. All are in millimetres.
     ''' </summary>
     Protected m_XOS1 As Decimal, m_XOS2 As Decimal, m_YOS1 As Decimal, m_YOS2 As Decimal
     Protected m_Tmplt As Template, m_AltTmplt As Template
@@ -170,8 +170,8 @@ Public Class cPrintDocWrapper
     End Sub
 
     Public Sub LoadOffsets2(XO As Decimal, YO As Decimal)
-        m_XOS2 = 0.0
-        m_YOS2 = 0.0
+        m_XOS2 = XO
+        m_YOS2 = YO
     End Sub
 
     Public Sub LoadOffsets2()
@@ -289,13 +289,14 @@ Public Class cPrintDocWrapper
     Protected Sub PrintImage(ByVal Grp As Graphics, DI As TemplateDataItem)
         ' The image file is looked up in the template folder under the item's Text and drawn at
         ' Width × Height. A missing file throws.
-        Dim BM As New Bitmap(TemplateFolder & "\" & DI.Text)
+        Using BM As New Bitmap(TemplateFolder & "\" & DI.Text)
         Dim x1 As Single = DI.X1 + m_XOffset
         Dim x2 As Single = DI.X2 + m_XOffset
         Dim y1 As Single = DI.Y1 + m_YOffset
         Dim y2 As Single = DI.Y2 + m_YOffset
 
         Grp.DrawImage(BM, x1, y1, DI.Width, DI.Height)
+        End Using
     End Sub
     Protected Sub PrintHLine(ByVal Grp As Graphics, DI As TemplateDataItem)
         Dim C As Color = GetColor(DI.Colour)
@@ -344,6 +345,10 @@ Public Class cPrintDocWrapper
         Else
             Grp.DrawString(DI.Text, Fnt, SB, New RectangleF(DI.X1 + m_XOffset, DI.Y1 + m_YOffset, DI.Width, DI.Height), SF1)
         End If
+        Fnt.Dispose()
+        SF1.Dispose()
+        SB.Dispose()
+        Pn.Dispose()
 
     End Sub
     Protected Sub PrintCText(ByVal Grp As Graphics, DI As TemplateDataItem, Optional SF As Decimal = 1)
@@ -375,6 +380,10 @@ Public Class cPrintDocWrapper
         Else
             Grp.DrawString(DI.Text, Fnt, SB, New RectangleF(DI.X1 + m_XOffset, DI.Y1 + m_YOffset, DI.Width, DI.Height), SF1)
         End If
+        Fnt.Dispose()
+        SF1.Dispose()
+        SB.Dispose()
+        Pn.Dispose()
 
     End Sub
     Protected Sub PrintBText(ByVal Grp As Graphics, DI As TemplateDataItem, Optional SF As Decimal = 1)
@@ -412,6 +421,10 @@ Public Class cPrintDocWrapper
         Else
             Grp.DrawString(DI.Text, Fnt, SB, New RectangleF(DI.X1 + m_XOffset + 1, DI.Y1 + m_YOffset, DI.Width - 2, DI.Height), SF1)
         End If
+        Fnt.Dispose()
+        SF1.Dispose()
+        SB.Dispose()
+        Pn.Dispose()
 
     End Sub
     Protected Sub PrintNEBText(ByVal Grp As Graphics, DI As TemplateDataItem, Optional SF As Decimal = 1)
