@@ -185,6 +185,7 @@ Partial Public Class Template
     ''' </summary>
     Public Sub AddItem2(ByVal DI As TemplateDataItem, ByVal EPG As Integer)
         Dim UB As Integer
+        If DI.Page = EPG Then Exit Sub
         If DataItem Is Nothing Then
             ReDim DataItem(0)
             UB = 0
@@ -403,8 +404,8 @@ Partial Public Class TemplateDataItem
     End Property
 
     ''' <summary>
-    ''' Whole rows that fit the table's height; other types give 0. CInt rounds to the nearest
-    ''' value with ties to even, so 100/30 gives 3 but 105/30 gives 4.
+    ''' Whole rows that fit the table's height; other types give 0. A partial row is dropped,
+    ''' so 100/30 and 105/30 both give 3.
     ''' </summary>
     Public ReadOnly Property RowsPerPage() As UInteger
         Get
@@ -412,7 +413,7 @@ Partial Public Class TemplateDataItem
             ' and yields 0.
             Try
                 If UCase(Type) = "TABLE" Then
-                    RowsPerPage = CInt((Y2 - Y1) / RowHeight)
+                    RowsPerPage = CInt(Math.Floor((Y2 - Y1) / RowHeight))
                 Else
                     RowsPerPage = 0
                 End If
