@@ -75,7 +75,7 @@ Public Module Misc
             Next
         End If
         Tp = Nothing
-        If StrComp(T.InnerText, V, CompareMethod.Text) <> 0 Then
+        If StrComp(T.InnerText, V, CompareMethod.Binary) <> 0 Then
             T.InnerText = V
             UpdateNode = True
         End If
