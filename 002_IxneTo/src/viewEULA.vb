@@ -24,8 +24,11 @@ Friend Class viewEULA
 		
 		Fr = FreeFile
 		FileOpen(Fr, F, OpenMode.Input, OpenAccess.Read, OpenShare.[Default], -1)
-		S = InputString(Fr, FL)
-		FileClose(Fr)
+		Try
+			S = InputString(Fr, FL)
+		Finally
+			FileClose(Fr)
+		End Try
 		
 		LoadFile = S
 	End Function
