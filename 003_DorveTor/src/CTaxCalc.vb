@@ -240,15 +240,15 @@ Partial Public Class CTaxCalc
     End Function
 
     Private Function RoundUpToNearestPence(ByVal curAmount As Decimal) As Decimal
-        If (Round(curAmount * 1000) / 1000 <> curAmount) Then
-            RoundUpToNearestPence = Round((curAmount * 100) + 1) / 100
+        If (Round(curAmount * 100) / 100 <> curAmount) Then
+            RoundUpToNearestPence = Ceiling(curAmount * 100) / 100
         Else
             RoundUpToNearestPence = curAmount
         End If
     End Function
 
     Private Function RoundDownToNearestPence(ByVal curAmount As Decimal) As Decimal
-        RoundDownToNearestPence = Round((curAmount * 100)) / 100
+        RoundDownToNearestPence = Floor(curAmount * 100) / 100
     End Function
 
     ''' <summary>
@@ -269,7 +269,7 @@ Partial Public Class CTaxCalc
 
         curAmt = Abs(curAmt)
 
-        strAmt = CStr(CDbl(curAmt) * (10 ^ decPlaces))
+        strAmt = (curAmt * CDec(10 ^ decPlaces)).ToString(System.Globalization.CultureInfo.InvariantCulture)
         ' Is there a decimal point?
         intDec = InStr(strAmt, ".")
         intOrd = 0
@@ -365,9 +365,9 @@ Partial Public Class CTaxCalc
                 intWkMth = GetW1M1(freq) * pc_internal
             Else
                 If UCase(freq) = "W" Or UCase(freq) = "TW" Or UCase(freq) = "FW" Then     'Returns TAX Week NOT wk1mth1
-                    intWkMth = GetTaxWeek(blW1M1, tDate, freq)
+                    intWkMth = GetTaxWeek(blW1M1, tDate, UCase(freq))
                 Else
-                    intWkMth = GetTaxMonth(blW1M1, tDate, freq)
+                    intWkMth = GetTaxMonth(blW1M1, tDate, UCase(freq))
                 End If
 
                 ' Periods past 52 are taxed on a week 1 basis. The excess becomes the period
