@@ -35,7 +35,7 @@ Partial Public Class cDEACalc
             Dim DtS As String = Format(Dt, "yyyyMMdd")
             Dim PerF As String = "[(translate(./def:StartDate,'-','')<='" & DtS & "' or not(./def:StartDate)) and (translate(./def:EndDate,'-','')>='" & DtS & "' or not(./def:EndDate))]"
             Dim N As XmlElement
-            N = CType(Me.m_Doc.SelectSingleNode("def:VELROLIXTaxRates/def:DEACalcDate/def:Period" & PerF, Me.nms), XmlElement)
+            N = CType(Me.m_Doc.SelectSingleNode("def:VELROLIXTaxRates/def:DEACalcData/def:Period" & PerF, Me.nms), XmlElement)
             Res = Not (N Is Nothing)
             N = Nothing
             Return Res
