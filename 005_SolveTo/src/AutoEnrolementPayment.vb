@@ -94,7 +94,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_Surname() As Long
+    Public ReadOnly Property Old_Surname() As String
         Get
             Return o_Surname
         End Get
@@ -121,7 +121,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_NINO() As Long
+    Public ReadOnly Property Old_NINO() As String
         Get
             Return o_NINO
         End Get
@@ -142,7 +142,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_AltID() As Long
+    Public ReadOnly Property Old_AltID() As String
         Get
             Return o_AltID
         End Get
@@ -167,7 +167,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_PenEarn() As Long
+    Public ReadOnly Property Old_PenEarn() As String
         Get
             Return o_PenEarn
         End Get
@@ -188,7 +188,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_EmpCont() As Long
+    Public ReadOnly Property Old_EmpCont() As String
         Get
             Return o_EmpCont
         End Get
@@ -209,7 +209,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_MbrCont() As Long
+    Public ReadOnly Property Old_MbrCont() As String
         Get
             Return o_MbrCont
         End Get
@@ -230,7 +230,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_PartEarnForEmpCont() As Long
+    Public ReadOnly Property Old_PartEarnForEmpCont() As String
         Get
             Return o_PartEarnForEmpCont
         End Get
@@ -251,7 +251,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_PartOrNoPaytReason() As Long
+    Public ReadOnly Property Old_PartOrNoPaytReason() As String
         Get
             Return o_PartOrNoPaytReason
         End Get
@@ -272,7 +272,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_EffDateOfPpartOrNonPayt() As Long
+    Public ReadOnly Property Old_EffDateOfPpartOrNonPayt() As String
         Get
             Return o_EffDateOfPpartOrNonPayt
         End Get
@@ -293,7 +293,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_SecondGrpName() As Long
+    Public ReadOnly Property Old_SecondGrpName() As String
         Get
             Return o_SecondGrpName
         End Get
@@ -314,7 +314,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_EffDateOfGrpChange() As Long
+    Public ReadOnly Property Old_EffDateOfGrpChange() As String
         Get
             Return o_EffDateOfGrpChange
         End Get
@@ -335,7 +335,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_NewPaytSrc() As Long
+    Public ReadOnly Property Old_NewPaytSrc() As String
         Get
             Return o_NewPaytSrc
         End Get
@@ -356,7 +356,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_PenEarnForSecondGrp() As Long
+    Public ReadOnly Property Old_PenEarnForSecondGrp() As String
         Get
             Return o_PenEarnForSecondGrp
         End Get
@@ -377,7 +377,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_EmpContForSecondGrp() As Long
+    Public ReadOnly Property Old_EmpContForSecondGrp() As String
         Get
             Return o_EmpContForSecondGrp
         End Get
@@ -398,7 +398,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_MbrContForSecondGrp() As Long
+    Public ReadOnly Property Old_MbrContForSecondGrp() As String
         Get
             Return o_MbrContForSecondGrp
         End Get
@@ -419,7 +419,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_OptOutRefNo() As Long
+    Public ReadOnly Property Old_OptOutRefNo() As String
         Get
             Return o_OptOutRefNo
         End Get
@@ -440,7 +440,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_OptOutFormSubmitted() As Long
+    Public ReadOnly Property Old_OptOutFormSubmitted() As String
         Get
             Return o_OptOutFormSubmitted
         End Get
@@ -461,7 +461,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_PenEarnforSecondEmp() As Long
+    Public ReadOnly Property Old_PenEarnforSecondEmp() As String
         Get
             Return o_PenEarnforSecondEmp
         End Get
@@ -482,7 +482,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_EmpContForSecondEmp() As Long
+    Public ReadOnly Property Old_EmpContForSecondEmp() As String
         Get
             Return o_EmpContForSecondEmp
         End Get
@@ -503,7 +503,7 @@ Public Class AutoEnrolementPayment
         End Set
     End Property
 
-    Public ReadOnly Property Old_MbrContForSecondEmp() As Long
+    Public ReadOnly Property Old_MbrContForSecondEmp() As String
         Get
             Return o_MbrContForSecondEmp
         End Get
