@@ -3111,6 +3111,9 @@ Public Class Employee
             If m_RegNoDays <> "" Then
                 N += 1
             End If
+            If m_RegDayRate <> "" Then
+                N += 1
+            End If
             If m_TaxWkOfApptOfDirector <> "" Then
                 N += 1
             End If
@@ -3288,7 +3291,7 @@ Public Class Employee
         Clear()
     End Sub
     ''' <summary>
-    ''' Clear resets the fields listed below to empty strings and ID to 0, then takes a new
+    ''' Clear resets the fields listed below to empty strings and ID and PRID to 0, then takes a new
     ''' baseline. Afterwards the record reads as unchanged, not as edited to blank.
     ''' </summary>
     Public Sub Clear()
@@ -3296,6 +3299,7 @@ Public Class Employee
         ' With ID back at 0, IsBlank no longer returns False early and falls through to the field
         ' checks.
         m_ID = 0
+        m_PRID = 0
         m_PaymentToNonInd = ""
         m_Ttl = ""
         m_Fore1 = ""
@@ -3379,6 +3383,21 @@ Public Class Employee
         m_PFTDTaxYearEndDate = ""
         m_PFTDGross = ""
         m_PFTDTax = ""
+        m_PFTDNILetter = ""
+        m_PFTDGrossForNI = ""
+        m_PFTDLEL = ""
+        m_PFTDLELToPT = ""
+        m_PFTDPTToUEL = ""
+        m_PFTDEmployerNI = ""
+        m_PFTDEmployeeNI = ""
+        m_PFTDSMP = ""
+        m_PFTDSPP = ""
+        m_PFTDSAP = ""
+        m_PFTDShPP = ""
+        m_PFTDSL = ""
+        m_PFTDBenTaxedViaPR = ""
+        m_PFTDEmpeePenContsUPNA = ""
+        m_PFTDEmpeePenContsNUPNA = ""
 
         m_slPlanType = ""
         m_DEA = ""
@@ -3417,6 +3436,7 @@ Public Class Employee
         Me.o_empID = m_empID
         ' ID is a Long, so Touched_ID compares numbers, not text.
         Me.o_ID = m_ID
+        Me.o_PRID = m_PRID
         Me.o_PaymentToNonInd = m_PaymentToNonInd
         Me.o_Ttl = m_Ttl
         Me.o_Fore1 = m_Fore1
