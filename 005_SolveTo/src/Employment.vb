@@ -2734,6 +2734,7 @@ Public Class Employment
     ''' has no original field, so it is not part of the snapshot.
     ''' </summary>
     Public Sub SetOrigs()
+        o_EmpID = m_EmpID
         o_ID = m_ID
         o_FPSSubmitted = m_FPSSubmitted
         o_Refunded = m_Refunded
