@@ -60,7 +60,7 @@ Public Module GlobalProcs
     End Function
     Public Function CDecS(S As String, N As Int16) As Decimal
         ' Math.Round rounds halves to even, so "2.345" gives 2.34.
-        Return Math.Round(CDec(Val(Replace(S, ",", "", , , vbBinaryCompare))), 2)
+        Return Math.Round(CDec(Val(Replace(S, ",", "", , , vbBinaryCompare))), N)
     End Function
     Public Function CDecS(S As String) As Decimal
         Return CDec((Val(Replace(S, ",", "", , , vbBinaryCompare))))
