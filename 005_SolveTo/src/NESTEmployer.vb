@@ -49,7 +49,7 @@ Public Class NestEmployer
             m_NESTEmployerReferenceNumber = value
         End Set
     End Property
-    Public ReadOnly Property Old_NESTEmployerReferenceNumber() As Long
+    Public ReadOnly Property Old_NESTEmployerReferenceNumber() As String
         Get
             Return o_NESTEmployerReferenceNumber
         End Get
@@ -72,7 +72,7 @@ Public Class NestEmployer
             m_OrganizationName = value
         End Set
     End Property
-    Public ReadOnly Property Old_OrganizationName() As Long
+    Public ReadOnly Property Old_OrganizationName() As String
         Get
             Return o_OrganizationName
         End Get
@@ -95,7 +95,7 @@ Public Class NestEmployer
             m_EmployerStatus = value
         End Set
     End Property
-    Public ReadOnly Property Old_EmployerStatus() As Long
+    Public ReadOnly Property Old_EmployerStatus() As String
         Get
             Return o_EmployerStatus
         End Get
@@ -118,7 +118,7 @@ Public Class NestEmployer
             m_NESTUserID = value
         End Set
     End Property
-    Public ReadOnly Property Old_NESTUserID() As Long
+    Public ReadOnly Property Old_NESTUserID() As String
         Get
             Return o_NESTUserID
         End Get
@@ -141,7 +141,7 @@ Public Class NestEmployer
             m_NESTPassword = value
         End Set
     End Property
-    Public ReadOnly Property Old_NESTPassword() As Long
+    Public ReadOnly Property Old_NESTPassword() As String
         Get
             Return o_NESTPassword
         End Get
@@ -164,7 +164,7 @@ Public Class NestEmployer
             m_PAYEOffNo = value
         End Set
     End Property
-    Public ReadOnly Property Old_PAYEOffNo() As Long
+    Public ReadOnly Property Old_PAYEOffNo() As String
         Get
             Return o_PAYEOffNo
         End Get
@@ -187,7 +187,7 @@ Public Class NestEmployer
             m_PAYEOffRef = value
         End Set
     End Property
-    Public ReadOnly Property Old_PAYEOffRef() As Long
+    Public ReadOnly Property Old_PAYEOffRef() As String
         Get
             Return o_PAYEOffRef
         End Get
