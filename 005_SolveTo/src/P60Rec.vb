@@ -794,6 +794,7 @@ Public Class P60Rec
       If m_Week1 <> "" Then T += 1
       If m_Month1 <> "" Then T += 1
       If m_StudentLoanDeductions <> "" Then T += 1
+      If m_PGLoanDeductions <> "" Then T += 1
 
       If m_SSPYTD <> "" Then T += 1
       If m_SMPYTD <> "" Then T += 1
@@ -801,6 +802,8 @@ Public Class P60Rec
       If m_SAPYTD <> "" Then T += 1
       If m_ASPPYTD <> "" Then T += 1
       If m_ShPPYTD <> "" Then T += 1
+      If m_SPBPYTD <> "" Then T += 1
+      If m_SNCPYTD <> "" Then T += 1
 
       If m_Email <> "" Then T += 1
       If m_EmailPaySlip <> "" Then T += 1
@@ -843,6 +846,7 @@ Public Class P60Rec
     m_Week1 = ""
     m_Month1 = ""
     m_StudentLoanDeductions = ""
+    m_PGLoanDeductions = ""
 
     m_SSPYTD = ""
     m_SMPYTD = ""
@@ -850,6 +854,8 @@ Public Class P60Rec
     m_SAPYTD = ""
     m_ASPPYTD = ""
     m_ShPPYTD = ""
+    m_SPBPYTD = ""
+    m_SNCPYTD = ""
 
     m_Email = ""
     m_EmailPaySlip = ""
@@ -888,6 +894,7 @@ Public Class P60Rec
     o_Week1 = m_Week1
     o_Month1 = m_Month1
     o_StudentLoanDeductions = m_StudentLoanDeductions
+    o_PGLoanDeductions = m_PGLoanDeductions
 
     o_SSPYTD = m_SSPYTD
     o_SMPYTD = m_SMPYTD
@@ -895,6 +902,8 @@ Public Class P60Rec
     o_SAPYTD = m_SAPYTD
     o_ASPPYTD = m_ASPPYTD
     o_ShPPYTD = m_ShPPYTD
+    o_SPBPYTD = m_SPBPYTD
+    o_SNCPYTD = m_SNCPYTD
 
     o_Email = m_Email
     o_EmailPaySlip = m_EmailPaySlip
