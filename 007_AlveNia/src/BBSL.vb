@@ -64,9 +64,10 @@ Partial Public Class DataConnection
             Else
                 DBCon.Close()
             End If
-            ' The error is shown to the user and not raised again. The caller still gets the
-            ' object, which may be empty or partly filled.
+            ' The error is shown to the user and then raised again, so the caller never gets
+            ' an empty or partly filled object in place of the real totals.
             MsgBox(ex.Message)
+            Throw
         End Try
         Return rtnVal
     End Function
@@ -111,6 +112,7 @@ Partial Public Class DataConnection
                 DBCon.Close()
             End If
             MsgBox(ex.Message)
+            Throw
         End Try
         Return rtnVal
     End Function
@@ -155,6 +157,7 @@ Partial Public Class DataConnection
                 DBCon.Close()
             End If
             MsgBox(ex.Message)
+            Throw
         End Try
         Return rtnVal
     End Function
@@ -219,6 +222,7 @@ Partial Public Class DataConnection
                 DBCon.Close()
             End If
             MsgBox(ex.Message)
+            Throw
         End Try
         Return rtnVal
     End Function
