@@ -98,7 +98,7 @@ Partial Public Class DataConnection
         Catch ex As Exception
             If oRec IsNot Nothing Then oRec.Close()
             If cn IsNot Nothing Then cn.Close()
-
+            MsgBox(ex.Message)
         End Try
         Return itemsToBeAdded
     End Function
