@@ -9,8 +9,7 @@ Partial Public Class DataConnection
     ''' <summary>
     ''' Returns a filled Employee when eID matches a row. Returns a new one from InitNew when eID is
     ''' zero or negative. Returns Nothing when there is no connection or no row. On an error the
-    ''' message is shown and whatever lcEmployee holds is returned, which may be Nothing or a partly
-    ''' filled record on which SetOrigs was never called.
+    ''' message is shown and Nothing is returned.
     ''' </summary>
     Public Function GetEmployee(ByVal pID As Long, ByVal eID As Long, ByVal ConObj As DataConnection.ConnectionObj) As Employee
 
@@ -193,6 +192,7 @@ Partial Public Class DataConnection
             ' The exception is not rethrown, so callers must check the result for Nothing rather
             ' than rely on a catch.
             MsgBox(ex.Message)
+            lcEmployee = Nothing
         End Try
 
         Return lcEmployee
