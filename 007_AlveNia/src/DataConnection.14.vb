@@ -208,11 +208,11 @@ Partial Public Class DataConnection
                     .AddN("PFTDEmpeePenContsNUPNA", Emp.PFTDEmpeePenContsNUPNA, Emp.Touched_PFTDEmpeePenContsNUPNA Or PFIns)
                     .AddN("PFTDPGLoan", Emp.PFTDPGLoan, Emp.Touched_PFTDPGLoan Or PFIns)
                     .AddN("PFTDDRIncome", Emp.PFTDDRIncome, Emp.Touched_PFTDDRIncome Or PFIns)
-                    ' These three lines test Ins, not PFIns, so on an update they write only when
-                    ' touched, even when the PrevFigures row is being newly inserted.
-                    .AddN("PFTDSPBP", Emp.PFTDSPBP, Emp.Touched_PFTDSPBP Or Ins)
-                    .AddN("PFTDSNCP", Emp.PFTDSNCP, Emp.Touched_PFTDSNCP Or Ins)
-                    .AddN("PNonNICTermPayt", Emp.PNonNICTermPayt, Emp.Touched_PNonNICTermPayt Or Ins)
+                    ' These three lines also test PFIns, so they are always written when the
+                    ' PrevFigures row is being newly inserted.
+                    .AddN("PFTDSPBP", Emp.PFTDSPBP, Emp.Touched_PFTDSPBP Or PFIns)
+                    .AddN("PFTDSNCP", Emp.PFTDSNCP, Emp.Touched_PFTDSNCP Or PFIns)
+                    .AddN("PNonNICTermPayt", Emp.PNonNICTermPayt, Emp.Touched_PNonNICTermPayt Or PFIns)
 
                     If .CanExecute Then
                         Dim MyCom3 As New OleDbCommand(.BuildStatements, MyConnection)
@@ -299,6 +299,7 @@ Partial Public Class DataConnection
             End If
         Catch ex As Exception
             If Not MyConnection Is Nothing Then MyConnection.Close()
+            MsgBox(ex.Message)
         End Try
     End Sub
 
