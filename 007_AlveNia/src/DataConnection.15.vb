@@ -231,8 +231,9 @@ Lab1:
             End Select
             Con.Close()
         Catch ex As Exception
-            ' Exceptions are not passed to the caller.
+            ' Exceptions are passed to the caller after the connection is closed.
             If Con IsNot Nothing Then Con.Close()
+            Throw
         End Try
     End Sub
 
@@ -410,14 +411,15 @@ Lab1:
             End Select
             Con.Close()
         Catch ex As Exception
-            ' Exceptions are not passed to the caller.
+            ' Exceptions are passed to the caller after the connection is closed.
             If Con IsNot Nothing Then Con.Close()
+            Throw
         End Try
     End Sub
 
     ''' <summary>
     ''' Same delete-then-insert as SaveContSchedule, but on NESTCon, which is left open for the
-    ''' caller. Any exception is ignored.
+    ''' caller. Any exception is passed to the caller.
     ''' </summary>
     Public Sub SaveNESTContSchedule(EmpRef As String, SchRef As String, AMOUNT As Decimal,
                                         Stat As String, EPED As String, EPSD As String, DueDate As String,
@@ -453,7 +455,7 @@ Lab1:
                 Case Else
             End Select
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -536,6 +538,7 @@ Lab1:
         Catch ex As Exception
             If Rdr IsNot Nothing Then Rdr.Close()
             If Con IsNot Nothing Then Con.Close()
+            MsgBox(ex.Message)
         End Try
     End Sub
 
