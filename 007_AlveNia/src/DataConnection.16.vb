@@ -148,6 +148,7 @@ Partial Public Class DataConnection
                 End If
 
                 Result.Close()
+                db.Close()
             End If
 
         Catch ex As Exception
@@ -178,6 +179,7 @@ Partial Public Class DataConnection
             If Result.Read Then
                 res = GetText(Result, "NILetter")
             End If
+            Result.Close()
 
         Catch ex As Exception
             If Not Result Is Nothing Then Result.Close()
