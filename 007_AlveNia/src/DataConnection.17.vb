@@ -230,8 +230,8 @@ Partial Public Class DataConnection
                         End With
 
                     Loop
-                    ' Normal cleanup happens only inside the eID > 0 branch, after every row has
-                    ' been read.
+                    ' Readers are closed here after every row has been read; the connections are
+                    ' also closed after this branch, whatever eID is.
                     If Not dtrDBData Is Nothing Then
                         If Not dtrDBData.IsClosed Then dtrDBData.Close()
                     End If
@@ -242,6 +242,8 @@ Partial Public Class DataConnection
                     If Not cnDBNILV Is Nothing Then cnDBNILV.Close()
                 End If
             End If
+            If Not cnDB Is Nothing Then cnDB.Close()
+            If Not cnDBNILV Is Nothing Then cnDBNILV.Close()
             Return objReturnArray
 
         Catch f As Exception
