@@ -51,6 +51,7 @@ Partial Public Class DataConnection
                     Res = DR.GetDateTime(ord)
                 End If
             End If
+            DR.Close()
             Return Res
         End Get
     End Property
@@ -321,7 +322,7 @@ Partial Public Class DataConnection
             ' that payment's date. HAVING therefore filters individual payments: dated from SD to
             ' PD inclusive, for this employee, excluding payment payt. The WHERE clause leaves out
             ' refunded payments.
-            Dim Command As OleDbCommand = New OleDbCommand("SELECT Max(payments.PmtDate) AS PrevPmtDate FROM payments WHERE (((payments.Refunded) Is Null Or (payments.Refunded)=0)) GROUP BY payments.employeeID, payments.PmtDate, payments.paymentID HAVING (((Max(payments.PmtDate))>=?) AND ((payments.employeeID)=?) AND ((payments.PmtDate)<=?) AND ((payments.paymentID)<>?));", DB)
+            Dim Command As OleDbCommand = New OleDbCommand("SELECT Max(payments.PmtDate) AS PrevPmtDate FROM payments WHERE (((payments.Refunded) Is Null Or (payments.Refunded)=0)) GROUP BY payments.employeeID, payments.PmtDate, payments.paymentID HAVING (((Max(payments.PmtDate))>=?) AND ((payments.employeeID)=?) AND ((payments.PmtDate)<=?) AND ((payments.paymentID)<>?)) ORDER BY payments.PmtDate DESC;", DB)
             Command.Parameters.AddWithValue("[SD]", SD)
             Command.Parameters.AddWithValue("[empID]", empID)
             Command.Parameters.AddWithValue("[PD]", PD)
