@@ -209,7 +209,7 @@ Partial Public Class DataConnection
                         End If
                     Next
                 End If
-                DeletePaymentStatLinks(Connection, Emp.EmpID)
+                DeletePaymentStatLinks(Connection, Emp.ID)
                 ' Every stat record captured before the save is passed with False. If the capture
                 ' were moved below DeletePaymentStatLinks, these records would be missed.
                 SetIsPaidFlags(Connection, SSPs, "SSP", False)
