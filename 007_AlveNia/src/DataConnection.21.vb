@@ -129,20 +129,20 @@ Partial Public Class DataConnection
                     ' carries this submission's ID. This step must therefore run after the two
                     ' updates above.
                     Dim setStartVal As OleDbCommand = New OleDbCommand("UPDATE employees SET employees.startDateSubmitted = 1, employees.startDateSubID=? WHERE  employees.employeeID IN (SELECT employees.employeeID FROM employees LEFT JOIN payments ON employees.employeeID = payments.employeeID WHERE employees.payrollID=[prID] AND (employees.leaveDateSubID=[lsID] OR payments.SubID=[psID])) AND (employees.startDateSubmitted IS NULL or employees.startDateSubmitted=0);", Con)
+                    setStartVal.Parameters.AddWithValue("[SubID]", SI)
                     setStartVal.Parameters.AddWithValue("[prID]", prID)
                     setStartVal.Parameters.AddWithValue("[leaveSubID]", SI)
                     setStartVal.Parameters.AddWithValue("[paytSubID]", SI)
-                    setStartVal.Parameters.AddWithValue("[SubID]", SI)
                     setStartVal.ExecuteNonQuery()
                     ' Cars are marked for employees whose start, leave or payment record carries
                     ' this submission's ID. This step must stay last, because it reads the stamps
                     ' written by the three updates before it.
                     Dim setCarVal As OleDbCommand = New OleDbCommand("UPDATE PayrolledCars SET PayrolledCars.FPSComplete = 1, PayrolledCars.FPSSubID = ? WHERE empID IN (SELECT employees.employeeID FROM employees LEFT JOIN payments ON employees.employeeID = payments.employeeID WHERE employees.payrollID=[prID] AND (employees.startDateSubID=[ssID] OR employees.leaveDateSubID=[lsID] OR payments.SubID=[psID])) AND (FPSComplete IS NULL or FPScomplete=0);", Con)
+                    setCarVal.Parameters.AddWithValue("[SubID]", SI)
                     setCarVal.Parameters.AddWithValue("[prID]", prID)
                     setCarVal.Parameters.AddWithValue("[startSubID]", SI)
                     setCarVal.Parameters.AddWithValue("[leaveSubID]", SI)
                     setCarVal.Parameters.AddWithValue("[paytSubID]", SI)
-                    setCarVal.Parameters.AddWithValue("[SubID]", SI)
                     setCarVal.ExecuteNonQuery()
                     If Not Con Is Nothing Then Con.Close()
                 End If
