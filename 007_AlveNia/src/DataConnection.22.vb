@@ -69,9 +69,9 @@ Partial Public Class DataConnection
         Catch Excep As Exception
             If Not myReader1 Is Nothing Then myReader1.Close()
             If Not Conn Is Nothing Then Conn.Close()
-            ' The error is only shown to the user, not rethrown. The caller gets whatever was
-            ' built before the failure and has no other sign that something went wrong.
+            ' The error is shown to the user and then passed on to the caller.
             MsgBox(Excep.Message)
+            Throw
         End Try
     End Function
     ''' <summary>
@@ -82,6 +82,7 @@ Partial Public Class DataConnection
         ' Assigning Nothing to a Decimal sets it to 0, so an output stays 0 when no rows match.
         p_LEL = Nothing
         p_LELtoST = Nothing
+        p_STtoPT = Nothing
         p_LELtoPT = Nothing
         p_UAP = Nothing
         p_UEL = Nothing
@@ -141,6 +142,7 @@ Partial Public Class DataConnection
             If Not myReader1 Is Nothing Then myReader1.Close()
             If Not Conn Is Nothing Then Conn.Close()
             MsgBox(Excep.Message)
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -184,15 +186,14 @@ Partial Public Class DataConnection
             If Not myReader1 Is Nothing Then myReader1.Close()
             If Not Conn Is Nothing Then Conn.Close()
             MsgBox(Excep.Message)
+            Throw
         End Try
-        ' CurPay is added even when the query failed, so after an error the result is any partial
-        ' sum plus CurPay. For example, earlier payments of 1200.50 and 800.00 with CurPay 950.00
-        ' give 2950.50.
+        ' CurPay is added to the sum of earlier payments. For example, earlier payments of
+        ' 1200.50 and 800.00 with CurPay 950.00 give 2950.50.
         Return GrossPlusCurrToDate + CurPay
     End Function
     ''' <summary>
-    ''' Same total as GrossPlusCurrToDate but without the current pay. It is 0 when no rows match,
-    ''' and after an error it is the partial sum.
+    ''' Same total as GrossPlusCurrToDate but without the current pay. It is 0 when no rows match.
     ''' </summary>
     Function GrossToDate(ByVal pr As Integer, ByVal pe As Integer, ByVal pp As Integer, ByVal SDt As Date) As Decimal
         GrossToDate = Nothing
@@ -231,6 +232,7 @@ Partial Public Class DataConnection
             If Not myReader1 Is Nothing Then myReader1.Close()
             If Not Conn Is Nothing Then Conn.Close()
             MsgBox(Excep.Message)
+            Throw
         End Try
     End Function
     ''' <summary>
@@ -276,6 +278,7 @@ Partial Public Class DataConnection
             If Not myReader1 Is Nothing Then myReader1.Close()
             If Not Conn Is Nothing Then Conn.Close()
             MsgBox(Excep.Message)
+            Throw
         End Try
     End Function
     ''' <summary>
@@ -319,6 +322,7 @@ Partial Public Class DataConnection
             If Not myReader1 Is Nothing Then myReader1.Close()
             If Not Conn Is Nothing Then Conn.Close()
             MsgBox(Excep.Message)
+            Throw
         End Try
     End Function
     ''' <summary>
@@ -370,6 +374,7 @@ Partial Public Class DataConnection
             If Not myReader1 Is Nothing Then myReader1.Close()
             If Not Conn Is Nothing Then Conn.Close()
             MsgBox(Excep.Message)
+            Throw
         End Try
     End Function
     ''' <summary>
@@ -428,8 +433,8 @@ Partial Public Class DataConnection
         Catch Excep As Exception
             If Not myReader1 Is Nothing Then myReader1.Close()
             If Not Conn Is Nothing Then Conn.Close()
-            ' Unlike the other methods here, this one passes the error on to the caller, after the
-            ' reader and the connection have been closed.
+            ' Unlike the other methods here, this one passes the error on to the caller without a
+            ' message, after the reader and the connection have been closed.
             Throw Excep
         End Try
     End Function
