@@ -98,7 +98,7 @@ Partial Public Class DataConnection
                             Dim CM1 As New OleDbCommand(SB1.BuildStatements, Conn)
                             SB1.SetParameters(CM1)
                             CM1.ExecuteNonQuery()
-                            R.Schedule(i).ID = Me(Conn)
+                            If IsInsert1 Then R.Schedule(i).ID = Me(Conn)
                         End If
                     Next
                 End If
