@@ -136,7 +136,7 @@ Partial Public Class DataConnection
                                    "payments.SSPYTD, payments.SMPYTD, payments.OSPPYTD, payments.SAPYTD, " &
                                    "payments.ASPPYTD, payments.ShPPYTD, payments.StudentLoanRecovered, payments.PostGradLoan, payments.SPBPYTD, payments.SNCPYTD " &
                                    "FROM payments LEFT JOIN NILettersV ON payments.paymentID = NILettersV.paymentID " &
-                                   "WHERE payments.employeeID=? " &
+                                   "WHERE payments.employeeID=? AND payments.PmtDate>=? AND payments.PmtDate<=? " &
                                    "GROUP BY payments.PmtDate, payments.WeekNo, payments.MonthNo, payments.TaxDeductedOrRefunded, " &
                                     "NILettersV.paymentID, payments.GrossPay, payments.NonTaxOrNICPmt, payments!FTDTaxablePay, payments!TaxablePay, " &
                                    "payments.SSPYTD, payments.SMPYTD, payments.OSPPYTD, payments.SAPYTD, " &
