@@ -50,8 +50,8 @@ Partial Public Class DataConnection
                     ' connection.
                     If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
                 Next
-                If CN IsNot Nothing Then CN.Close()
             End If
+            If CN IsNot Nothing Then CN.Close()
 
         Catch ex As Exception
             ' The reader is closed before the connection it belongs to.
