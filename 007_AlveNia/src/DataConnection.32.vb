@@ -471,7 +471,7 @@ Partial Public Class DataConnection
                     arcID = CLng(Me(conn))
                 End If
             End If
-            conn.Close()
+            If conn IsNot Nothing Then conn.Close()
         Catch ex As Exception
             If conn IsNot Nothing Then conn.Close()
             MsgBox(ex.Message)
@@ -502,7 +502,7 @@ Partial Public Class DataConnection
                 cmdP32.Parameters.AddWithValue("[prID]", prID)
                 cmdP32.ExecuteNonQuery()
             End If
-            conn.Close()
+            If conn IsNot Nothing Then conn.Close()
         Catch ex As Exception
             If conn IsNot Nothing Then conn.Close()
             MsgBox(ex.Message)
