@@ -497,8 +497,8 @@ Partial Public Class DataConnection
 
                 DR.Close()
             Catch ex As Exception
-                ' Any query failure gives 0, which callers cannot tell apart from no match.
-                GetEIDForExtRef = 0
+                ' A query failure is passed on to the caller instead of being reported as no match.
+                Throw
             End Try
         End Get
     End Property
@@ -530,7 +530,7 @@ Partial Public Class DataConnection
                 DR.Close()
 
             Catch ex As Exception
-                GetEIDForWkNo = 0
+                Throw
             End Try
 
         End Get
@@ -560,7 +560,7 @@ Partial Public Class DataConnection
 
                 DR.Close()
             Catch ex As Exception
-                GetEIDForNINO = 0
+                Throw
             End Try
         End Get
     End Property
