@@ -262,8 +262,7 @@ Partial Public Class DataConnection
     End Sub
 
     Private Sub SetIsPaidFlags(ByVal con As OleDbConnection, ByVal A() As String, ByVal Typ As String, ByVal IsPaid As Boolean)
-        ' Any failure here, including a non-numeric ID, is swallowed. The caller gets no sign that
-        ' the flags were left unchanged.
+        ' Any failure here, including a non-numeric ID, is passed on to the caller.
         Try
             If A IsNot Nothing Then
                 Dim SID As String = ""
@@ -294,6 +293,7 @@ Partial Public Class DataConnection
                 End If
             End If
         Catch Exp As System.Exception
+            Throw Exp
         End Try
     End Sub
 
