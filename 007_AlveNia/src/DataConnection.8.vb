@@ -180,7 +180,7 @@ Partial Public Class DataConnection
                 DR = CMD.ExecuteReader
                 If DR.Read Then
                     PIT = CDecS(GetText(DR, "TDOR"))
-                    SLR = CDecS(GetText(DR, "SLR"))
+                    SLR = CDecS(GetText(DR, "SLR")) + CDecS(GetText(DR, "PGL"))
                 End If
                 If DR IsNot Nothing Then DR.Close()
                 ' Gross NICs are employer plus employee contributions. The inner join to
