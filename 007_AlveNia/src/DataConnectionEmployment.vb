@@ -246,9 +246,10 @@ Partial Public Class DataConnection
             ' Nothing here undoes the writes that already ran. If a later step throws, the earlier
             ' statements stay in the database.
             If connLocal IsNot Nothing Then connLocal.Close()
-            ' The error is shown to the user and not rethrown, so the caller cannot tell whether
-            ' the save failed.
+            ' The error is shown to the user and then rethrown, so the caller can tell that the
+            ' save failed.
             MsgBox(ex.Message)
+            Throw
         End Try
     End Sub
 
