@@ -428,7 +428,6 @@ Partial Public Class DataConnection
                 Con = conObj.Con
             End If
 
-            Con = Connection
             If Con IsNot Nothing Then
                 RtrnVal = NumberOfSubmittedRecords(Con, CLongS(id), TYSD)
                 If NoClose Then
