@@ -283,7 +283,7 @@ Friend Class SQLBuilder
             ' Both the "<NULL>" marker and an empty value are sent as DBNull, so the column is
             ' stored as null.
             If _Values(i) = "<NULL>" Or _Values(i) = "" Then
-                Cmd.Parameters.AddWithValue("[" & _Names(i) & "]", DBNull.Value)
+                If _Names(i) <> "" Then Cmd.Parameters.AddWithValue("[" & _Names(i) & "]", DBNull.Value)
             Else
                 AddParam(Cmd, _Names(i), _Values(i))
             End If
