@@ -205,10 +205,10 @@ Public Module GeneralCalcs
                         If CDate(PPD) > SD Then SD = CDate(PPD)
                 End Select
             End If
-            Select Case PPD
+            Select Case ESD
                 Case "" : 'Do nothing
                 Case Else
-                    If CDate(PPD) > SD Then SD = CDate(PPD)
+                    If CDate(ESD) > SD Then SD = CDate(ESD)
             End Select
             ' Both ends count, so 6 April to 15 April gives 10 days. A start after the end is
             ' clamped to one day below.
