@@ -146,7 +146,7 @@ Public Class Payments
             .ItemsSubjectToClass1NIC = Convertors.FormatC2(SubToClass1NIC)
             .EmpeeContribnsNotPaid = Convertors.FormatC2(EmpeeContribnsNotPaid)
             .StudentLoanRecovered = Convertors.FormatC2(StudentLoan)
-            .TaxDeductedOrRefunded = Format(Tax)
+            .TaxDeductedOrRefunded = Convertors.FormatC2(Tax)
             .OnStrike = Convertors.IIf(OnStrike, "yes", "")
             .UnpaidAbsence = Convertors.IIf(UnpaidAbsence, "yes", "")
             .SSPYTD = Convertors.FormatC2(TotalSSP)
