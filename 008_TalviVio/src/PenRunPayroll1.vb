@@ -306,8 +306,8 @@ Public Class PenRunPayroll1
         Dim lngEmpID As Long
         Dim blnPID As Boolean
         blnPID = False
-        If VPPBtn.Visible Then
-            If lvEmp.SelectedItems.Count = 1 And ViewPayment IsNot Nothing Then
+        If EPPBtn.Visible Then
+            If lvEmp.SelectedItems.Count = 1 And AddPayment IsNot Nothing Then
                 itm = lvEmp.SelectedItems(0)
                 If CStr(itm.SubItems(6).Tag) <> "" Then
                     If CDecL(itm.SubItems(6).Tag) >= 0 Then
