@@ -382,8 +382,8 @@ Module Properties
             Dim X As String = UserSettings("HSDRTI/PrintSettings/PrePrintedP45")
             PrePrintedP45 = SToB(X)
             ' Reading writes the value straight back. That creates a missing element and saves the
-            ' file on every read, and the write-back needs the file to exist.
-            UserSettings("HSDRTI/PrintSettings/PrePrintedP45") = X
+            ' file on every read, and the write-back is skipped when the file does not exist.
+            If Dir(UserSettingsFile) <> "" Then UserSettings("HSDRTI/PrintSettings/PrePrintedP45") = X
         End Get
         Set(ByVal Value As Boolean)
             Dim X As String
@@ -397,7 +397,7 @@ Module Properties
             Dim X As String = UserSettings("HSDRTI/PrintSettings/FullP60Print")
             FullP60Print = SToB(X)
             ' Same write-back on read as PrePrintedP45.
-            UserSettings("HSDRTI/PrintSettings/FullP60Print") = X
+            If Dir(UserSettingsFile) <> "" Then UserSettings("HSDRTI/PrintSettings/FullP60Print") = X
         End Get
         Set(ByVal Value As Boolean)
             Dim X As String
@@ -523,7 +523,7 @@ Module Properties
             Dim X As String = UserSettings("HSDRTI/PrintSettings/FlagPayslipsForPrinting")
             FlagPayslipsForPrinting = SToB(X)
             ' Same write-back on read as PrePrintedP45.
-            UserSettings("HSDRTI/PrintSettings/FlagPayslipsForPrinting") = X
+            If Dir(UserSettingsFile) <> "" Then UserSettings("HSDRTI/PrintSettings/FlagPayslipsForPrinting") = X
         End Get
         Set(ByVal Value As Boolean)
             Dim X As String
@@ -537,7 +537,7 @@ Module Properties
             Dim X As String = UserSettings("HSDRTI/PrintSettings/PaySlipsAsSingleDoc")
             PRINTPAYSLIPSASSINLGEDOCUMENT = SToB(X)
             ' Same write-back on read as PrePrintedP45.
-            UserSettings("HSDRTI/PrintSettings/PaySlipsAsSingleDoc") = X
+            If Dir(UserSettingsFile) <> "" Then UserSettings("HSDRTI/PrintSettings/PaySlipsAsSingleDoc") = X
         End Get
         Set(ByVal Value As Boolean)
             Dim X As String
@@ -596,7 +596,7 @@ Module Properties
             Dim X As String = UserSettings("HSDRTI/Email/UseOutlook")
             UseOutlookToSendEmail = SToB(X)
             ' Same write-back on read as PrePrintedP45.
-            UserSettings("HSDRTI/Email/UseOutlook") = X
+            If Dir(UserSettingsFile) <> "" Then UserSettings("HSDRTI/Email/UseOutlook") = X
         End Get
         Set(ByVal value As Boolean)
             ' Unlike the print flags, false is stored as "0" rather than "".
@@ -611,7 +611,7 @@ Module Properties
             Dim X As String = UserSettings("HSDRTI/Email/UseSMTP")
             UseSMTPToSendEmail = SToB(X)
             ' Same write-back on read as PrePrintedP45.
-            UserSettings("HSDRTI/Email/UseSMTP") = X
+            If Dir(UserSettingsFile) <> "" Then UserSettings("HSDRTI/Email/UseSMTP") = X
 
         End Get
         Set(ByVal Value As Boolean)
