@@ -245,7 +245,7 @@ Public Class frmSetup
             Arr = Split(F, "\")
             Fil = Arr(UBound(Arr))
             FLngth = Len(Fil)
-            AVal = Val(Trim(Mid(Fil, Lngth, FLngth - Lngth)))
+            AVal = Val(Trim(Mid(Fil, Start, FLngth - Start - ELngth + 1)))
             If AVal > AFN Then AFN = AVal
 
             F = Dir$()
