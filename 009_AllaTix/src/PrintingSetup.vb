@@ -69,7 +69,7 @@ Public Class PrintingSetup
     Private Function IsNumber(ByVal A As String) As Boolean
         IsNumber = False
         If A <> "" Then
-            Dim pattern As String = "^0|[1-9][,0-9]*|0[\.][0-9]*|[1-9][0-9]*[\.][0-9]*$"
+            Dim pattern As String = "^-?(0|[1-9][,0-9]*|0?[\.][0-9]*|[1-9][,0-9]*[\.][0-9]*)$"
             IsNumber = System.Text.RegularExpressions.Regex.IsMatch(A, pattern)
         End If
     End Function
@@ -80,7 +80,7 @@ Public Class PrintingSetup
             Dim sPtn As String
             ' Once the text holds a decimal point a second one is refused; a minus sign is
             ' accepted at any position.
-            If System.Text.RegularExpressions.Regex.IsMatch(TB.Text, "^[0-9]*[\.][0-9]*$") Then
+            If System.Text.RegularExpressions.Regex.IsMatch(TB.Text, "[\.]") Then
                 sPtn = "[0-9\-]"
             Else
                 sPtn = "[\-0-9\.]"
