@@ -100,8 +100,10 @@ Public Class ASPPSchedule
         Dim frm As New ASPPCalc
         frm.LoadData(m_PayrollID, m_EmployeeID)
         frm.ShowDialog()
+        frm.Dispose()
         ' Reload so any rows created in the setup dialog appear.
         PopLV()
+        SetUpSchBtn.Visible = (lvPymtSched.Items.Count = 0)
 
     End Sub
 
