@@ -23,7 +23,7 @@ Module DPS
     ''' without a namespace manager. Prefixes on attributes are left as they are.
     ''' </summary>
     Private Function stripDocumentNamespace(ByVal xml As String) As String
-        Return Regex.Replace(Regex.Replace(Regex.Replace(Regex.Replace(xml, " xmlns:[^=]*=""" & ".*" & """", ""), " xmlns=""" & "[^""" & "=]*" & """", ""), "<[^/ =""" & ">]*:", "<"), "</[^/ =""" & ">]*:", "</")
+        Return Regex.Replace(Regex.Replace(Regex.Replace(Regex.Replace(xml, " xmlns:[^=]*=""" & "[^""" & "]*" & """", ""), " xmlns=""" & "[^""" & "=]*" & """", ""), "<[^/ =""" & ">]*:", "<"), "</[^/ =""" & ">]*:", "</")
     End Function
     ''' <summary>
     ''' DObj is ByRef. On the first call it is Nothing and becomes a new document built from xml.
@@ -172,7 +172,9 @@ Module DPS
         Dim objXmlDoc As XmlDocument
         objXmlDoc = New XmlDocument
         Dim s As String
-        s = XSL(Typ) & stripDocumentNamespace(xml)
+        s = stripDocumentNamespace(xml)
+        Dim decl As Match = Regex.Match(s, "^<\?xml\s[^?]*\?>")
+        s = s.Insert(decl.Length, XSL(Typ))
         objXmlDoc.LoadXml(s)
 
         Dim nr As XmlElement = Nothing
