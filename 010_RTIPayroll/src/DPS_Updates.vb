@@ -5,7 +5,7 @@ Module DPS_Updates
     ''' <summary>
     ''' Matches yyyy-MM-dd for years 2000–2999. Day 30 is never accepted for February.
     ''' </summary>
-    Const DateString = "^(2[0-9]{3})-((0[1-9]|1[0-2])-(0[1-9]|[12][0-9])|(0[13-9]|1[0-2])-(30)|(0[13878]|1[02])-(31))$"
+    Const DateString = "^(2[0-9]{3})-((0[1-9]|1[0-2])-(0[1-9]|[12][0-9])|(0[13-9]|1[0-2])-(30)|(0[13578]|1[02])-(31))$"
     ''' <summary>
     ''' Any Typ other than P6 or P9 does nothing.
     ''' </summary>
