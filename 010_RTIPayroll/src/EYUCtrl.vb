@@ -172,7 +172,9 @@ Public Class EYUCtrl
         If yearSwitchOverDate >= thisMonth Then
             yearSwitchOverDate = yearSwitchOverDate.AddYears(-1)
         End If
-        Me.PTY = yearSwitchOverDate.Year
+        If cboTY.SelectedIndex = -1 Then
+            Me.PTY = yearSwitchOverDate.Year
+        End If
 
         My.Application.DataCon.PopulatePRCB(cboPayroll, True)
         If SelectedPayrollID >= 0 Then
