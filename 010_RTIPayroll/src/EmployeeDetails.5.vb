@@ -15,6 +15,7 @@ Partial Public Class employeeDetails
                                         .SaveSub = New Delegates.SavePartnerDetails(AddressOf SavePartnerDetails),
                                         .ValidateFunction = New Delegates.ValidatePartnerDetails(AddressOf ValidatePartnerDetails)}
     NewFrm.ShowDialog()
+    NewFrm.Dispose()
   End Sub
 
   Private Sub LoadStarterDetails(frm As Starter)
@@ -197,6 +198,7 @@ Partial Public Class employeeDetails
     ElseIf frm.optEE.Checked Then
       _StartingForm = "EE"
     Else
+      _StartingForm = ""
       StartDate.Text = frm.StartDate.Text
     End If
 
@@ -231,9 +233,9 @@ Partial Public Class employeeDetails
       End If
     End If
 
-    ' A non-numeric or empty year stores an empty date, which matches the IsDate check used when
+    ' A non-numeric, empty or out-of-range year stores an empty date, which matches the IsDate check used when
     ' loading.
-    If IsNumeric(frm.PFTDYear.Text) Then
+    If IsNumeric(frm.PFTDYear.Text) AndAlso CDbl(frm.PFTDYear.Text) >= Date.MinValue.Year AndAlso CDbl(frm.PFTDYear.Text) <= Date.MaxValue.Year Then
       _PFTDTaxYearEndDate = toDBDt(New Date(CInt(frm.PFTDYear.Text), CInt(frm.PFTDMonth.Text), CInt(frm.PFTDDay.Text)))
     Else
       _PFTDTaxYearEndDate = ""
@@ -443,5 +445,6 @@ Partial Public Class employeeDetails
                                       .SaveData = New Delegates.SaveGPCalc(AddressOf SaveGPCalc),
                                       .ValidateData = New Delegates.ValidateGPCalc(AddressOf ValidateGPCalc)}
     NewFrm.ShowDialog()
+    NewFrm.Dispose()
   End Sub
 End Class
