@@ -179,7 +179,7 @@ Public Class ExportPayData
                     End If
                     tmpx = Replace(tmpx, vbCrLf, Chr(13))
                     If myx > 0 Then CSVline &= ","
-                    CSVline &= """" & tmpx & """"
+                    CSVline &= """" & Replace(tmpx, """", """""") & """"
 
                 Next
                 strOutput.WriteLine(CSVline)
@@ -188,8 +188,9 @@ Public Class ExportPayData
             strOutput.Close()
             SetPB(PB, 2)
         Catch ex As Exception
-            ' On any failure the writer is closed and the export stops without a message.
+            ' On any failure the writer is closed, the export stops and the error is shown.
             If strOutput IsNot Nothing Then strOutput.Close()
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -267,6 +268,7 @@ Public Class ExportPayData
         ' listing.
         If Forced OrElse chkYTD.Checked <> YTDListview Then
             With SortedLV1.Columns
+                .Clear()
                 .Add("colPR", "PAYE Ref", 100, HorizontalAlignment.Left, "")
                 .Add("colEmpName", "Employee Name", 100, HorizontalAlignment.Left, "")
                 .Add("colWksNo", "Works No", 100, HorizontalAlignment.Left, "")
