@@ -125,7 +125,8 @@ Friend Class FolderViewer
     Private Sub lvFiles_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lvFiles.DoubleClick
         ' The double-click event carries no position, so the hit test uses the point recorded by
         ' the last MouseDown.
-        OpenItem((lvFiles.GetItemAt(curX, curY)))
+        Dim Itm As System.Windows.Forms.ListViewItem = lvFiles.GetItemAt(curX, curY)
+        If Not (Itm Is Nothing) Then OpenItem(Itm)
 
     End Sub
 	Private curX As Single
