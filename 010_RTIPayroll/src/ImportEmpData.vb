@@ -275,6 +275,7 @@ Public Class ImportEmpData
         If Properties.UsePAYERefFromSS = False And cboPayrolls.SelectedIndex < 0 Then MsgBox("Please select a payroll", MsgBoxStyle.Exclamation, "   Missing Value") : cboPayrolls.Focus() : Exit Sub
         If ValidateHasPR() = False Then MsgBox("No records have been imported.", MsgBoxStyle.Exclamation, "   Missing Value") : ResetStatus = True : Me.Close() : Exit Sub
         Me.Cursor = Windows.Forms.Cursors.WaitCursor
+        ProcBtn.Enabled = False : CancelBTn.Enabled = False
         PB.Minimum = 0
         ' One step per row, plus a final step set only after the connection closes, so the bar
         ' fills only when every save is done.
@@ -282,6 +283,7 @@ Public Class ImportEmpData
         PB.Value = 0
         Dim ProcPRID As Long = 0
         Dim DBConn As AlveNia.DataConnection.ConnectionObj = My.Application.DataCon.Opencon
+        Try
         If Properties.UsePAYERefFromSS = False Then ProcPRID = SelectedPayrollID
         For i As Integer = 0 To Importer.RC - 1
             PB.Value = i + 1
@@ -371,7 +373,11 @@ Public Class ImportEmpData
                 My.Application.DataCon.SaveEmployee(EMP, ProcPRID, DBConn)
             End If
         Next
-        DBConn.Close()
+        Finally
+            DBConn.Close()
+            Me.Cursor = fC
+            ProcBtn.Enabled = True : CancelBTn.Enabled = True
+        End Try
         PB.Value = Importer.RC + 1
         ' close employee Import form
         Me.Cursor = fC
