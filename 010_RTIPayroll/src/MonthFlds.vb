@@ -33,6 +33,7 @@ Public Module Lists
 
         Public Property AltRef As Integer
             Get
+                If String.IsNullOrEmpty(m_AltRef) Then Return 0
                 Return m_AltRef
             End Get
             Set(value As Integer)
