@@ -221,7 +221,7 @@ Public Module MoveXSL
             ' These types take one stylesheet named after the type, and all others get the full
             ' DPS set.
             Case "RTI", "AR", "NOT"
-                MoveFile(Typ, DF)
+                MoveFile(Typ.Trim(), DF)
             Case Else
                 MoveDPSFiles(Typ, DF)
         End Select
