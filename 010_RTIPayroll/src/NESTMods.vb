@@ -163,8 +163,11 @@ Module NESTMods
                         GetUpdateContVals(file, EmpRef, ContRef, Amt, EPED, EPSD, DueDate, PaymentSource, Frequency)
                         Dim DC As New DataConnection(PayrollsFile, "VELROLIX243860")
                         DC.OpenNestDBCon()
-                        DC.SaveContSchedule(OwnerID, EmpRef, ContRef, Amt, Stat, EPED, EPSD, DueDate, PaymentSource, Frequency)
-                        DC.CloseNestDBCon()
+                        Try
+                            DC.SaveContSchedule(OwnerID, EmpRef, ContRef, Amt, Stat, EPED, EPSD, DueDate, PaymentSource, Frequency)
+                        Finally
+                            DC.CloseNestDBCon()
+                        End Try
                     ' Setup detail replies store nothing here.
                     Case NEST_GetSetupDetails
                     Case NEST_ApprovePayment
@@ -172,8 +175,11 @@ Module NESTMods
                         GetApprPaytVals(file, ContRef)
                         Dim DC As New DataConnection(PayrollsFile, "VELROLIX243860")
                         DC.OpenNestDBCon()
-                        DC.NESTSetSchedstat(OwnerID, NEST_STAT_AP)
-                        DC.CloseNestDBCon()
+                        Try
+                            DC.NESTSetSchedstat(OwnerID, NEST_STAT_AP)
+                        Finally
+                            DC.CloseNestDBCon()
+                        End Try
                     Case NEST_GetReqSched
                         ProcessNESTGetReqSchedFile(OwnerID, file)
                 End Select
@@ -205,6 +211,7 @@ Module NESTMods
             res = GetValue(Doc, N, NSM)
             Dim DC As New DataConnection(PayrollsFile, "VELROLIX243860")
             DC.OpenNestDBCon()
+            Try
             ' An empty schedule list leaves the stored schedules unchanged; the connection is
             ' still opened and closed.
             Dim nl As XmlNodeList = Doc.SelectNodes("rsp:RetrieveSchedulesResponse/rsp:ScheduleDetails", NSM)
@@ -244,7 +251,9 @@ Module NESTMods
                     DC.SaveContSchedule(prID, res, ScheduleRefNumber, 0, NEST_STAT_ACU, periodEndDate, periodStartDate, dueDate, empSource, frequency)
                 End If
             Next
-            DC.CloseNestDBCon()
+            Finally
+                DC.CloseNestDBCon()
+            End Try
         End Sub
 
         ''' <summary>
