@@ -63,7 +63,9 @@ Public Class OSPPSchedule
             Dim sppdlg As New SPPCalc
             Call sppdlg.LoadData(m_PayrollID, m_EmployeeID)
             sppdlg.ShowDialog()
+            sppdlg.Dispose()
             Call PopLV()
+            SetUpSchBtn.Visible = (lvPymtSched.Items.Count = 0)
         End If
     End Sub
 
