@@ -621,7 +621,7 @@ Public Class P32
                         ' one being typed in.
                         If Not (Item2 = 1) Or (Item2 = 0) Then ALRelevantPayToDate.Text = FormatC(P32Objs(SelectedMonthNo).ALRelevantPayToDate)
                         If Not (Item2 = 2) Or (Item2 = 0) Then ALAllowanceToDate.Text = FormatC(P32Objs(SelectedMonthNo).ALAllowanceToDate)
-                        If Not (Item2 = 3) Or (Item2 = 0) Then ALDueToDate.Text = FormatC(P32Objs(SelectedMonthNo).ALDueToDate)
+                        If Not (Item2 = 3) Or (Item2 = 0) Then ALDueToDate.Text = FormatCRemovePence(P32Objs(SelectedMonthNo).ALDueToDate)
                         If Not (Item2 = 4) Or (Item2 = 0) Then ALPreviouslyPaid.Text = FormatC(P32Objs(SelectedMonthNo).ALPreviouslyPaid)
                         If Not (Item2 = 5) Or (Item2 = 0) Then ALDueThisMonth.Text = FormatC(P32Objs(SelectedMonthNo).ALDueThisMonth)
                     End If
@@ -706,7 +706,7 @@ Public Class P32
     Private Sub TBValidating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) _
         Handles StudLoanDeds.Validating, PAYEIncTax.Validating, GrossNICs.Validating, SMPRec.Validating,
         SMPNIComp.Validating, OSPPRec.Validating, OSPPNIComp.Validating, ASPPRec.Validating, ASPPNIComp.Validating,
-        SAPRec.Validating, SAPNIComp.Validating, SPBPRec.Validating, SPBPNIComp.Validating,
+        SAPRec.Validating, SAPNIComp.Validating, SPBPRec.Validating, SPBPNIComp.Validating, SNCPRec.Validating, SNCPNIComp.Validating,
         IncTaxSubCont.Validating, CISDedMade.Validating, CISDedSuffered.Validating,
         TotDedsFromNICs.Validating, NetNICs.Validating, AmountDue.Validating, ALRelevantPayToDate.Validating,
         ALAllowanceToDate.Validating, ALPreviouslyPaid.Validating, ALDueThisMonth.Validating
