@@ -7,6 +7,7 @@ Module P32Calc
     ''' </summary>
     Public Function Recalc(ByVal m_pr As Long, ByVal TYS As String) As SolveTo.P32Rec()
         Dim DC As AlveNia.DataConnection.P32ConObj = My.Application.DataCon.OpenP32Con
+        Try
         Dim P32Rec(12) As SolveTo.P32Rec
         Dim DueThisPeriod(12) As Decimal
 
@@ -45,8 +46,10 @@ Module P32Calc
 
         Next
 
-        My.Application.DataCon.closeP32Con(DC)
         Return P32Rec
+        Finally
+        My.Application.DataCon.closeP32Con(DC)
+        End Try
     End Function
 
     ''' <summary>
@@ -399,6 +402,7 @@ Module P32Calc
         Dim ASPPRec As Decimal = CDecS(Rec.ASPPRec)
         Dim SAPRec As Decimal = CDecS(Rec.SAPRec)
         Dim SPBPRec As Decimal = CDecS(Rec.SPBPRec)
+        Dim SNCPRec As Decimal = CDecS(Rec.SNCPRec)
         Dim SMPNIComp As Decimal = CDecS(Rec.SMPNIComp)
         Dim OSPPNIComp As Decimal = CDecS(Rec.OSPPNIComp)
         Dim ASPPNIComp As Decimal = CDecS(Rec.ASPPNIComp)
@@ -447,7 +451,7 @@ Module P32Calc
         End If
 
         If i < 1 Then
-            DedNics = SSPRec + SMPRec + SMPNIComp + OSPPRec + OSPPNIComp + ASPPRec + ASPPNIComp + SAPRec + SAPNIComp + SPBPRec + SPBPNIComp + SNCPNIComp
+            DedNics = SSPRec + SMPRec + SMPNIComp + OSPPRec + OSPPNIComp + ASPPRec + ASPPNIComp + SAPRec + SAPNIComp + SPBPRec + SPBPNIComp + SNCPRec + SNCPNIComp
             Rec.TotDedsFromNICs = FormatC2(DedNics)
         End If
 
