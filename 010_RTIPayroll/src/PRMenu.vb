@@ -630,7 +630,7 @@ Public Class PRMenu
     Private Sub NotificationsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NotificationsToolStripMenuItem.Click
         If Not My.Application.AdvSetting.AllowSubmission Then Exit Sub
         Dim PRID As Long = SelectedPayrollID
-        If PRID < 0 Then
+        If PRID <= 0 Then
             MsgBox("Please select a payroll", MsgBoxStyle.Exclamation, "   Notifications")
             Exit Sub
         End If
@@ -850,7 +850,7 @@ Public Class PRMenu
 
     Private Sub RunPayroll()
         Dim PRID As Long = SelectedPayrollID
-        If PRID < 0 Then
+        If PRID <= 0 Then
             MsgBox("Please select the payroll that is to be ran.", MsgBoxStyle.Exclamation, "   Run Payroll")
             Exit Sub
         End If
