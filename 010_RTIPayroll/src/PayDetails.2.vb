@@ -42,9 +42,9 @@ Partial Public Class PayDetails
     Private IsPGLoan As Boolean = False
 
     Public Sub New()
-        SetFont()
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        SetFont()
     End Sub
 
     ''' <summary>
