@@ -447,7 +447,7 @@ Partial Public Class PayDetails
                 End If
                 PCEmpeePenConts.Text = FormatC2((pensionable * (CDecS(CBEmployeePC.Text) / 100)))
             ElseIf optCBAll.Checked Then
-                Dim pensionable As Decimal = CDecS(GPay.Text) + OtherSalSacrifice
+                Dim pensionable As Decimal = CDecS(GPay.Text) - CDecS(PayNotSubjectToNic.Text) + OtherSalSacrifice
                 If Me.IsFamliyLeave Then
                     pensionable = CDecS(AEFLPenEarnEmpeeConts.Text)
                 End If
@@ -466,7 +466,7 @@ Partial Public Class PayDetails
             ElseIf optCBBasicEmp.Checked Then
                 PCEmperPenConts.Text = FormatC2((CDecS(BasicPay.Text) * (CDecS(CBEmployerPC.Text) / 100)))
             ElseIf optCBAllEmp.Checked Then
-                Dim pensionable As Decimal = CDecS(GPay.Text) + OtherSalSacrifice
+                Dim pensionable As Decimal = CDecS(GPay.Text) - CDecS(PayNotSubjectToNic.Text) + OtherSalSacrifice
                 PCEmperPenConts.Text = FormatC2((pensionable * (CDecS(CBEmployerPC.Text) / 100)))
             ElseIf optCBQualEmp.Checked Then
                 PCEmperPenConts.Text = FormatC2((CDecS(PCGrossQualEarn.Text) * (CDecS(CBEmployerPC.Text) / 100)))
@@ -581,7 +581,7 @@ Partial Public Class PayDetails
         ACD.m_AEEmployeeCont = CBEmployeePC.Text
         ACD.m_AEEmployeeContAmt = CBEmployeeAmt.Text
         ACD.m_AETaxRelief = _AETaxRelief
-        ACD.m_AECalcBasisEmp = _AECalcBasisEmp
+        ACD.m_AECalcBasisEmp = _AECalcBasisEmpr
         ACD.m_AEEmployerCont = CBEmployerPC.Text
         ACD.m_AEEmployerContAmt = CBEmployerAmt.Text
         ACD.m_AEStat = _AEStatus
