@@ -15,9 +15,9 @@ Public Module PaymentValidation
         If PD.Date >= #4/6/2024# Then
             ' Fails from the 25th birthday on, e.g. born 10/03/2000 fails from 10/03/2025. A blank
             ' BD also fails, as age cannot be shown; a non-date BD makes CDate throw.
-            If NIL = "H" And ((BD <> "" AndAlso CDate(BD).AddYears(25).AddDays(-1) < PD) Or (BD = "")) Then
+            If NIL = "H" AndAlso ((BD <> "" AndAlso CDate(BD).AddYears(25).AddDays(-1) < PD) Or (BD = "")) Then
                 ValidUnder21NILMsg = "The NI category letter selected for this employee can only be used if the employee is under the age of 25."
-            ElseIf (NIL = "M" Or NIL = "Z") And ((BD <> "" AndAlso CDate(BD).AddYears(21).AddDays(-1) < PD) Or (BD = "")) Then
+            ElseIf (NIL = "M" Or NIL = "Z") AndAlso ((BD <> "" AndAlso CDate(BD).AddYears(21).AddDays(-1) < PD) Or (BD = "")) Then
                 ValidUnder21NILMsg = "The NI category letter selected for this employee can only be used if the employee is under the age of 21."
             ElseIf IsDate(BD) Then
                 If CDate(BD).AddYears(21).AddDays(-1) >= PD AndAlso
@@ -26,9 +26,9 @@ Public Module PaymentValidation
             End If
 
         ElseIf PD.Date >= #4/6/2016# Then
-            If NIL = "H" And ((BD <> "" AndAlso CDate(BD).AddYears(25).AddDays(-1) < PD) Or (BD = "")) Then
+            If NIL = "H" AndAlso ((BD <> "" AndAlso CDate(BD).AddYears(25).AddDays(-1) < PD) Or (BD = "")) Then
                 ValidUnder21NILMsg = "The NI category letter selected for this employee can only be used if the employee is under the age of 25."
-            ElseIf (NIL = "I" Or NIL = "K" Or NIL = "M" Or NIL = "Z") And ((BD <> "" AndAlso CDate(BD).AddYears(21).AddDays(-1) < PD) Or (BD = "")) Then
+            ElseIf (NIL = "I" Or NIL = "K" Or NIL = "M" Or NIL = "Z") AndAlso ((BD <> "" AndAlso CDate(BD).AddYears(21).AddDays(-1) < PD) Or (BD = "")) Then
                 ValidUnder21NILMsg = "The NI category letter selected for this employee can only be used if the employee is under the age of 21."
             ElseIf IsDate(BD) Then
                 If (CDate(BD).AddYears(21).AddDays(-1) >= PD) AndAlso
@@ -38,7 +38,7 @@ Public Module PaymentValidation
 
         ElseIf PD >= #4/6/2015# Then
 
-            If (NIL = "I" Or NIL = "K" Or NIL = "M" Or NIL = "Z") And ((BD <> "" AndAlso CDate(BD).AddYears(21).AddDays(-1) < PD) Or (BD = "")) Then
+            If (NIL = "I" Or NIL = "K" Or NIL = "M" Or NIL = "Z") AndAlso ((BD <> "" AndAlso CDate(BD).AddYears(21).AddDays(-1) < PD) Or (BD = "")) Then
                 ValidUnder21NILMsg = "The NI category letter selected for this employee can only be used if the employee is under the age of 21."
             ElseIf IsDate(BD) Then
                 If (CDate(BD).AddYears(21).AddDays(-1) >= PD) AndAlso
