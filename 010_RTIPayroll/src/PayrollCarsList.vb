@@ -32,6 +32,7 @@ Public Class PayrollCarsList
         ' Add passes ID 0, where View passes the selected row's Tag.
         CarRec.LoadRec(PayrollID, EmployeeID, 0)
         CarRec.ShowDialog()
+        CarRec.Dispose()
 
         If IsDupl <> 0 Then
             LoadLists()
@@ -56,6 +57,7 @@ Public Class PayrollCarsList
         Dim CarRec As New PayrolledCar
         CarRec.LoadRec(PayrollID, EmployeeID, ID)
         CarRec.ShowDialog()
+        CarRec.Dispose()
 
         ' Reloads after the dialog closes so any changes show in the list.
         LoadLists()
