@@ -320,8 +320,8 @@ Public Class PayrolledCar
             ' A blank fuel cash equivalent is valid only when neither free-fuel date is filled.
             If FreeFuelCashEquiv.Text = "" Then Return Not ff
             If _
-                Not IsNumeric(FreeFuelCashEquiv.Text) OrElse CDec(CDecS(CashEquiv.Text)) < -999999999.99 OrElse _
-                CDec(CDecS(CashEquiv.Text)) > 999999999.99 Then Return False
+                Not IsNumeric(FreeFuelCashEquiv.Text) OrElse CDec(CDecS(FreeFuelCashEquiv.Text)) < -999999999.99 OrElse _
+                CDec(CDecS(FreeFuelCashEquiv.Text)) > 999999999.99 Then Return False
             Return True
         End Get
     End Property
