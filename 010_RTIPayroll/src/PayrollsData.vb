@@ -1,12 +1,12 @@
 Imports System.Xml
 Module PayrollsData
     ''' <summary>
-    ''' Load throws if the file does not exist. The other overload with one container also loads
-    ''' without checking.
+    ''' The file is loaded only if it exists. The other overload with one container also checks
+    ''' first.
     ''' </summary>
     Public Sub SavePRRec(ByRef frm As Form, ByRef i As Integer)
         Dim X As New XmlDocument
-        X.Load(Properties.PayrollsFile)
+        If Dir$(Properties.PayrollsFile, FileAttribute.Hidden) <> "" Then X.Load(Properties.PayrollsFile)
         Dim PayrollsNode As XmlNode = X.SelectSingleNode("Payrolls")
         If PayrollsNode Is Nothing Then
             If X.DocumentElement IsNot Nothing Then X.RemoveChild(X.DocumentElement)
@@ -36,7 +36,7 @@ Module PayrollsData
     End Sub
     Public Sub SavePRRec(ByRef frm As GroupBox, ByRef i As Integer)
         Dim X As New XmlDocument
-        X.Load(Properties.PayrollsFile)
+        If Dir$(Properties.PayrollsFile, FileAttribute.Hidden) <> "" Then X.Load(Properties.PayrollsFile)
         Dim PayrollsNode As XmlNode = X.SelectSingleNode("Payrolls")
         If PayrollsNode Is Nothing Then
             If X.DocumentElement IsNot Nothing Then X.RemoveChild(X.DocumentElement)
