@@ -160,9 +160,9 @@ Public Class Payslips
                 RecCount = UBound(PaySlips) + 1
                 payslipOK = True
             End If
-            ' The email object is opened only when some row is emailed. That check runs before
-            ' hasEMOK is cleared for internal use below.
-            If payslipOK And hasEMOK Then payslipOK = OpenObj(ed, True)
+            ' The email object is opened only when some row is emailed and this is not internal
+            ' use. That check runs before hasEMOK is cleared for internal use below.
+            If payslipOK And hasEMOK And Not InternalUse Then payslipOK = OpenObj(ed, True)
             If InternalUse Then hasEMOK = False
             If payslipOK Then
 
