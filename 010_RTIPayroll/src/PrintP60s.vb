@@ -245,7 +245,8 @@ Public Class PrintP60s
         Dim P60Pr As Payroll = My.Application.DataCon.GetPayroll(prID, Nothing)
         Dim thisP60 As P60Rec = My.Application.DataCon.GetP60Rec(prID, TYED, p60ID)
         ' NI rows are sorted before rows 1 to 4 are picked out for the four NI lines on the form.
-        If Not thisP60 Is Nothing Then thisP60.SortNI()
+        If thisP60 Is Nothing Then Return
+        thisP60.SortNI()
         Dim NI1 As P6NILandV = thisP60.NIL_No(1)
         Dim NI2 As P6NILandV = thisP60.NIL_No(2)
         Dim NI3 As P6NILandV = thisP60.NIL_No(3)
@@ -278,7 +279,8 @@ Public Class PrintP60s
     Private Sub PrintP60singleDoc(ByVal PObj As TemplatePrinter, ByVal prID As Long, ByVal p60ID As Long, ByVal TYED As DateTime, ByVal di As Long)
         Dim P60Pr As Payroll = My.Application.DataCon.GetPayroll(prID, Nothing)
         Dim thisP60 As P60Rec = My.Application.DataCon.GetP60Rec(prID, TYED, p60ID)
-        If Not thisP60 Is Nothing Then thisP60.SortNI()
+        If thisP60 Is Nothing Then Return
+        thisP60.SortNI()
         Dim NI1 As P6NILandV = thisP60.NIL_No(1)
         Dim NI2 As P6NILandV = thisP60.NIL_No(2)
         Dim NI3 As P6NILandV = thisP60.NIL_No(3)
@@ -398,13 +400,15 @@ Public Class PrintP60s
                                     ' ticked row or only the rows not flagged for email.
                                     If PrintEmployee Then tot = lvFiltered.CheckedItems.Count
                                     PObj.SingleDocPrintP60Init(tot, PayrollNameForMulti)
+                                    Dim pos As Long = 0
                                     For itm As Integer = 0 To lvFiltered.CheckedItems.Count - 1
                                         Dim thisitm As ListViewItem = lvFiltered.CheckedItems.Item(itm)
                                         ' Tag holds "payrollID,p60ID"; rec(0) picks the payroll
                                         ' and rec(1) the P60 record.
                                         Dim rec() As String = CStr(thisitm.Tag).Split(",")
                                         If PrintEmployee Or Not RTI.SToB(thisitm.SubItems(4).Text) Then
-                                            PrintP60singleDoc(PObj, CDecI(rec(0)), CDecL(rec(1)), EndDate, itm)
+                                            PrintP60singleDoc(PObj, CDecI(rec(0)), CDecL(rec(1)), EndDate, pos)
+                                            pos += 1
                                         End If
                                         thisitm = Nothing
                                     Next
