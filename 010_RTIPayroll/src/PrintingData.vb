@@ -31,9 +31,9 @@ Public Module PrintingData
 
         Dim SB As New StringBuilder
         ' translate removes the hyphens, so stored yyyy-MM-dd dates compare as numbers against
-        ' yyyyMMdd. Each bound matches if any Payment meets it. PTY moves the range back one tax
-        ' year.
-        SB.AppendFormat("Employment[(translate(Payment/PmtDate,'-','')>={0}) and (translate(Payment/PmtDate,'-','')<={1})]/NILettersAndValues",
+        ' yyyyMMdd. An Employment matches if any one Payment falls within both bounds. PTY moves
+        ' the range back one tax year.
+        SB.AppendFormat("Employment[Payment[(translate(PmtDate,'-','')>={0}) and (translate(PmtDate,'-','')<={1})]]/NILettersAndValues",
                         Format(SD, "yyyyMMdd"),
                         Format(ND, "yyyyMMdd"))
         Return EN.SelectNodes(SB.ToString)
@@ -43,7 +43,7 @@ Public Module PrintingData
         If PTY Then SD = SD.AddYears(-1)
         Dim ND As Date = SD.AddYears(1).AddDays(-1)
         Dim SB As New StringBuilder
-        SB.AppendFormat("Employment[(translate(Payment/PmtDate,'-','')>={0}) and (translate(Payment/PmtDate,'-','')<={1})]",
+        SB.AppendFormat("Employment[Payment[(translate(PmtDate,'-','')>={0}) and (translate(PmtDate,'-','')<={1})]]",
                         Format(SD, "yyyyMMdd"),
                         Format(ND, "yyyyMMdd"))
         Return EN.SelectNodes(SB.ToString)
