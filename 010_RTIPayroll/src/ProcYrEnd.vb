@@ -171,13 +171,13 @@ Public Class ProcYrEnd
         Dim xD As String
         xRes = False
         Try
-            ' Any exception, such as an unparseable stored date, counts as not due.
+            ' Any exception, such as an unparseable stored date, is shown and counts as not due.
             xD = My.Application.DataCon.GetPayroll(prID, Nothing).CurrTaxYrEndDate
             ' A blank stored date is treated as 5 April 2014.
             If xD = "" Then xD = "2014-04-05"
             If CDate(xD) = EndDate Then xRes = True
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "   Process Year End")
         End Try
 
 
