@@ -809,7 +809,7 @@ Module Properties
                 End If
             Catch ex As Exception
             End Try
-            EmploymentAllowance = CDec(P)
+            EmploymentAllowance = If(P = "", 0D, CDec(P))
         End Get
     End Property
 
@@ -888,7 +888,8 @@ Module Properties
         Dim ED As Date = YE.AddDays(-1)
         Dim PR As Payroll = My.Application.DataCon.GetPayroll(prID, con)
         If PR.CurrTaxYrEndDate <> "" Then
-            Date.TryParse(PR.CurrTaxYrEndDate, ED)
+            Dim T As Date
+            If Date.TryParse(PR.CurrTaxYrEndDate, T) Then ED = T
         End If
         '   return values
         GetPRTYED = ED
