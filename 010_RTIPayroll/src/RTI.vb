@@ -256,6 +256,7 @@ Module RTI
                     .AdvSetting = My.Application.AdvSetting
                     .AppDataPath = Properties.AppDataPath
                     .ShowDialog()
+                    .Dispose()
                 End With
                 S = Properties.Folder(UCase(FT))
                 ValidateFolder = ValidFolder(S)
