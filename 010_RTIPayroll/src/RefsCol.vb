@@ -278,6 +278,13 @@ Public Class RefsCol
     ''' Made visible so the user can edit the opened spreadsheets.
     ''' </summary>
     Protected Sub GetExcelObj()
+        If Not EApp Is Nothing Then
+            Try
+                Dim WBCount As Integer = EApp.Workbooks.Count
+            Catch ex As Exception
+                EApp = Nothing
+            End Try
+        End If
         If EApp Is Nothing Then
             EApp = New Microsoft.Office.Interop.Excel.Application
         End If
@@ -529,6 +536,7 @@ Public Class RefsCol
                         If R.WrkBook.FileFormat = Microsoft.Office.Interop.Excel.XlFileFormat.xlExcel9795 Then
                             R.WrkBook.Application.DisplayAlerts = False
                             R.WrkBook.SaveAs(FileName:=R.WrkBook.FullName, FileFormat:=Microsoft.Office.Interop.Excel.XlFileFormat.xlWorkbookNormal, ConflictResolution:=Microsoft.Office.Interop.Excel.XlSaveConflictResolution.xlLocalSessionChanges)
+                            R.WrkBook.Application.DisplayAlerts = True
                         Else
                             R.WrkBook.Save()
                         End If
