@@ -141,7 +141,7 @@ Public Class SAPCalc
     End Sub
 
     Private Sub CalcAWEBtn_Click(sender As System.Object, e As System.EventArgs) Handles CalcAWEBtn.Click
-        If CalcDates() Then
+        If CalcDates() AndAlso IsDate(QW_SAT.Text) Then
             Dim WorkingWeekEndDate As Date = CDate(QW_SAT.Text)
             Dim MaxPaymentDateAfterWork As String = My.Application.DataCon.MaxPaymentDate(PayrollID, EmployeeID, WorkingWeekEndDate, GeneralCalcs.GetTaxYrEndDate(Now.Date))
             Dim EarningsFrom As String = ""
@@ -162,6 +162,7 @@ Public Class SAPCalc
             AW.CSTextBox = AWE
             AW.CalcGross()
             AW.ShowDialog()
+            AW.Dispose()
         End If
     End Sub
 
@@ -611,11 +612,22 @@ Public Class SAPCalc
     Private Function CanCalculate() As Boolean
         Dim Ret As Boolean = True
         If ObjData.SAPID > 0 Then
-            If lvSchedule.CheckedItems.Count > 0 Or My.Application.DataCon.IsLinkedToPayment("SAP", PayrollID, EmployeeID, ObjData.SAPID) Then
+            If HasPaidWeek() Or My.Application.DataCon.IsLinkedToPayment("SAP", PayrollID, EmployeeID, ObjData.SAPID) Then
                 Ret = False
             End If
         End If
         Return Ret
+    End Function
+
+    Private Function HasPaidWeek() As Boolean
+        If ObjData.Schedule IsNot Nothing Then
+            For Each S As SolveTo.SchedRec In ObjData.Schedule
+                If S IsNot Nothing AndAlso S.IsPaid Then
+                    Return True
+                End If
+            Next
+        End If
+        Return False
     End Function
 
     Private Sub AddSBtn_Click(sender As System.Object, e As System.EventArgs) Handles AddSBtn.Click
