@@ -100,11 +100,13 @@ Public Class SAPSchedule
         End If
 
         ' load and show the SAP calculator
-        Dim SD As New SAPCalc
-        SD.LoadData(m_PayrollID, m_EmployeeID)
-        SD.ShowDialog()
+        Using SD As New SAPCalc
+            SD.LoadData(m_PayrollID, m_EmployeeID)
+            SD.ShowDialog()
+        End Using
         ' Reload so a schedule created in the calculator appears in the list.
         PopLV()
+        SetUpSchBtn.Visible = (lvPymtSched.Items.Count = 0)
     End Sub
 
     Private Sub PopLV()
