@@ -80,7 +80,9 @@ Public Class SMPSchedule
         Dim SMC As New SMPCalc
         SMC.LoadData(m_PayrollID, m_EmployeeID)
         SMC.ShowDialog
+        SMC.Dispose()
         ' The list is refilled so that a newly created schedule appears.
         PopLV()
+        SetUpSchBtn.Visible = (lvPymtSched.Items.Count = 0)
     End Sub
 End Class
