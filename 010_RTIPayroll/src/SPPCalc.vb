@@ -96,7 +96,7 @@ Public Class SPPCalc
 
     Private Sub CalcAWEBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalcAWEBtn.Click
         ' CalcDates returns False while loading, so no AWE dialog opens then.
-        If CalcDates() Then
+        If CalcDates() AndAlso IsDate(QW_SAT.Text) Then
             Dim MaxDate As String = My.Application.DataCon.MaxPaymentDate(PayrollID, EmployeeID, QW_SAT.Text, GeneralCalcs.GetTaxYrEndDate(Now.Date))  '10382 Changed Now to Now.Date
             Dim StartDate As String = ""
 
@@ -120,6 +120,7 @@ Public Class SPPCalc
             objAWE.CSTextBox = AWE
             objAWE.CalcGross()
             objAWE.ShowDialog()
+            objAWE.Dispose()
         End If
     End Sub
 
@@ -534,12 +535,21 @@ Public Class SPPCalc
         ' or a payment link blocks it.
         If ObjData.OSPPID > 0 Then
             'The Record is marked for Paid and a User Tries to change it.
-            If lvSchedule.CheckedItems.Count > 0 Or My.Application.DataCon.IsLinkedToPayment("OSPP", PayrollID, EmployeeID, ObjData.OSPPID) Then
+            If lvSchedule.CheckedItems.Count > 0 Or AnyPaidRow() Or My.Application.DataCon.IsLinkedToPayment("OSPP", PayrollID, EmployeeID, ObjData.OSPPID) Then
                 ReturnIsSafe = False
             End If
         End If
 
         Return ReturnIsSafe
+    End Function
+
+    Private Function AnyPaidRow() As Boolean
+        If ObjData.Schedule IsNot Nothing Then
+            For Each S As SolveTo.SchedRec In ObjData.Schedule
+                If S IsNot Nothing AndAlso S.IsPaid Then Return True
+            Next
+        End If
+        Return False
     End Function
 
     Private Sub AddSBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddSBtn.Click
