@@ -369,6 +369,7 @@ Public Class SSPCalc
         AWEDlg.CSTextBox = Me.AWE
         AWEDlg.CalcGross()
         AWEDlg.ShowDialog()
+        AWEDlg.Dispose()
     End Sub
 
     Private Sub DoCalcs()
@@ -678,9 +679,9 @@ Public Class SSPCalc
         Dim Total As Integer = prevW + TotalWeeks
         Dim TmpTotway As Integer = prevD + TotalDays
         ' Odd days are weighed against the working pattern instead of seven days. With 5
-        ' qualifying days a week, 3 odd days add 0.6 rather than about 0.43. If no day is ticked
-        ' the divisor is zero, and CDec of the resulting Double throws.
-        Dim TotQDInWay As Decimal = CDec(TmpTotway / Me.NoQDPerWeek)
+        ' qualifying days a week, 3 odd days add 0.6 rather than about 0.43. If no day is ticked,
+        ' odd days count as sevenths of a week instead.
+        Dim TotQDInWay As Decimal = If(Me.NoQDPerWeek = 0, CDec(TmpTotway / 7), CDec(TmpTotway / Me.NoQDPerWeek))
         Return CDec(Total) + TotQDInWay
     End Function
 
