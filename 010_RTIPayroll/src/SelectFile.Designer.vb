@@ -52,7 +52,6 @@ Partial Class SelectFile
 		'OKBtn
 		'
 		Me.OKBtn.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-		Me.OKBtn.DialogResult = System.Windows.Forms.DialogResult.OK
 		Me.OKBtn.Location = New System.Drawing.Point(550, 342)
 		Me.OKBtn.Name = "OKBtn"
 		Me.OKBtn.Size = New System.Drawing.Size(75, 23)
