@@ -102,7 +102,9 @@ Public Class ShPPSchedule
         Dim PDets As New ShPPCalc
         PDets.LoadData(m_PayrollID, m_EmployeeID)
         PDets.ShowDialog()
+        PDets.Dispose()
         PopLV()
+        SetUpSchBtn.Visible = (lvPymtSched.Items.Count = 0)
 
     End Sub
 
