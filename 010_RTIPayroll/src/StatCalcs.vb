@@ -99,6 +99,7 @@ Module StatCalcs
             D2 = FD.Date
         End If
         RV = DateDiff(DateInterval.Month, D1, D2)
+        If D1.AddMonths(RV) > D2 Then RV -= 1
         Dim D3 As Date = D1.AddMonths(RV)
         Dim Ds As Long = DateDiff(DateInterval.DayOfYear, D3, D2) + 1
         ' A leftover part month counts as a whole month once it reaches 16 days, or 15 when it
