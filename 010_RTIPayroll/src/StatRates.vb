@@ -120,7 +120,7 @@ Public Class StatRates
                 Next
                 ' Sorting first means "previous" is chronological rather than document order.
                 Array.Sort([aND], New NodeDateComparer)
-                PInd = 0
+                PInd = -1
                 For i As Integer = 0 To UBound([aND])
                     ' Stops at the first sorted period containing Dt. PInd becomes -1 when that is
                     ' the first element.
