@@ -85,7 +85,7 @@ Public Module Version
 
         m_EmpText = IIf(m_IsPen, "Pensioner", "Employee")
         m_PEmpText = IIf(m_IsPen, "a pensioner", "an employee")
-        m_CPEmpText = IIf(m_IsPen, "a Pensioner", "an Employee")
+        m_CPEmpText = IIf(m_IsPen, "A Pensioner", "An Employee")
         m_LEmpText = IIf(m_IsPen, "pensioner", "employee")
         m_EmpPluralTxt = IIf(m_IsPen, "pensioners", "employees")
 
