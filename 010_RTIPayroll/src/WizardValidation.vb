@@ -276,9 +276,9 @@ Public Module WizardValidation
             Dim MIN As String = IIf(Neg, "[\-]{0,1}", "")
 
             If L = 1 Then
-                RES1 = "^0|" & MIN & "[1-9]$"
+                RES1 = "^(0|" & MIN & "[1-9])$"
             Else
-                RES1 = "^0|" & MIN & "[1-9][0-9]{0," & (L - 1) & "}$"
+                RES1 = "^(0|" & MIN & "[1-9][0-9]{0," & (L - 1) & "})$"
             End If
 
             ValidNumber = System.Text.RegularExpressions.Regex.IsMatch(A, RES1)
@@ -312,7 +312,7 @@ Public Module WizardValidation
 
             RES2 = "[0-9]{" & DP & "}"
 
-            RES3 = "^" & MIN & "(" & RES1 & ").(" & RES2 & ")$"
+            RES3 = "^" & MIN & "(" & RES1 & ")[\.](" & RES2 & ")$"
 
             ValidNumber = System.Text.RegularExpressions.Regex.IsMatch(A, RES3)
 
@@ -346,7 +346,7 @@ Public Module WizardValidation
             ' matches and "12.50" does not.
             RES2 = "[0]{" & DP & "}"
 
-            RES3 = "^" & MIN & "(" & RES1 & ").(" & RES2 & ")$"
+            RES3 = "^" & MIN & "(" & RES1 & ")[\.](" & RES2 & ")$"
 
             ValidNumberDP0 = System.Text.RegularExpressions.Regex.IsMatch(A, RES3)
 
@@ -504,7 +504,7 @@ Public Module WizardValidation
 
             ' As above, but a minus is accepted in either state; its position is not checked
             ' here.
-            If System.Text.RegularExpressions.Regex.IsMatch(TB.Text, "^[0-9]*[\.][0-9]*$") Then
+            If System.Text.RegularExpressions.Regex.IsMatch(TB.Text, "^[\-]{0,1}[0-9]*[\.][0-9]*$") Then
                 KPC = "[0-9\-]"
             Else
                 KPC = "[\-0-9\.]"
@@ -573,7 +573,7 @@ Public Module WizardValidation
 
             ' DFlg marks that the text already has a point; the caret checks below then limit
             ' what follows it.
-            If System.Text.RegularExpressions.Regex.IsMatch(TB.Text, "^[0-9]*[\.][0-9]*$") Then
+            If System.Text.RegularExpressions.Regex.IsMatch(TB.Text, "^[\-]{0,1}[0-9]*[\.][0-9]*$") Then
                 KPC = "[0-9\-]"
                 DFlg = True
 
@@ -584,18 +584,18 @@ Public Module WizardValidation
             If Not System.Text.RegularExpressions.Regex.IsMatch(e.KeyChar, KPC) Then
                 KC = 0
             ElseIf DFlg Then
-                ' DP is the 1-based position of the point and S the 0-based caret, so S > DP
-                ' means the caret is past the first decimal digit. For "12.3", DP = 3: at S =
+                ' DP is the 1-based position of the point and S the 0-based caret, so S >= DP
+                ' means the caret is after the point. For "12.3", DP = 3: at S =
                 ' 4 a key is taken, giving "12.34". Then at S = 5 with length 5, further
                 ' digits are refused.
                 Dim DP As Integer = InStr(TB.Text, ".")
                 ' Only applies with no selection; typing over a selection is not limited here.
                 If TB.SelectionLength = 0 Then
                     Dim S As Integer = TB.SelectionStart
-                    If S > DP Then
+                    If S >= DP Then
                         If S > DP + 2 Then
                             KC = 0
-                        ElseIf S > DP AndAlso Len(TB.Text) >= DP + 2 Then
+                        ElseIf S >= DP AndAlso Len(TB.Text) >= DP + 2 Then
                             KC = 0
                         End If
                     End If
@@ -637,7 +637,7 @@ Public Module WizardValidation
 
             Dim KPC As String
 
-            If System.Text.RegularExpressions.Regex.IsMatch(TB.Text, "^[0-9]*[\.][0-9]*$") Then
+            If System.Text.RegularExpressions.Regex.IsMatch(TB.Text, "^[\-]{0,1}[0-9]*[\.][0-9]*$") Then
                 KPC = "[0-9]"
             Else
                 KPC = "[0-9\.]"
@@ -665,7 +665,7 @@ Public Module WizardValidation
         ' Empty input is never a number.
         If A <> "" Then
 
-            Dim RES As String = "^0|[1-9][,0-9]*|0[\.][0-9]*|[1-9][0-9]*[\.][0-9]*$"
+            Dim RES As String = "^[\-]{0,1}(0|[1-9][,0-9]*|0{0,1}[\.][0-9]*|[1-9][,0-9]*[\.][0-9]*)$"
 
             IsNumber = System.Text.RegularExpressions.Regex.IsMatch(A, RES)
 
