@@ -182,7 +182,7 @@ Public Class cEmpImport
         AddFrmt(DCols, DC, Keys, "StudentLoanPlanType", {"Student Loan Plan Type"})
         'PS 7.8
         AddFrmt(DCols, DC, Keys, "DirectEarningsAttachment", {"Direct Earnings Attachment"})
-        AddDFrmt(DCols, DC, Keys, "DEARate", {"DEA Rate"})
+        AddFrmt(DCols, DC, Keys, "DEARate", {"DEA Rate"})
     End Sub
     Protected Sub IncPBMax(ByRef N As Integer)
         If PB.Value > 0 Then
@@ -211,6 +211,7 @@ Public Class cEmpImport
         IncPBMax(XLS.UsedRange.Rows.Count * 2 - 1)
 
         SC = 0
+        HSCol = -1
         For I = 1 To XLS.UsedRange.Columns.Count
             If XLS.Cells(1, I).text <> "" Then
                 Dim CN As String = XLS.Cells(1, I).text
@@ -301,8 +302,10 @@ L0:
 
         IncPBMax(NR * 2 - 1)
 
+        MP.Close()
         Exit Sub
 L0:
+        If MP IsNot Nothing Then MP.Close()
         Err.Raise(Err.Number, Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
     End Sub
 
@@ -352,8 +355,10 @@ L0:
         End While
         IncPBMax(NR * 2 - 1)
 
+        MP.Close()
         Exit Sub
 L0:
+        If MP IsNot Nothing Then MP.Close()
         Err.Raise(Err.Number, Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
     End Sub
     ''' <summary>
@@ -469,6 +474,8 @@ L0:
         End If
 
         Keys = Nothing
+        F1.Dispose()
+        F2.Dispose()
 
         If Not IsCSV Then
             ' For a workbook, F is the temporary CSV written by LoadSSColsHdr. For CSV input, F is
@@ -595,7 +602,7 @@ L0:
                 ' stores in Rows.
                 Validate(R(I), I + O, E, EC, Con)
             End With
-            Lbl.Text = "Validation: Import Employee Details: Record - " & RC
+            Lbl.Text = "Validation: Import Employee Details: Record - " & (I + 1)
             Lbl.Refresh()
 
             IncPB()
@@ -855,7 +862,7 @@ L0:
         If Not WizardValidation.ValidNINO(R.PartnersNINO) Then AddExc(E, EC, GetID(Ri, R), "Invalid [Partner NI Number] field.") : RESULT = False
         If Not ValidString(R.PartnersForename1, 0, 35, "D", "^[A-Za-z].*$") Then AddExc(E, EC, GetID(Ri, R), "Invalid [Partner Forename 1] field.") : RESULT = False
         If Not ValidString(R.PartnersForename2, 0, 35, "D", "^[A-Za-z].*$") Then AddExc(E, EC, GetID(Ri, R), "Invalid [Partner Forename 2] field.") : RESULT = False
-        If Not ValidString(R.PartnersInitials, 0, 5, "", "^[A-Za-z][A-Za-z ]*") Then AddExc(E, EC, GetID(Ri, R), "Invalid [Partner Initials] field.") : RESULT = False
+        If Not ValidString(R.PartnersInitials, 0, 5, "", "^[A-Za-z][A-Za-z ]*$") Then AddExc(E, EC, GetID(Ri, R), "Invalid [Partner Initials] field.") : RESULT = False
         If Not ValidString(R.PartnersSurname, 0, 35, "D", "^[A-Za-z].*$") Then AddExc(E, EC, GetID(Ri, R), "Invalid [Partner Surname] field.") : RESULT = False
         If R.PartnersForename1 = "" And R.PartnersForename2 = "" And R.PartnersInitials = "" And R.PartnersSurname <> "" Then AddExc(E, EC, GetID(Ri, R), "Either the [Partner Forename] or [Partner Initials] are required.") : RESULT = False
         If (R.PartnersForename1 <> "" Or R.PartnersForename2 <> "" Or R.PartnersInitials <> "") And R.PartnersSurname = "" Then AddExc(E, EC, GetID(Ri, R), "The [Partner Surname] is required.") : RESULT = False
