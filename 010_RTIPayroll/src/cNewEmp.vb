@@ -779,7 +779,7 @@ Public Class cNewEmp
         frm.PFTDMonth.Text = "04"
         frm.PFTDGross.Text = Converters.CSDec(m_PFTDGross)
         frm.PFTDTax.Text = Converters.CSDec(m_PFTDTax)
-        frm.PFTDNILetter = Converters.CSDec(m_PFTDNILetter)
+        frm.PFTDNILetter = m_PFTDNILetter
         frm.PFTDGrossForNI.Text = Converters.CSDec(m_PFTDGrossForNI)
         frm.PFTDLEL.Text = Converters.CSDec(m_PFTDLEL)
         frm.PFTDLELToPT.Text = Converters.CSDec(m_PFTDLELToPT)
