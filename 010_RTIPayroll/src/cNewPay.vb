@@ -630,7 +630,9 @@ Public Class cNewPay
 
         F.ShowDialog()
 
-        Return F.IsOk
+        Dim Res As Boolean = F.IsOk
+        F.Dispose()
+        Return Res
 
     End Function
     Private Sub LoadScreen1(ByVal frm As WizPayDets1)
@@ -943,6 +945,7 @@ Public Class cNewPay
             F.ShowDialog()
 
             Res = F.IsOk
+            F.Dispose()
 
         Else
             Res = True
