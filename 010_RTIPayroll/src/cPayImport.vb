@@ -134,8 +134,10 @@ Public Class cPayImport
         ' GetData when the row is skipped. For example, 10 rows give a maximum of 19.
         Call Me.IncPBMax((NR * 2) - 1)
 
+        Obj.Close()
         Exit Sub
 L0:
+        If Obj IsNot Nothing Then Obj.Close()
         Call Err.Raise(Err.Number, Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
     End Sub
     Private Function CSVHeaders() As String()
@@ -218,8 +220,10 @@ L0:
 
         Call Me.IncPBMax((NR * 2) - 1)
 
+        Obj.Close()
         Exit Sub
 L0:
+        If Obj IsNot Nothing Then Obj.Close()
         Call Err.Raise(Err.Number, Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
     End Sub
 
@@ -244,6 +248,7 @@ L0:
         Call Me.IncPBMax((Res2.UsedRange.Rows.Count * 2) - 1)
 
         SC = 0
+        HSCol = -1
         RC = Res2.UsedRange.Columns.Count
         ''Loop thru the columns of data, and 
         ''load the col heading in the SCols array
@@ -391,6 +396,8 @@ L0:
             End If
         End If
         Keys = Nothing
+        frmCols.Dispose()
+        frmExc.Dispose()
 
         'Delete the CSV file after creation as we are not using it.
         If IsCSV = False Then Kill(CSVFile)
@@ -441,6 +448,7 @@ L0:
         Dim Obj As New Microsoft.VisualBasic.FileIO.TextFieldParser(N)
         Dim MR As Integer = NR  'Max rows
 
+        Try
         Obj.TextFieldType = FileIO.FieldType.Delimited
         Obj.SetDelimiters(Del)
 
@@ -472,9 +480,11 @@ L0:
             End If
             Lbl.Refresh()
         Loop
-        If Connect Is Nothing = False Then Connect.Close()
-        Obj.Close()
-        Obj = Nothing
+        Finally
+            If Connect Is Nothing = False Then Connect.Close()
+            Obj.Close()
+            Obj = Nothing
+        End Try
     End Sub
 
     Public Sub Validation(R() As TalviVio.PayRows, RC As Long, ByRef E() As VELROLIXBase.Exceptions, ByRef EC As Integer, IsXML As Boolean)
