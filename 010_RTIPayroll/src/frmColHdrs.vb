@@ -57,6 +57,8 @@ Friend Class frmColHdrs
 
         str = VB6.GetItemString(lstH, index)
         val = VB6.GetItemData(lstH, index)
+        ' Any header already paired with this field goes back to the list first.
+        Unasign()
         ' The header leaves the list once paired, so the same column cannot be given to two
         ' fields.
         lstH.Items.RemoveAt(index)
