@@ -91,7 +91,7 @@ Partial Friend Class frmNestExc
                 ColName = Chr(64 + abi)
                 Return ColName
             Case Is > 26
-                Dim x As Short = abi \ 26
+                Dim x As Short = (abi - 1) \ 26
                 ColName = GetCol(x) & Chr(64 + (((abi - 1) Mod 26) + 1))
                 Return ColName
             Case Else
