@@ -9,6 +9,7 @@ Public Class frmNetToGross
         CurrentTaxYearStartDate As Date, SLPlanType As String, PGLoanFg As Boolean, DRIncome As Decimal,
         SPBP As Decimal, PayNotSubjectToNic As Decimal, TermPayt As Decimal, SNCP As Decimal,
         AE As TalviVio.TaxAndNICalcs.AECalcDets
+    Private CalcNet As Decimal
     Private Sub OKBtn_Click(sender As Object, e As EventArgs) Handles OKBtn.Click
         'Close form and accept replacement gross amount
         Dim Amt As Decimal
@@ -16,7 +17,7 @@ Public Class frmNetToGross
             MsgBox("Please enter a valid net amount", MsgBoxStyle.Exclamation, "Invalid Value") : Exit Sub
         End If
         ' GrossAmt is read-only, so it can only have been filled by a successful Calculate.
-        If GrossAmt.Text = "" Then
+        If GrossAmt.Text = "" OrElse Amt <> CalcNet Then
             MsgBox("Please calculate the gross amount", MsgBoxStyle.Exclamation, "Invalid Value") : Exit Sub
         End If
         ' NewGross keeps its initial empty string when the form is closed by Cancel or the title
@@ -95,12 +96,14 @@ Public Class frmNetToGross
             StudLoan.Text = Format(SL, "#,##0.00")
             txtPGLoan.Text = Format(PL, "#,##0.00")
             NonNIC.Text = Format(NN, "#,##0.00")
+            CalcNet = Amt
             ' Restores the cursor saved on entry and clears the bar for the next run.
             Cursor = aCursor : Application.DoEvents() : ProgressBar1.Value = 0
         Catch ex As Exception
             ' The cursor is restored before the message so it does not stay as a wait cursor while
             ' the message is shown.
             Cursor = aCursor : Application.DoEvents()
+            GrossAmt.Text = ""
             MsgBox("Error occurred whilst trying to calculate gross amount")
         End Try
     End Sub
