@@ -79,6 +79,7 @@ Public Class reportNstApprove
     Private Sub genBtn_Click(sender As Object, e As EventArgs) Handles genBtn.Click
         ' Make sure we have some contribution schedules
         genBtn.Enabled = False
+        Try
         ' This counts checks in the master list, so schedules hidden by Show Selected still count.
         ' lvRptF_ItemChecked keeps the two lists in step.
         If lvRpt.CheckedItems.Count = 0 Then
@@ -135,13 +136,18 @@ Public Class reportNstApprove
                     Dim Exc As New frmNestExc
                     Exc.lvExcs.Items.AddRange(ErList.ToArray)
                     Exc.ShowDialog(Me)
+                    Exc.Dispose()
                 End If
                 ' Reload and refilter so the statuses reflect the submission.
                 My.Application.DataCon.ListContSchedules(lvRpt, NESTStat, EmpID, fromDt.Text, toDt.Text)
                 FilterLV()
             End If
         End If
-        genBtn.Enabled = True
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error Occurred")
+        Finally
+            genBtn.Enabled = True
+        End Try
     End Sub
 
     Private Sub UpdStatusBtn_Click(sender As Object, e As EventArgs) Handles UpdStatusBtn.Click
@@ -149,7 +155,7 @@ Public Class reportNstApprove
         Dim DataCon As AlveNia.DataConnection = Nothing
         Try
             If lvRptF.SelectedItems.Count > 0 Then
-                Dim unss As New NESTUpdateStatus
+                Using unss As New NESTUpdateStatus
                 Dim sli As ListViewItem = lvRptF.SelectedItems(0)
                 ' These are columns 0, 1, 2 and 4: employer ref, name, schedule ref and period end
                 ' date.
@@ -171,6 +177,7 @@ Public Class reportNstApprove
                     End If
 
                 End If
+                End Using
             End If
         Catch ex As Exception
             ' Tidy up and tell them what went wrong
