@@ -49,7 +49,7 @@ Public Class AutoEnrolement
         End Set
     End Property
 
-    Public ReadOnly Property Old_PayrollID() As Long
+    Public ReadOnly Property Old_PayrollID() As String
         Get
             Return o_PayrollID
         End Get
@@ -77,7 +77,7 @@ Public Class AutoEnrolement
         End Set
     End Property
 
-    Public ReadOnly Property Old_ProviderName() As Long
+    Public ReadOnly Property Old_ProviderName() As String
         Get
             Return o_ProviderName
         End Get
@@ -98,7 +98,7 @@ Public Class AutoEnrolement
         End Set
     End Property
 
-    Public ReadOnly Property Old_ProviderType() As Long
+    Public ReadOnly Property Old_ProviderType() As String
         Get
             Return o_ProviderType
         End Get
@@ -119,7 +119,7 @@ Public Class AutoEnrolement
         End Set
     End Property
 
-    Public ReadOnly Property Old_NestEmpref() As Long
+    Public ReadOnly Property Old_NestEmpref() As String
         Get
             Return o_NestEmpref
         End Get
@@ -140,7 +140,7 @@ Public Class AutoEnrolement
         End Set
     End Property
 
-    Public ReadOnly Property Old_PaytSrc() As Long
+    Public ReadOnly Property Old_PaytSrc() As String
         Get
             Return o_PaytSrc
         End Get
@@ -161,7 +161,7 @@ Public Class AutoEnrolement
         End Set
     End Property
 
-    Public ReadOnly Property Old_ContSchedule() As Long
+    Public ReadOnly Property Old_ContSchedule() As String
         Get
             Return o_ContSchedule
         End Get
@@ -182,7 +182,7 @@ Public Class AutoEnrolement
         End Set
     End Property
 
-    Public ReadOnly Property Old_TaxRelief() As Long
+    Public ReadOnly Property Old_TaxRelief() As String
         Get
             Return o_TaxRelief
         End Get
@@ -203,7 +203,7 @@ Public Class AutoEnrolement
         End Set
     End Property
 
-    Public ReadOnly Property Old_CalcBasis() As Long
+    Public ReadOnly Property Old_CalcBasis() As String
         Get
             Return o_CalcBasis
         End Get
@@ -224,7 +224,7 @@ Public Class AutoEnrolement
         End Set
     End Property
 
-    Public ReadOnly Property Old_NESTUserID() As Long
+    Public ReadOnly Property Old_NESTUserID() As String
         Get
             Return o_NESTUserID
         End Get
@@ -245,7 +245,7 @@ Public Class AutoEnrolement
         End Set
     End Property
 
-    Public ReadOnly Property Old_NESTPassword() As Long
+    Public ReadOnly Property Old_NESTPassword() As String
         Get
             Return o_NESTPassword
         End Get
