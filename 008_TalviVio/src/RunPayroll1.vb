@@ -316,9 +316,9 @@ Public Class RunPayroll1
     ''' </summary>
     Private Sub EPPBtn1_Click(sender As Object, e As EventArgs) Handles EPPBtn.Click
         Dim fnd As Boolean = False
-        If VPPBtn.Visible AndAlso
+        If EPPBtn.Visible AndAlso
             lvEmp.SelectedItems.Count = 1 AndAlso
-            ViewPayment IsNot Nothing Then
+            AddPayment IsNot Nothing Then
             Dim itm As ListViewItem = lvEmp.SelectedItems(0)
             If (CStr(itm.SubItems(6).Tag) <> "") AndAlso
                         (Convertors.CDecL(CStr(itm.SubItems(6).Tag)) >= 0) Then
