@@ -163,9 +163,9 @@ Public Class EmailSetup
         ' Backspace and other control keys, and space, pass through unfiltered.
         If iChr > 32 Then
 
-            ' Once the text is digits with one dot, a second dot is refused. For example, after
+            ' Once the text holds a dot, a second dot is refused. For example, after
             ' "25.", a further "." is dropped.
-            If System.Text.RegularExpressions.Regex.IsMatch(TB.Text, "^[0-9]*[\.][0-9]*$") Then
+            If System.Text.RegularExpressions.Regex.IsMatch(TB.Text, "[\.]") Then
                 EX = "[0-9\-]"
             Else
                 EX = "[\-0-9\.]"
