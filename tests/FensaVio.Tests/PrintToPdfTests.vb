@@ -132,6 +132,7 @@ Public Class PrintToPdfTests
 
         Dim Txt As String = PdfText(TP.LastPDFFile)
         Assert.Contains("2025-26", Txt)
+        Assert.Contains("Employer: Acme Ltd", Txt)
         Assert.Contains("1,016.00", Txt)
         Assert.Contains("2,016.00", Txt)
         Assert.DoesNotContain("[", Txt)
