@@ -22,6 +22,8 @@ Public Class CalcPAYETests
         Assert.Equal(390.2D, Calc("1257L", #4/25/2026#, False, "M", 0, 0, 3000, N))
         Assert.Equal(2609.8D, N)
         Assert.Equal(2714.2D, Calc("1257L", #5/25/2026#, False, "M", 3000, 390.2D, 10000, N))
+        ' The frequency is taken in either case.
+        Assert.Equal(390.2D, Calc("1257L", #4/25/2026#, False, "m", 0, 0, 3000, N))
     End Sub
 
     ' K100 adds 84.09 a month to taxable pay: 1084 at 20%. K500 on 200 would take 123.40, but no
