@@ -114,6 +114,7 @@ Public Class SSPSchedule
         Dim SD As New SSPCalc() With {.EmployeeID = m_EmployeeID, .PayrollID = m_PayrollID}
         SD.LoadRec("")
         SD.ShowDialog()
+        SD.Dispose()
         ' Reload so a schedule created in the calculator appears and the buttons switch over.
         PopLV()
     End Sub
