@@ -413,6 +413,7 @@ Partial Public Class employeeDetails
         frm.ValidateFunction = AddressOf ValidateStarter
         frm.IsMale = AddressOf IsMale
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
     Private Function IsMale() As Boolean
         Return optM.Checked
