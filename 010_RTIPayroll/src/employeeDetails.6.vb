@@ -74,6 +74,7 @@ Partial Public Class employeeDetails
             .SaveSub = New Delegates.SaveBACSCR(AddressOf SaveBACSCR)
             .ValidateFunction = New Delegates.ValidateBACSCR(AddressOf ValidateBACSCR)
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 
@@ -84,6 +85,7 @@ Partial Public Class employeeDetails
             With New StatPayt
                 .LoadData(_prID, m_Emp.ID)
                 .ShowDialog()
+                .Dispose()
             End With
         End If
     End Sub
@@ -236,6 +238,7 @@ Partial Public Class employeeDetails
             .SaveSub = New Delegates.SaveAutoEnroleDetails(AddressOf SaveAutoEnroleDetails)
             .ValidateFunction = New Delegates.ValidateAutoEnrole(AddressOf ValidatAutoEnrole)
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 #End Region
@@ -278,6 +281,7 @@ Partial Public Class employeeDetails
             With New PayrollCarsList
                 .LoadData(_prID, m_Emp.ID)
                 .ShowDialog()
+                .Dispose()
             End With
         End If
     End Sub
