@@ -111,6 +111,16 @@ Public Class EmployeeScreenTests
     End Sub
 
     <Fact>
+    Public Sub AStarterFormChangedToNoneIsNoLongerStored()
+        Dim Emp As SolveTo.Employee = NewEmployee(Sub(E) E.StartingForm = "P46")
+        Edit(Emp, Sub(F)
+                      If TypeOf F Is RTIPayroll.Starter Then DirectCast(F, RTIPayroll.Starter).optNone.Checked = True
+                      F.BeginInvoke(New Action(AddressOf F.Close))
+                  End Sub, Function(S) S.VSDetBtn)
+        Assert.Equal("", DC.GetEmployee(PrID, Emp.ID).StartingForm)
+    End Sub
+
+    <Fact>
     Public Sub APayrolledCarAddedFromTheEmployeeScreenIsStoredWithItsCashEquivalentAndListed()
         Dim Emp As SolveTo.Employee = NewEmployee(Sub(E) E.BenTaxedViaPR = "yes")
         Dim Listed() As ListViewItem = Nothing
