@@ -64,6 +64,7 @@ Public Module Emailing
     Public Sub EmailP60(ByVal EO As EmailObj, ByVal PObj As TemplatePrinter, ByVal prID As Integer, ByVal p60ID As Long, ByVal TYED As Date)
         Dim P60Pr As Payroll = My.Application.DataCon.GetPayroll(prID, Nothing)
         Dim thisP60 As P60Rec = My.Application.DataCon.GetP60Rec(prID, TYED, p60ID)
+        If thisP60 Is Nothing Then Return
         thisP60.SortNI()
         Dim NI(4) As P6NILandV
         For i As Integer = 1 To 4
