@@ -103,6 +103,7 @@ Public Class P32
 
         'Open the database connection to the 'P32' table
         Con = My.Application.DataCon.OpenP32Con
+        Try
 
         ListView1.Items.Clear()
 
@@ -157,8 +158,10 @@ Public Class P32
         ' SelectedMonthNo is 0, and month 1 is then loaded into the fields.
         ListView1.Items(SelectedID).Selected = True
 
+        Finally
         'Close the connection to the P32 file
         My.Application.DataCon.closeP32Con(Con)
+        End Try
 
     End Sub
 
@@ -265,6 +268,7 @@ Public Class P32
 
         'Open the P32 db connection
         Con = My.Application.DataCon.OpenP32Con()
+        Try
 
         ' Get the data for the selected month
         P32Objs(MN) = My.Application.DataCon.GetP32(m_pr, Format(TYSD, "yyyy-MM-dd"), MN)
@@ -299,8 +303,10 @@ Public Class P32
         ' Display the data from P32Objs[MN] (values and field enabling)
         DispData()
 
+        Finally
         ' Close the database connection
         My.Application.DataCon.closeP32Con(Con)
+        End Try
 
     End Sub
 
@@ -824,6 +830,7 @@ Public Class P32
 
         'Opens the 'P32' table data connection
         Con = My.Application.DataCon.OpenP32Con
+        Try
 
         If SelectedMonthNo > 0 Then
             ' Store textbox data into objects
@@ -867,8 +874,10 @@ Public Class P32
             DispData()
         End If
 
+        Finally
         'Closes the 'P32' table data connection
         My.Application.DataCon.closeP32Con(Con)
+        End Try
 
     End Sub
 
