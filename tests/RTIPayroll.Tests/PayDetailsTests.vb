@@ -62,6 +62,21 @@ Public Class PayDetailsTests
     End Sub
 
     <Fact>
+    Public Sub AllPayPensionLeavesOutPayNotSubjectToNIC()
+        Using F As RTIPayroll.PayDetails = Open()
+            F.optCBAll.Checked = True
+            F.optCBAllEmp.Checked = True
+            F.PayNotSubjectToNic.Text = "100.00"
+            F.CBEmployeePC.Text = "5"
+            F.CBEmployerPC.Text = "3"
+            ' 5% and 3% of the 1,900.00 subject to NIC.
+            Assert.Equal("95.00", F.PCEmpeePenConts.Text)
+            Assert.Equal("57.00", F.PCEmperPenConts.Text)
+            F.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AmountAndDateBoxesRefuseLetters()
         Using F As RTIPayroll.PayDetails = Open()
             For Each TB As TextBox In {F.Bonus, F.TotalSSP, F.studentLoan, F.PmtDate}
