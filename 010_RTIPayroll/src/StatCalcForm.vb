@@ -211,7 +211,7 @@ Public MustInherit Class StatCalcForm
 
     Private Function CanCalculate() As Boolean
         If StatID <= 0 Then Return True
-        Return lvSchedule.CheckedItems.Count = 0 And Not My.Application.DataCon.IsLinkedToPayment(Typ, PayrollID, EmployeeID, StatID)
+        Return Not (Schedule IsNot Nothing AndAlso Schedule.Any(Function(S) S.IsPaid)) And Not My.Application.DataCon.IsLinkedToPayment(Typ, PayrollID, EmployeeID, StatID)
     End Function
 
     Private Sub DetsBtn_Click(sender As Object, e As EventArgs) Handles DetsBtn.Click
