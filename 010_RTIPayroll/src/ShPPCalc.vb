@@ -171,7 +171,7 @@ Public Class ShPPCalc
     End Sub
 
     Private Sub CalcAWEBtn_Click(sender As Object, e As EventArgs) Handles CalcAWEBtn.Click
-        If CalcDates() Then
+        If CalcDates() AndAlso IsDate(QW_SAT.Text) Then
             Dim CSdate As String = My.Application.DataCon.MaxPaymentDate(PayrollID, EmployeeID, CDate(QW_SAT.Text), GeneralCalcs.GetTaxYrEndDate(Now.Date))
             Dim FDt As String = ""
             If CSdate <> "" Then
