@@ -194,6 +194,7 @@ Public Class ShPPCalc
             frm.CSTextBox = AWE
             frm.CalcGross()
             frm.ShowDialog()
+            frm.Dispose()
         End If
     End Sub
 

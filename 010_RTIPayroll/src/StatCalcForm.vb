@@ -179,6 +179,7 @@ Public MustInherit Class StatCalcForm
         AW.CSTextBox = AWE
         AW.CalcGross()
         AW.ShowDialog()
+        AW.Dispose()
     End Sub
 
     ''' <summary>
