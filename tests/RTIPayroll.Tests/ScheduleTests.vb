@@ -45,4 +45,41 @@ Public Class ScheduleTests
             Assert.False(DC.DeleteStatRec("OSPP", PR.ID, Emp.ID, ID))
         End Using
     End Sub
+
+    ''' <summary>
+    ''' A saved SPP whose first week is ticked paid, opened again and calculated before its schedule
+    ''' is shown: the recalculation is refused and the paid week stays.
+    ''' </summary>
+    <Fact>
+    Public Sub ASavedSPPWithAPaidWeekIsNotRecalculated()
+        Assert.True(Start())
+        Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
+        Dim PR As New SolveTo.Payroll With {.payrollName = "SPP paid"}
+        DC.SavePayroll(PR)
+        Dim Emp As New SolveTo.Employee With {.Fore1 = "Sam", .Sur = "Hill", .NINO = "AB123457C", .TaxCode = "1257L", .PayFreq = "M1", .StartDate = "2020-01-06"}
+        DC.SaveEmployee(Emp, PR.ID)
+        Dim SPP As New RTIPayroll.SPPCalc
+        SPP.LoadData(PR.ID, Emp.ID)
+        SPP.ExpDOB.Text = "16/06/2026"
+        SPP.BabyBornDate.Text = "16/06/2026"
+        SPP.OSPP_StartDate.Text = "16/06/2026"
+        SPP.AWE.Text = "600.00"
+        SPP.OSPPEntCondMet.Yes = True
+        SPP.optLTETH.Checked = True
+        SPP.opt2Wk.Checked = True
+        SPP.Show()
+        SPP.CalcOSPPBtn.PerformClick()
+        SPP.ObjData.Schedule(0).IsPaid = True
+        SPP.Close()
+        Dim ID As Integer = SPP.ObjData.OSPPID
+
+        SPP = New RTIPayroll.SPPCalc
+        SPP.LoadData(PR.ID, Emp.ID, ID)
+        SPP.Show()
+        Using T As Timer = CloseDialogs()
+            SPP.CalcOSPPBtn.PerformClick()
+        End Using
+        SPP.Close()
+        Assert.True(DC.GetOSPPRec(PR.ID, Emp.ID, ID).Schedule(0).IsPaid)
+    End Sub
 End Class

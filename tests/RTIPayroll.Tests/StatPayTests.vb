@@ -58,6 +58,29 @@ Public Class StatPayTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A monthly-paid employee's AWE over 25/01/2026 to 05/03/2026: one month and nine days, which
+    ''' counts as one month, so 2,000.00 gives 2,000.00 x 12 / 52.
+    ''' </summary>
+    <Fact>
+    Public Sub AWEOfAMonthlyPaidEmployeeCountsAShortPartMonthAsNone()
+        Assert.True(Start())
+        Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
+        Dim PR As New SolveTo.Payroll With {.payrollName = "AWE"}
+        DC.SavePayroll(PR)
+        Dim Emp As New SolveTo.Employee With {.Fore1 = "Ann", .Sur = "Lee", .NINO = "AB123458C", .TaxCode = "1257L", .PayFreq = "M1", .StartDate = "2026-01-25"}
+        DC.SaveEmployee(Emp, PR.ID)
+        Using F As New RTIPayroll.AWECalc With {.NoDP = 5, .PayrollID = PR.ID, .EmployeeID = Emp.ID, .CSTextBox = New TextBox}
+            F.Show()
+            F.FromDate.Text = "25/01/2026"
+            F.ToDate.Text = "05/03/2026"
+            F.GrossEarningsForNI.Text = "2,000.00"
+            F.CalcAWEBtn.PerformClick()
+            Assert.Equal("461.53846", F.AWE.Text)
+            F.Close()
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ASPPPaysTheLowerOf90PercentOfAWEAndTheStandardRateForEachWholeWeek()
         Assert.True(Start())
