@@ -100,7 +100,7 @@ Friend Class frmExc
     Private Shadows Function GetCol(ByRef i As Short) As String
         Select Case Math.Abs(i)
             Case 1 To 26 : Return Chr(64 + Math.Abs(i))
-            Case Is > 26 : Dim b As Short = i \ 26 : Return GetCol(b) & Chr(64 + (Math.Abs(i) - 1) Mod 26 + 1)
+            Case Is > 26 : Dim b As Short = (Math.Abs(i) - 1) \ 26 : Return GetCol(b) & Chr(64 + (Math.Abs(i) - 1) Mod 26 + 1)
             Case Else : Return ""
         End Select
     End Function
