@@ -13,5 +13,6 @@ Public Class cEYUImport
             F.lvExcs.Items.Add(E.R).SubItems.Add(E.Msg)
         Next
         F.ShowDialog()
+        F.Dispose()
     End Sub
 End Class
