@@ -140,4 +140,24 @@ Public Class PayDetailsTests
             F.Close()
         End Using
     End Sub
+
+    <Fact>
+    Public Sub NetToGrossRefusesTheGrossOfAnEarlierNetAmount()
+        Open().Close()
+        Using F As New RTIPayroll.frmNetToGross
+            F.LoadRec(RTIPayroll.My.MyProject.Application.DataCon, RTIPayroll.Properties.RatesFile, PrID, EmpID, 0, "1257L", False,
+                      0D, 0D, 0D, 0D, 0D, 0D, 0D, 0D, 0D, 1, 0D, 0D, #4/30/2026#, "M1", 1, "A", False, "Monthly", False, Nothing, "", "",
+                      #4/6/2026#, "", False, 0D, 0D, 0D, 0D, 0D, New TalviVio.TaxAndNICalcs.AECalcDets)
+            F.Show()
+            F.netAmt.Text = "1,500.00"
+            F.CalcBtn.PerformClick()
+            Assert.NotEqual("", F.GrossAmt.Text)
+            ' The net amount is changed after Calculate: OK refuses the gross worked out from 1,500.00.
+            F.netAmt.Text = "2,000.00"
+            Using T As Timer = CloseDialogs()
+                F.OKBtn.PerformClick()
+            End Using
+            Assert.Equal("", F.NewGross)
+        End Using
+    End Sub
 End Class
