@@ -906,6 +906,7 @@ Public Class cNewEmp
         frm.LoadData = AddressOf LoadWizEmp1Data
         frm.ShowDialog()
         DecideNextStage(Stage, frm.Direction)
+        frm.Dispose()
     End Sub
     Private Sub ProcScreen2(ByRef Stage As Stages)
         '//11.0.0.9
@@ -916,6 +917,7 @@ Public Class cNewEmp
         frm.LoadData = AddressOf LoadWizEmp2Data
         frm.ShowDialog()
         DecideNextStage(Stage, frm.Direction)
+        frm.Dispose()
     End Sub
     'screen 3a
     Private Sub ProcScreen3a(ByRef Stage As Stages)
@@ -926,6 +928,7 @@ Public Class cNewEmp
         frm.LoadData = AddressOf LoadWizEmp3aData
         frm.ShowDialog()
         DecideNextStage(Stage, frm.Direction)
+        frm.Dispose()
     End Sub
     'screen 3b
     Private Sub ProcScreen3b(ByRef Stage As Stages)
@@ -936,6 +939,7 @@ Public Class cNewEmp
         frm.LoadData = AddressOf LoadWizEmp3bData
         frm.ShowDialog()
         DecideNextStage(Stage, frm.Direction)
+        frm.Dispose()
     End Sub
     Private Sub ProcScreen4(ByRef Stage As Stages)
         '//11.0.0.9
@@ -946,6 +950,7 @@ Public Class cNewEmp
         frm.IsMale = AddressOf IsMale
         frm.ShowDialog()
         DecideNextStage(Stage, frm.Direction)
+        frm.Dispose()
     End Sub
     'Procedure Screen 4b
     Private Sub ProcScreen4b(ByRef Stage As Stages)
@@ -957,6 +962,7 @@ Public Class cNewEmp
         frm.IsMale = AddressOf IsMale
         frm.ShowDialog()
         DecideNextStage(Stage, frm.Direction)
+        frm.Dispose()
     End Sub
     Private Sub ProcScreen5(ByRef Stage As Stages)
         '//11.0.0.9
@@ -966,6 +972,7 @@ Public Class cNewEmp
         frm.LoadData = AddressOf LoadWizEmp5Data
         frm.ShowDialog()
         DecideNextStage(Stage, frm.Direction)
+        frm.Dispose()
     End Sub
     ''' <summary>
     ''' The Next and Prev branches must mirror each other. Screen 3a appears only for P45P3 and P46,
@@ -1243,6 +1250,7 @@ Public Class cNewEmp
             frm.SaveSub = AddressOf SaveAutoEnroleDetails
             frm.ValidateFunction = AddressOf ValidatAutoEnrole
             frm.ShowDialog()
+            frm.Dispose()
         End If
     End Sub
     Private Sub LoadAutoEnroleDetails(ByVal frm As AutoEnrole)
