@@ -696,7 +696,7 @@ Public Class cNewEmp
     Private Sub SaveWizEmp4bData(ByVal frm As WizEmp4b)
         '//11.0.0.9
 
-        If IsNumeric(frm.PFTDYear.Text) Then
+        If IsNumeric(frm.PFTDYear.Text) AndAlso CDbl(frm.PFTDYear.Text) >= Date.MinValue.Year AndAlso CDbl(frm.PFTDYear.Text) <= Date.MaxValue.Year Then
             m_PFTDTaxYearEndDate = Converters.toDBDt(New Date(CInt(frm.PFTDYear.Text), CInt(frm.PFTDMonth.Text), CInt(frm.PFTDDay.Text)))
         Else
             m_PFTDTaxYearEndDate = ""
