@@ -22,4 +22,37 @@ Public Class PaymentTests
             Assert.Equal("30/04/2024", Lv.Items(1).Text)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' Refunding a payment (saved without its statutory pay) takes its SSP days off it and leaves
+    ''' another payment's days linked to that payment.
+    ''' </summary>
+    <Fact>
+    Public Sub RefundingAPaymentLeavesAnotherPaymentsSSPDaysLinked()
+        Using Db As New PayrollDb
+            Dim PrID As Long = Db.NewPayroll("Main")
+            Dim EmpID As Long = Db.NewEmployee(PrID, "Smith")
+            Dim SSP As New SSPRec With {.PIWFrom = "2024-05-01", .PIWTo = "2024-05-10",
+                                        .Schedule = {New SchedRec(#5/8/2024#, 116.75D), New SchedRec(#5/9/2024#, 116.75D)}}
+            PayrollDb.Within(Sub() Db.Data.SaveSSP(SSP, PrID, EmpID))
+            Dim Days() As String = SSP.Schedule.Select(Function(D) CStr(D.ID)).ToArray()
+            Dim First As New Employment With {.PmtDate = "2024-05-31", .PayFreq = "M1", .SSPID = {Days(0)}}
+            Dim Second As New Employment With {.PmtDate = "2024-06-30", .PayFreq = "M1", .SSPID = {Days(1)}}
+            PayrollDb.Within(Sub()
+                                 Db.Data.SaveEmployment(First, PrID, EmpID)
+                                 Db.Data.SaveEmployment(Second, PrID, EmpID)
+                             End Sub)
+            ' The first payment and the first employee have the same ID.
+            Assert.Equal(EmpID, First.ID)
+            Second.Refunded = True
+            PayrollDb.Within(Sub() Db.Data.SaveEmploymentWOStat(Second, PrID, EmpID))
+            Dim Kept() As String = Nothing, Refunded() As String = Nothing
+            PayrollDb.Within(Sub()
+                                 Kept = Db.Data.GetEmployment(PrID, EmpID, First.ID).SSPID
+                                 Refunded = Db.Data.GetEmployment(PrID, EmpID, Second.ID).SSPID
+                             End Sub)
+            Assert.Equal({Days(0)}, Kept)
+            Assert.Null(Refunded)
+        End Using
+    End Sub
 End Class

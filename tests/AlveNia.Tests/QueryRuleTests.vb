@@ -50,4 +50,39 @@ Public Class QueryRuleTests
             Assert.Equal(4, Lv.Items.Count)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' The P11 of a tax year lists that year's payments alone, both ends of the year included.
+    ''' </summary>
+    <Fact>
+    Public Sub P11ListsThePaymentsOfItsTaxYearAlone()
+        Using Db As New PayrollDb
+            Dim PrID As Long = Db.NewPayroll("Main")
+            Dim EmpID As Long = Db.NewEmployee(PrID, "Smith")
+            For Each D As String In {"31/03/2024", "06/04/2024", "05/04/2025", "30/04/2025"}
+                Db.NewPayment(PrID, EmpID, D, 2000D, 150D)
+            Next
+            Dim Rows() As P11Employment = Nothing
+            PayrollDb.Within(Sub() Rows = Db.Data.GetP11Employments(PrID, EmpID, #4/6/2024#, #4/5/2025#))
+            Assert.Equal({"2024-04-06", "2025-04-05"}, Rows.Select(Function(R) R.PmtDate).ToArray())
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' An FPS accepted for a payroll marks the starters paid in it as sent, so the next FPS leaves
+    ''' their starter details out.
+    ''' </summary>
+    <Fact>
+    Public Sub AnAcceptedFPSMarksItsStartersAsSent()
+        Using Db As New PayrollDb
+            Db.NewPayroll("Other")
+            Dim PrID As Long = Db.NewPayroll("Main")
+            Dim EmpID As Long = Db.NewEmployee(PrID, "Smith")
+            Db.NewPayment(PrID, EmpID, "30/04/2024", 2000D, 150D)
+            PayrollDb.Within(Sub() Db.Data.SetEmployeeSubmitted(Db.Data.AddSubToPR(PrID, "FPS", "FPS.xml", "")))
+            Dim Back As Employee = Nothing
+            PayrollDb.Within(Sub() Back = Db.Data.GetEmployee(PrID, EmpID))
+            Assert.True(SToB(Back.NoStarter))
+        End Using
+    End Sub
 End Class

@@ -28,4 +28,29 @@ Public Class StatutoryTests
             Assert.Equal({"15/03/2024-20/03/2024", "10/12/2024-12/12/2024"}, Ranges.ToArray())
         End Using
     End Sub
+
+    ''' <summary>
+    ''' An SSP record saved again, unchanged, keeps its schedule days under the IDs that payments
+    ''' link to.
+    ''' </summary>
+    <Fact>
+    Public Sub SSPSavedAgainKeepsItsScheduleDays()
+        Using Db As New PayrollDb
+            Dim PrID As Long = Db.NewPayroll("Main")
+            Dim EmpID As Long = Db.NewEmployee(PrID, "Smith")
+            Dim SSP As New SSPRec With {.PIWFrom = "2024-05-01", .PIWTo = "2024-05-10",
+                                        .Schedule = {New SchedRec(#5/8/2024#, 116.75D), New SchedRec(#5/9/2024#, 116.75D)}}
+            Dim Days = Function() Db.Data.GetSSP(PrID, EmpID, SSP.RecID).Schedule.Select(Function(D) D.ID).ToArray()
+            Dim First() As Integer = Nothing, Last() As Integer = Nothing
+            PayrollDb.Within(Sub()
+                                 Db.Data.SaveSSP(SSP, PrID, EmpID)
+                                 First = Days()
+                                 Db.Data.SaveSSP(SSP, PrID, EmpID)
+                                 Db.Data.SaveSSP(SSP, PrID, EmpID)
+                                 Last = Days()
+                             End Sub)
+            Assert.Equal(2, First.Length)
+            Assert.Equal(First, Last)
+        End Using
+    End Sub
 End Class
