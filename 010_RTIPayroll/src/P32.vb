@@ -103,6 +103,7 @@ Public Class P32
 
         'Open the database connection to the 'P32' table
         Con = My.Application.DataCon.OpenP32Con
+        Try
 
         ListView1.Items.Clear()
 
@@ -157,8 +158,10 @@ Public Class P32
         ' SelectedMonthNo is 0, and month 1 is then loaded into the fields.
         ListView1.Items(SelectedID).Selected = True
 
+        Finally
         'Close the connection to the P32 file
         My.Application.DataCon.closeP32Con(Con)
+        End Try
 
     End Sub
 
@@ -265,6 +268,7 @@ Public Class P32
 
         'Open the P32 db connection
         Con = My.Application.DataCon.OpenP32Con()
+        Try
 
         ' Get the data for the selected month
         P32Objs(MN) = My.Application.DataCon.GetP32(m_pr, Format(TYSD, "yyyy-MM-dd"), MN)
@@ -299,8 +303,10 @@ Public Class P32
         ' Display the data from P32Objs[MN] (values and field enabling)
         DispData()
 
+        Finally
         ' Close the database connection
         My.Application.DataCon.closeP32Con(Con)
+        End Try
 
     End Sub
 
@@ -621,7 +627,7 @@ Public Class P32
                         ' one being typed in.
                         If Not (Item2 = 1) Or (Item2 = 0) Then ALRelevantPayToDate.Text = FormatC(P32Objs(SelectedMonthNo).ALRelevantPayToDate)
                         If Not (Item2 = 2) Or (Item2 = 0) Then ALAllowanceToDate.Text = FormatC(P32Objs(SelectedMonthNo).ALAllowanceToDate)
-                        If Not (Item2 = 3) Or (Item2 = 0) Then ALDueToDate.Text = FormatC(P32Objs(SelectedMonthNo).ALDueToDate)
+                        If Not (Item2 = 3) Or (Item2 = 0) Then ALDueToDate.Text = FormatCRemovePence(P32Objs(SelectedMonthNo).ALDueToDate)
                         If Not (Item2 = 4) Or (Item2 = 0) Then ALPreviouslyPaid.Text = FormatC(P32Objs(SelectedMonthNo).ALPreviouslyPaid)
                         If Not (Item2 = 5) Or (Item2 = 0) Then ALDueThisMonth.Text = FormatC(P32Objs(SelectedMonthNo).ALDueThisMonth)
                     End If
@@ -706,7 +712,7 @@ Public Class P32
     Private Sub TBValidating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) _
         Handles StudLoanDeds.Validating, PAYEIncTax.Validating, GrossNICs.Validating, SMPRec.Validating,
         SMPNIComp.Validating, OSPPRec.Validating, OSPPNIComp.Validating, ASPPRec.Validating, ASPPNIComp.Validating,
-        SAPRec.Validating, SAPNIComp.Validating, SPBPRec.Validating, SPBPNIComp.Validating,
+        SAPRec.Validating, SAPNIComp.Validating, SPBPRec.Validating, SPBPNIComp.Validating, SNCPRec.Validating, SNCPNIComp.Validating,
         IncTaxSubCont.Validating, CISDedMade.Validating, CISDedSuffered.Validating,
         TotDedsFromNICs.Validating, NetNICs.Validating, AmountDue.Validating, ALRelevantPayToDate.Validating,
         ALAllowanceToDate.Validating, ALPreviouslyPaid.Validating, ALDueThisMonth.Validating
@@ -824,6 +830,7 @@ Public Class P32
 
         'Opens the 'P32' table data connection
         Con = My.Application.DataCon.OpenP32Con
+        Try
 
         If SelectedMonthNo > 0 Then
             ' Store textbox data into objects
@@ -867,8 +874,10 @@ Public Class P32
             DispData()
         End If
 
+        Finally
         'Closes the 'P32' table data connection
         My.Application.DataCon.closeP32Con(Con)
+        End Try
 
     End Sub
 

@@ -171,7 +171,7 @@ Public Class ShPPCalc
     End Sub
 
     Private Sub CalcAWEBtn_Click(sender As Object, e As EventArgs) Handles CalcAWEBtn.Click
-        If CalcDates() Then
+        If CalcDates() AndAlso IsDate(QW_SAT.Text) Then
             Dim CSdate As String = My.Application.DataCon.MaxPaymentDate(PayrollID, EmployeeID, CDate(QW_SAT.Text), GeneralCalcs.GetTaxYrEndDate(Now.Date))
             Dim FDt As String = ""
             If CSdate <> "" Then
@@ -194,6 +194,7 @@ Public Class ShPPCalc
             frm.CSTextBox = AWE
             frm.CalcGross()
             frm.ShowDialog()
+            frm.Dispose()
         End If
     End Sub
 
@@ -783,7 +784,7 @@ Public Class ShPPCalc
         ' A record not yet saved can always be calculated. A saved one is blocked once any row is
         ' ticked as paid or the data layer reports a linked payment.
         If ObjData.ShPPID > 0 Then
-            If lvSchedule.CheckedItems.Count > 0 Or My.Application.DataCon.IsLinkedToPayment("ShPP", PayrollID, EmployeeID, ObjData.ShPPID) Then
+            If (ObjData.Schedule IsNot Nothing AndAlso ObjData.Schedule.Any(Function(S) S.IsPaid)) Or My.Application.DataCon.IsLinkedToPayment("ShPP", PayrollID, EmployeeID, ObjData.ShPPID) Then
                 CanCalculate = False
             End If
         End If

@@ -179,6 +179,7 @@ Public MustInherit Class StatCalcForm
         AW.CSTextBox = AWE
         AW.CalcGross()
         AW.ShowDialog()
+        AW.Dispose()
     End Sub
 
     ''' <summary>
@@ -211,7 +212,7 @@ Public MustInherit Class StatCalcForm
 
     Private Function CanCalculate() As Boolean
         If StatID <= 0 Then Return True
-        Return lvSchedule.CheckedItems.Count = 0 And Not My.Application.DataCon.IsLinkedToPayment(Typ, PayrollID, EmployeeID, StatID)
+        Return Not (Schedule IsNot Nothing AndAlso Schedule.Any(Function(S) S.IsPaid)) And Not My.Application.DataCon.IsLinkedToPayment(Typ, PayrollID, EmployeeID, StatID)
     End Function
 
     Private Sub DetsBtn_Click(sender As Object, e As EventArgs) Handles DetsBtn.Click

@@ -62,6 +62,21 @@ Public Class PayDetailsTests
     End Sub
 
     <Fact>
+    Public Sub AllPayPensionLeavesOutPayNotSubjectToNIC()
+        Using F As RTIPayroll.PayDetails = Open()
+            F.optCBAll.Checked = True
+            F.optCBAllEmp.Checked = True
+            F.PayNotSubjectToNic.Text = "100.00"
+            F.CBEmployeePC.Text = "5"
+            F.CBEmployerPC.Text = "3"
+            ' 5% and 3% of the 1,900.00 subject to NIC.
+            Assert.Equal("95.00", F.PCEmpeePenConts.Text)
+            Assert.Equal("57.00", F.PCEmperPenConts.Text)
+            F.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AmountAndDateBoxesRefuseLetters()
         Using F As RTIPayroll.PayDetails = Open()
             For Each TB As TextBox In {F.Bonus, F.TotalSSP, F.studentLoan, F.PmtDate}
@@ -123,6 +138,26 @@ Public Class PayDetailsTests
             Assert.Equal("118.75", F.TotalSSP.Text)
             Assert.True(F.TotalSSP.ReadOnly)
             F.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NetToGrossRefusesTheGrossOfAnEarlierNetAmount()
+        Open().Close()
+        Using F As New RTIPayroll.frmNetToGross
+            F.LoadRec(RTIPayroll.My.MyProject.Application.DataCon, RTIPayroll.Properties.RatesFile, PrID, EmpID, 0, "1257L", False,
+                      0D, 0D, 0D, 0D, 0D, 0D, 0D, 0D, 0D, 1, 0D, 0D, #4/30/2026#, "M1", 1, "A", False, "Monthly", False, Nothing, "", "",
+                      #4/6/2026#, "", False, 0D, 0D, 0D, 0D, 0D, New TalviVio.TaxAndNICalcs.AECalcDets)
+            F.Show()
+            F.netAmt.Text = "1,500.00"
+            F.CalcBtn.PerformClick()
+            Assert.NotEqual("", F.GrossAmt.Text)
+            ' The net amount is changed after Calculate: OK refuses the gross worked out from 1,500.00.
+            F.netAmt.Text = "2,000.00"
+            Using T As Timer = CloseDialogs()
+                F.OKBtn.PerformClick()
+            End Using
+            Assert.Equal("", F.NewGross)
         End Using
     End Sub
 End Class
