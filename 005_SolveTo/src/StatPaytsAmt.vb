@@ -233,7 +233,7 @@ Public Class StatPaytsAmt
     End Property
     ''' <summary>Indicates whether the employer makes less than the correct statory
     ''' parental bereavement payments for the month.</summary>
-    Public Property IsUnderSER_SPBP() As Boolean    'AA-136
+    Public Property IsUnderSER_SPBP() As Boolean
         Get
             Return m_IsUnderSER_SPBP
         End Get
@@ -243,7 +243,7 @@ Public Class StatPaytsAmt
     End Property
     ''' <summary>Indicates whether the employer pays the correct statory parental
     ''' bereavement for the month.</summary>
-    Public Property IsOverSER_SPBP() As Boolean     'AA-136
+    Public Property IsOverSER_SPBP() As Boolean
         Get
             Return m_IsOverSER_SPBP
         End Get
@@ -253,7 +253,7 @@ Public Class StatPaytsAmt
     End Property
     ''' <summary>Indicates whether the employer makes less than the correct statory
     ''' statutory neonatal care payments for the month.</summary>
-    Public Property IsUnderSER_SNCP() As Boolean    'CA-1161
+    Public Property IsUnderSER_SNCP() As Boolean
         Get
             Return m_IsUnderSER_SNCP
         End Get
@@ -263,7 +263,7 @@ Public Class StatPaytsAmt
     End Property
     ''' <summary>Indicates whether the employer pays the correct statory
     ''' statutory neonatal care payments for the month.</summary>
-    Public Property IsOverSER_SNCP() As Boolean     'CA-1161
+    Public Property IsOverSER_SNCP() As Boolean
         Get
             Return m_IsOverSER_SNCP
         End Get

@@ -418,12 +418,12 @@ Partial Public Class DataConnection
                     GetEmployeeID = Me.GetEIDForExtRef(DB, PRID, ExtEmpID)
                 End If
 
-                'check this as sometimes DE-326 wasn't working right so wasn't adding ExtRef to payslips
+                'check this as sometimes ExtRef wasn't added to payslips
                 If GetEmployeeID <= 0 Then
                     If WkNo <> "" Then
                         GetEmployeeID = Me.GetEIDForWkNo(DB, PRID, WkNo)
                     End If
-                    'check this as sometimes DE-326 wasn't working right so WNo not changed on db
+                    'check this as sometimes WNo was not changed on db
                     If GetEmployeeID <= 0 Then
 
                         ' When PTNI is set the NINO is never searched. Only the old works number

@@ -141,7 +141,7 @@ Partial Public Class DataConnection
                     If reader IsNot Nothing AndAlso Not reader.IsClosed Then _
                         reader.Close()
 
-                    'github issue 682 (near identical repeated payments)
+                    'near identical repeated payments
                     If ppid <= 0 Then
                         ' This runs only when the first pass finds nothing. The FPS filter is
                         ' dropped, so an employee whose payments have all been submitted still

@@ -97,14 +97,14 @@ Public Class SPPCalc
     Private Sub CalcAWEBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalcAWEBtn.Click
         ' CalcDates returns False while loading, so no AWE dialog opens then.
         If CalcDates() AndAlso IsDate(QW_SAT.Text) Then
-            Dim MaxDate As String = My.Application.DataCon.MaxPaymentDate(PayrollID, EmployeeID, QW_SAT.Text, GeneralCalcs.GetTaxYrEndDate(Now.Date))  '10382 Changed Now to Now.Date
+            Dim MaxDate As String = My.Application.DataCon.MaxPaymentDate(PayrollID, EmployeeID, QW_SAT.Text, GeneralCalcs.GetTaxYrEndDate(Now.Date))
             Dim StartDate As String = ""
 
             ' With no payment found, StartDate stays empty. Otherwise the range starts the day
             ' after the latest payment date found from eight weeks before MaxDate.
             If MaxDate <> "" Then
                 Dim SDate As Date = DateAdd(DateInterval.WeekOfYear, -8, CDate(MaxDate))
-                Dim TmpDate As String = My.Application.DataCon.MaxPaymentDate(PayrollID, EmployeeID, SDate, GeneralCalcs.GetTaxYrEndDate(Now.Date))       '10382 Changed Now to Now.Date
+                Dim TmpDate As String = My.Application.DataCon.MaxPaymentDate(PayrollID, EmployeeID, SDate, GeneralCalcs.GetTaxYrEndDate(Now.Date))
                 If TmpDate <> "" Then
                     StartDate = Format(CDate(TmpDate).AddDays(1), "yyyy-MM-dd")
                 End If
