@@ -262,7 +262,7 @@ Public Class PayrolledCar
         ElseIf Not System.Text.RegularExpressions.Regex.IsMatch(ID.Text, "^" & CSLtrs("ID") & "{0,10}$") Then
             MsgBox("Please enter a valid [Car Identifier].", 48, "Invalid Value")
             ID.Focus()
-        ElseIf Not IsNumeric(Price.Text) OrElse CDec(CDecS(Price.Text)) < 1000 OrElse CDec(CDecS(Price.Text)) > 9999999.99 Then
+        ElseIf Not IsNumeric(Price.Text) OrElse CDecS(Price.Text) < 1000 OrElse CDecS(Price.Text) > 9999999.99 Then
             MsgBox("Please enter a valid [Calculated Price] that is between 1000.00 and 9999999.99.", 48,
                    "Invalid Value")
             Price.Focus()
@@ -270,8 +270,8 @@ Public Class PayrolledCar
             MsgBox("Please enter a valid [date car available from] that is within the current payroll tax year.", 48,
                    "Invalid Value")
             AvailFrom.Focus()
-        ElseIf Not IsNumeric(CashEquiv.Text) OrElse CDec(CDecS(CashEquiv.Text)) < -999999999.99 OrElse
-               CDec(CDecS(CashEquiv.Text)) > 999999999.99 Then
+        ElseIf Not IsNumeric(CashEquiv.Text) OrElse CDecS(CashEquiv.Text) < -999999999.99 OrElse
+               CDecS(CashEquiv.Text) > 999999999.99 Then
             MsgBox(
                 "Please enter a valid [Cash equivalent of car] that is between -999999999.99 and 999999999.99.", 48,
                 "Invalid Value")
@@ -320,8 +320,8 @@ Public Class PayrolledCar
             ' A blank fuel cash equivalent is valid only when neither free-fuel date is filled.
             If FreeFuelCashEquiv.Text = "" Then Return Not ff
             If _
-                Not IsNumeric(FreeFuelCashEquiv.Text) OrElse CDec(CDecS(FreeFuelCashEquiv.Text)) < -999999999.99 OrElse _
-                CDec(CDecS(FreeFuelCashEquiv.Text)) > 999999999.99 Then Return False
+                Not IsNumeric(FreeFuelCashEquiv.Text) OrElse CDecS(FreeFuelCashEquiv.Text) < -999999999.99 OrElse _
+                CDecS(FreeFuelCashEquiv.Text) > 999999999.99 Then Return False
             Return True
         End Get
     End Property
