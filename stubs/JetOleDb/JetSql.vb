@@ -27,7 +27,7 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 
 Friend Class JetSql
-    Friend Enum K
+    Friend Enum TokenKind
         Ws
         Word
         Brk
@@ -37,10 +37,10 @@ Friend Class JetSql
         Par
     End Enum
     Friend Class Tok
-        Public Kind As K
+        Public Kind As TokenKind
         Public Text As String
         Public Slot As Integer
-        Public Sub New(kind As K, text As String)
+        Public Sub New(kind As TokenKind, text As String)
             Me.Kind = kind
             Me.Text = text
         End Sub
@@ -108,26 +108,26 @@ Friend Class JetSql
         Dim m As Match = TokRx.Match(s)
         While m.Success AndAlso m.Length > 0
             If m.Groups("ws").Success Then
-                L.Add(New Tok(K.Ws, m.Value))
+                L.Add(New Tok(TokenKind.Ws, m.Value))
             ElseIf m.Groups("str").Success Then
                 Dim v As String = m.Value
                 If v.StartsWith("""") Then v = "'" & v.Substring(1, v.Length - 2).Replace("""""", """").Replace("'", "''") & "'"
-                L.Add(New Tok(K.Str, v))
+                L.Add(New Tok(TokenKind.Str, v))
             ElseIf m.Groups("brk").Success Then
-                L.Add(New Tok(K.Brk, m.Value))
+                L.Add(New Tok(TokenKind.Brk, m.Value))
             ElseIf m.Groups("dt").Success Then
                 Dim d As Date
                 If Date.TryParse(m.Value.Trim("#"c), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, d) Then
-                    L.Add(New Tok(K.Str, "'" & DateText(d) & "'"))
+                    L.Add(New Tok(TokenKind.Str, "'" & DateText(d) & "'"))
                 Else
-                    L.Add(New Tok(K.Sym, m.Value))
+                    L.Add(New Tok(TokenKind.Sym, m.Value))
                 End If
             ElseIf m.Groups("num").Success Then
-                L.Add(New Tok(K.Num, m.Value))
+                L.Add(New Tok(TokenKind.Num, m.Value))
             ElseIf m.Groups("word").Success Then
-                L.Add(New Tok(K.Word, m.Value))
+                L.Add(New Tok(TokenKind.Word, m.Value))
             Else
-                L.Add(New Tok(If(m.Value = "?", K.Par, K.Sym), m.Value))
+                L.Add(New Tok(If(m.Value = "?", TokenKind.Par, TokenKind.Sym), m.Value))
             End If
             m = m.NextMatch()
         End While
@@ -135,12 +135,12 @@ Friend Class JetSql
     End Function
 
     Private Shared Function NameOf_(t As Tok) As String
-        If t.Kind = K.Brk Then Return t.Text.Substring(1, t.Text.Length - 2)
-        If t.Kind = K.Word Then Return t.Text
+        If t.Kind = TokenKind.Brk Then Return t.Text.Substring(1, t.Text.Length - 2)
+        If t.Kind = TokenKind.Word Then Return t.Text
         Return Nothing
     End Function
     Private Shared Function Is_(t As Tok, ParamArray words() As String) As Boolean
-        If t Is Nothing OrElse t.Kind <> K.Word Then Return False
+        If t Is Nothing OrElse t.Kind <> TokenKind.Word Then Return False
         For Each w As String In words
             If String.Equals(t.Text, w, StringComparison.OrdinalIgnoreCase) Then Return True
         Next
@@ -149,13 +149,13 @@ Friend Class JetSql
     ''' <summary>Index of the next token that is not white space, or -1.</summary>
     Private Shared Function NextI(L As List(Of Tok), i As Integer) As Integer
         For j As Integer = i + 1 To L.Count - 1
-            If L(j).Kind <> K.Ws Then Return j
+            If L(j).Kind <> TokenKind.Ws Then Return j
         Next
         Return -1
     End Function
     Private Shared Function PrevI(L As List(Of Tok), i As Integer) As Integer
         For j As Integer = i - 1 To 0 Step -1
-            If L(j).Kind <> K.Ws Then Return j
+            If L(j).Kind <> TokenKind.Ws Then Return j
         Next
         Return -1
     End Function
@@ -231,16 +231,16 @@ Friend Class JetSql
             Dim t As Tok = L(i)
             Dim p As Integer = PrevI(L, i), n As Integer = NextI(L, i)
             Select Case t.Kind
-                Case K.Par
+                Case TokenKind.Par
                     t.Slot = nextSlot : nextSlot += 1
-                Case K.Word, K.Brk
+                Case TokenKind.Word, TokenKind.Brk
                     Dim nm As String = NameOf_(t)
                     Dim qualified As Boolean = At(L, p) IsNot Nothing AndAlso (At(L, p).Text = "." OrElse At(L, p).Text = "!")
                     If Not qualified AndAlso (At(L, n) Is Nothing OrElse (At(L, n).Text <> "." AndAlso At(L, n).Text <> "!" AndAlso At(L, n).Text <> "(")) AndAlso (Named.ContainsKey(nm) OrElse Extra.Contains(nm) OrElse t.Text = "[?]") Then
                         ' 1, 2. A parameter by name.
                         If Not Named.ContainsKey(nm) Then Named(nm) = nextSlot : nextSlot += 1
-                        L(i) = New Tok(K.Par, "?") With {.Slot = Named(nm)}
-                    ElseIf t.Kind = K.Word Then
+                        L(i) = New Tok(TokenKind.Par, "?") With {.Slot = Named(nm)}
+                    ElseIf t.Kind = TokenKind.Word Then
                         Select Case UCase(t.Text)
                             Case "YES" : t.Text = "1"            ' 8.
                             Case "NO" : If Not IsDDL Then t.Text = "0"
@@ -248,7 +248,7 @@ Friend Class JetSql
                             Case "ISNULL"                        ' 9.
                                 If At(L, n) IsNot Nothing AndAlso At(L, n).Text = "(" Then
                                     Dim c As Integer = CloseOf(L, n)
-                                    L.Insert(c + 1, New Tok(K.Sym, " IS NULL)"))
+                                    L.Insert(c + 1, New Tok(TokenKind.Sym, " IS NULL)"))
                                     t.Text = "("
                                 End If
                             Case "PROCEDURE" : If Is_(At(L, p), "CREATE") Then t.Text = "VIEW"   ' 15.
@@ -257,16 +257,16 @@ Friend Class JetSql
                                 If IsDDL Then
                                     Dim e As Integer = i
                                     If At(L, n) IsNot Nothing AndAlso At(L, n).Text = "(" Then e = CloseOf(L, n)
-                                    L.Insert(e + 1, New Tok(K.Ws, " COLLATE NOCASE"))
+                                    L.Insert(e + 1, New Tok(TokenKind.Ws, " COLLATE NOCASE"))
                                 End If
                         End Select
                     End If
-                Case K.Sym
+                Case TokenKind.Sym
                     Select Case t.Text
                         Case "!" : t.Text = "."                  ' 3.
                         Case "&" : t.Text = "||"                 ' 4.
                         Case "+"                                 ' 5.
-                            If (At(L, p) IsNot Nothing AndAlso At(L, p).Kind = K.Str) OrElse (At(L, n) IsNot Nothing AndAlso At(L, n).Kind = K.Str) Then t.Text = "||"
+                            If (At(L, p) IsNot Nothing AndAlso At(L, p).Kind = TokenKind.Str) OrElse (At(L, n) IsNot Nothing AndAlso At(L, n).Kind = TokenKind.Str) Then t.Text = "||"
                     End Select
             End Select
             i += 1
@@ -277,13 +277,13 @@ Friend Class JetSql
         If Is_(At(L, f), "SELECT") Then
             Dim j As Integer = NextI(L, f)
             If Is_(At(L, j), "DISTINCT") Then j = NextI(L, j)
-            If Is_(At(L, j), "TOP") AndAlso At(L, NextI(L, j))?.Kind = K.Num Then
+            If Is_(At(L, j), "TOP") AndAlso At(L, NextI(L, j))?.Kind = TokenKind.Num Then
                 Dim nn As Integer = NextI(L, j)
                 Dim lim As String = L(nn).Text
                 L.RemoveRange(j, nn - j + 1)
                 Dim last As Integer = PrevI(L, L.Count)
                 If last >= 0 AndAlso L(last).Text = ";" Then L.RemoveAt(last)
-                L.Add(New Tok(K.Ws, " LIMIT " & lim))
+                L.Add(New Tok(TokenKind.Ws, " LIMIT " & lim))
             End If
         End If
         ' 18. ORDER BY after UNION: a name is given as the place of the first SELECT's column of that name.
@@ -308,7 +308,7 @@ Friend Class JetSql
                     Dim pr As Tok = At(L, PrevI(L, x))
                     If nm IsNot Nothing AndAlso (pr.Text = "," OrElse Is_(pr, "BY")) AndAlso At(L, NextI(L, x))?.Text <> "." Then
                         Dim ix As Integer = ColNames.FindIndex(Function(c) String.Equals(c, nm, StringComparison.OrdinalIgnoreCase))
-                        If ix >= 0 Then L(x) = New Tok(K.Num, CStr(ix + 1))
+                        If ix >= 0 Then L(x) = New Tok(TokenKind.Num, CStr(ix + 1))
                     End If
                 Next
             End If
@@ -316,7 +316,7 @@ Friend Class JetSql
         ' 12. DELETE * FROM.
         If Is_(At(L, f), "DELETE") Then
             Dim fr As Integer = FindTop(L, f + 1, "FROM")
-            If fr > 0 Then L.RemoveRange(f + 1, fr - f - 1) : L.Insert(f + 1, New Tok(K.Ws, " "))
+            If fr > 0 Then L.RemoveRange(f + 1, fr - f - 1) : L.Insert(f + 1, New Tok(TokenKind.Ws, " "))
         End If
         If Is_(At(L, f), "UPDATE") Then
             Dim st As Integer = FindTop(L, f + 1, "SET")
@@ -356,26 +356,26 @@ Friend Class JetSql
                     End If
                     ' The join keeps its text with the updated table as J_, matched to it by rowid.
                     Dim NL As New List(Of Tok)
-                    NL.Add(New Tok(K.Word, "UPDATE [" & Target & "] "))
+                    NL.Add(New Tok(TokenKind.Word, "UPDATE [" & Target & "] "))
                     wh = FindTop(L, st, "WHERE")
                     Dim endI As Integer = L.Count - 1
                     If L(PrevI(L, L.Count)).Text = ";" Then endI = PrevI(L, L.Count) - 1
                     NL.AddRange(L.GetRange(st, If(wh < 0, endI, wh - 1) - st + 1))
-                    NL.Add(New Tok(K.Word, " FROM "))
+                    NL.Add(New Tok(TokenKind.Word, " FROM "))
                     For x = f + 1 To st - 1
                         Dim t As Tok = L(x)
                         If String.Equals(NameOf_(t), Target, StringComparison.OrdinalIgnoreCase) Then
                             Dim q As Boolean = At(L, NextI(L, x)) IsNot Nothing AndAlso At(L, NextI(L, x)).Text = "."
-                            NL.Add(New Tok(K.Word, If(q, "J_", "(SELECT rowid AS J_rowid, * FROM [" & Target & "]) AS J_")))
+                            NL.Add(New Tok(TokenKind.Word, If(q, "J_", "(SELECT rowid AS J_rowid, * FROM [" & Target & "]) AS J_")))
                         Else
                             NL.Add(t)
                         End If
                     Next
-                    NL.Add(New Tok(K.Word, " WHERE [" & Target & "].rowid = J_.J_rowid"))
+                    NL.Add(New Tok(TokenKind.Word, " WHERE [" & Target & "].rowid = J_.J_rowid"))
                     If wh > 0 Then
-                        NL.Add(New Tok(K.Word, " AND ("))
+                        NL.Add(New Tok(TokenKind.Word, " AND ("))
                         NL.AddRange(L.GetRange(wh + 1, endI - wh))
-                        NL.Add(New Tok(K.Sym, ")"))
+                        NL.Add(New Tok(TokenKind.Sym, ")"))
                     End If
                     L = NL
                 End If
@@ -384,7 +384,7 @@ Friend Class JetSql
 
         Dim Out As New StringBuilder
         For Each t As Tok In L
-            If t.Kind = K.Par Then R.Slots.Add(t.Slot)
+            If t.Kind = TokenKind.Par Then R.Slots.Add(t.Slot)
             Out.Append(t.Text)
         Next
         R.Sql = Out.ToString
