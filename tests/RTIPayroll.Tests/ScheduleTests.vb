@@ -9,26 +9,12 @@ Public Class ScheduleTests
         Assert.True(Start())
         Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
         Dim PR As New SolveTo.Payroll With {.payrollName = "SPP"}
-        DC.SavePayroll(PR)
         Dim Emp As New SolveTo.Employee With {.Fore1 = "Tom", .Sur = "Jones", .NINO = "AB123456C", .TaxCode = "1257L", .PayFreq = "M1", .StartDate = "2020-01-06"}
-        DC.SaveEmployee(Emp, PR.ID)
-        Dim SPP As New RTIPayroll.SPPCalc
-        SPP.LoadData(PR.ID, Emp.ID)
-        SPP.ExpDOB.Text = "16/06/2026"
-        SPP.BabyBornDate.Text = "16/06/2026"
-        SPP.OSPP_StartDate.Text = "16/06/2026"
-        SPP.AWE.Text = "600.00"
-        SPP.OSPPEntCondMet.Yes = True
-        SPP.optLTETH.Checked = True
-        SPP.opt2Wk.Checked = True
-        SPP.Show()
-        SPP.CalcOSPPBtn.PerformClick()
-        SPP.Close()
-        Dim ID As Integer = SPP.ObjData.OSPPID
+        Dim ID As Integer = SavedSPP(DC, PR, Emp, False)
         Dim IDs As Integer() = DC.GetOSPPRec(PR.ID, Emp.ID, ID).Schedule.Select(Function(W) W.ID).ToArray
         DC.SaveEmployment(New SolveTo.Employment With {.PmtDate = "2026-06-30", .PayFreq = "M1", .MonthNo = "3", .OSPPID = {CStr(IDs(0))}}, PR.ID, Emp.ID)
 
-        SPP = New RTIPayroll.SPPCalc
+        Dim SPP As New RTIPayroll.SPPCalc
         SPP.LoadData(PR.ID, Emp.ID, ID)
         SPP.Show()
         SPP.SchBtn.PerformClick()
@@ -55,8 +41,25 @@ Public Class ScheduleTests
         Assert.True(Start())
         Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
         Dim PR As New SolveTo.Payroll With {.payrollName = "SPP paid"}
-        DC.SavePayroll(PR)
         Dim Emp As New SolveTo.Employee With {.Fore1 = "Sam", .Sur = "Hill", .NINO = "AB123457C", .TaxCode = "1257L", .PayFreq = "M1", .StartDate = "2020-01-06"}
+        Dim ID As Integer = SavedSPP(DC, PR, Emp, True)
+
+        Dim SPP As New RTIPayroll.SPPCalc
+        SPP.LoadData(PR.ID, Emp.ID, ID)
+        SPP.Show()
+        Using T As Timer = CloseDialogs()
+            SPP.CalcOSPPBtn.PerformClick()
+        End Using
+        SPP.Close()
+        Assert.True(DC.GetOSPPRec(PR.ID, Emp.ID, ID).Schedule(0).IsPaid)
+    End Sub
+
+    ''' <summary>
+    ''' Saves the payroll and employee, then an SPP from 16/06/2026 calculated on the SPP screen, its
+    ''' first week ticked paid when Paid is set; gives the SPP record's ID.
+    ''' </summary>
+    Private Function SavedSPP(DC As AlveNia.DataConnection, PR As SolveTo.Payroll, Emp As SolveTo.Employee, Paid As Boolean) As Integer
+        DC.SavePayroll(PR)
         DC.SaveEmployee(Emp, PR.ID)
         Dim SPP As New RTIPayroll.SPPCalc
         SPP.LoadData(PR.ID, Emp.ID)
@@ -69,17 +72,8 @@ Public Class ScheduleTests
         SPP.opt2Wk.Checked = True
         SPP.Show()
         SPP.CalcOSPPBtn.PerformClick()
-        SPP.ObjData.Schedule(0).IsPaid = True
+        If Paid Then SPP.ObjData.Schedule(0).IsPaid = True
         SPP.Close()
-        Dim ID As Integer = SPP.ObjData.OSPPID
-
-        SPP = New RTIPayroll.SPPCalc
-        SPP.LoadData(PR.ID, Emp.ID, ID)
-        SPP.Show()
-        Using T As Timer = CloseDialogs()
-            SPP.CalcOSPPBtn.PerformClick()
-        End Using
-        SPP.Close()
-        Assert.True(DC.GetOSPPRec(PR.ID, Emp.ID, ID).Schedule(0).IsPaid)
-    End Sub
+        Return SPP.ObjData.OSPPID
+    End Function
 End Class
