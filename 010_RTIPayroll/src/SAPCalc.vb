@@ -612,23 +612,13 @@ Public Class SAPCalc
     Private Function CanCalculate() As Boolean
         Dim Ret As Boolean = True
         If ObjData.SAPID > 0 Then
-            If HasPaidWeek() Or My.Application.DataCon.IsLinkedToPayment("SAP", PayrollID, EmployeeID, ObjData.SAPID) Then
+            If HasPaidWeek(ObjData.Schedule) Or My.Application.DataCon.IsLinkedToPayment("SAP", PayrollID, EmployeeID, ObjData.SAPID) Then
                 Ret = False
             End If
         End If
         Return Ret
     End Function
 
-    Private Function HasPaidWeek() As Boolean
-        If ObjData.Schedule IsNot Nothing Then
-            For Each S As SolveTo.SchedRec In ObjData.Schedule
-                If S IsNot Nothing AndAlso S.IsPaid Then
-                    Return True
-                End If
-            Next
-        End If
-        Return False
-    End Function
 
     Private Sub AddSBtn_Click(sender As System.Object, e As System.EventArgs) Handles AddSBtn.Click
         ' SaveSchedOnly needs a saved SAPID, so weeks can only be added once the record exists.

@@ -535,21 +535,12 @@ Public Class SPPCalc
         ' or a payment link blocks it.
         If ObjData.OSPPID > 0 Then
             'The Record is marked for Paid and a User Tries to change it.
-            If lvSchedule.CheckedItems.Count > 0 Or AnyPaidRow() Or My.Application.DataCon.IsLinkedToPayment("OSPP", PayrollID, EmployeeID, ObjData.OSPPID) Then
+            If lvSchedule.CheckedItems.Count > 0 Or HasPaidWeek(ObjData.Schedule) Or My.Application.DataCon.IsLinkedToPayment("OSPP", PayrollID, EmployeeID, ObjData.OSPPID) Then
                 ReturnIsSafe = False
             End If
         End If
 
         Return ReturnIsSafe
-    End Function
-
-    Private Function AnyPaidRow() As Boolean
-        If ObjData.Schedule IsNot Nothing Then
-            For Each S As SolveTo.SchedRec In ObjData.Schedule
-                If S IsNot Nothing AndAlso S.IsPaid Then Return True
-            Next
-        End If
-        Return False
     End Function
 
     Private Sub AddSBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddSBtn.Click

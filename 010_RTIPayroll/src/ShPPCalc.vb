@@ -784,7 +784,7 @@ Public Class ShPPCalc
         ' A record not yet saved can always be calculated. A saved one is blocked once any row is
         ' ticked as paid or the data layer reports a linked payment.
         If ObjData.ShPPID > 0 Then
-            If (ObjData.Schedule IsNot Nothing AndAlso ObjData.Schedule.Any(Function(S) S.IsPaid)) Or My.Application.DataCon.IsLinkedToPayment("ShPP", PayrollID, EmployeeID, ObjData.ShPPID) Then
+            If HasPaidWeek(ObjData.Schedule) Or My.Application.DataCon.IsLinkedToPayment("ShPP", PayrollID, EmployeeID, ObjData.ShPPID) Then
                 CanCalculate = False
             End If
         End If

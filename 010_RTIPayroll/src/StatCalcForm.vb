@@ -212,7 +212,7 @@ Public MustInherit Class StatCalcForm
 
     Private Function CanCalculate() As Boolean
         If StatID <= 0 Then Return True
-        Return Not (Schedule IsNot Nothing AndAlso Schedule.Any(Function(S) S.IsPaid)) And Not My.Application.DataCon.IsLinkedToPayment(Typ, PayrollID, EmployeeID, StatID)
+        Return Not HasPaidWeek(Schedule) And Not My.Application.DataCon.IsLinkedToPayment(Typ, PayrollID, EmployeeID, StatID)
     End Function
 
     Private Sub DetsBtn_Click(sender As Object, e As EventArgs) Handles DetsBtn.Click

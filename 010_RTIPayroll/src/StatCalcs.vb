@@ -89,6 +89,18 @@ Module StatCalcs
         Return Fix(D * S) / S
     End Function
 
+    ''' <summary>
+    ''' True when any week of a statutory pay schedule is ticked paid.
+    ''' </summary>
+    Public Function HasPaidWeek(Schedule() As SolveTo.SchedRec) As Boolean
+        If Schedule IsNot Nothing Then
+            For Each S As SolveTo.SchedRec In Schedule
+                If S IsNot Nothing AndAlso S.IsPaid Then Return True
+            Next
+        End If
+        Return False
+    End Function
+
     Private Function CalcCalMonths(FD As Date, TD As Date) As Integer
         Dim RV As Long = 0
         Dim D1 As Date = FD.Date
