@@ -238,14 +238,14 @@ Public Class ShPPCalc
 
             Dim DefSat As Date
             Dim DefSun As Date
-            ' Each pass covers seven days counted from the chosen start. Only weeks whose last day
-            ' falls on or before the period end get a row, so a trailing stretch shorter than
-            ' seven days adds nothing. A start date and three weeks give an end 20 days later and
+            ' Each pass covers seven days counted from the chosen start. Every week that starts on
+            ' or before the period end gets a row, and a last week that the period end cuts short
+            ' is paid for its days only. A start date and three weeks give an end 20 days later and
             ' exactly three rows.
             While StartWeekDate <= EndWeekDate
                 DefSun = StartWeekDate
                 DefSat = DefSun.AddDays(6)
-                If DefSat <= EndWeekDate Then
+                If DefSun <= EndWeekDate Then
                     Rate = rates.ShPPStandardRate(StartWeekDate)
                     Amt = StatCalcs.CalcEarnRates(AWEAmount, rates.EarningRelatedPercentage(StartWeekDate))
 

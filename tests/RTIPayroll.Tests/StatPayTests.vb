@@ -105,4 +105,37 @@ Public Class StatPayTests
             End Using
         Next
     End Sub
+
+    ''' <summary>
+    ''' ShPP for a baby born 10/01/2025 can run to 09/01/2026, so three weeks from 25/12/2025 end
+    ''' there: the third week is two days, 2/7 of the standard rate 187.18.
+    ''' </summary>
+    <Fact>
+    Public Sub ShPPCutShortByTheDateItCanRunToPaysItsLastDays()
+        Assert.True(Start())
+        Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
+        Dim PR As New SolveTo.Payroll With {.payrollName = "ShPP"}
+        DC.SavePayroll(PR)
+        Dim Emp As New SolveTo.Employee With {.Fore1 = "Kim", .Sur = "Ray", .NINO = "AB123459C", .TaxCode = "1257L", .PayFreq = "M1", .StartDate = "2020-01-06"}
+        DC.SaveEmployee(Emp, PR.ID)
+        Using T As Timer = CloseDialogs(), F As New RTIPayroll.ShPPCalc
+            F.LoadData(PR.ID, Emp.ID)
+            F.optCalcShPPForBirth.Checked = True
+            F.BabyDueDate.Text = "10/01/2025"
+            F.BabyBornDate.Text = "10/01/2025"
+            F.SelectedPeriodStartDate.Text = "25/12/2025"
+            F.NoConsWeek.Text = "3"
+            Assert.Equal("09/01/2026", F.SelectedPeriodEndDate.Text)
+            F.AWE.Text = "600.00"
+            F.ShPPEntCondMet.Yes = True
+            F.optLTETH.Checked = True
+            F.Show()
+            F.CalcShPPBtn.PerformClick()
+            Dim S() As SolveTo.SchedRec = F.ObjData.Schedule
+            Assert.Equal(3, S.Length)
+            Assert.Equal(#1/9/2026#, S(2).EndDate)
+            Assert.Equal(53.48D, S(2).Amount)
+            F.Close()
+        End Using
+    End Sub
 End Class
