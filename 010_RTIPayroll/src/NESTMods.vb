@@ -89,6 +89,14 @@ Module NESTMods
             Return Settings("HSDRTI/NEST/NESTBatchSize")
         End Get
     End Property
+    ''' <summary>
+    ''' The payrolls database password that the NEST replies are stored under.
+    ''' </summary>
+    Public ReadOnly Property NESTPayrollsPassword As String
+        Get
+            Return Settings("HSDRTI/NEST/PayrollsPassword")
+        End Get
+    End Property
 
     Public ReadOnly Property NESTSERVER As String
         Get
@@ -161,7 +169,7 @@ Module NESTMods
                         Dim PaymentSource As String = ""
                         Dim Frequency As String = ""
                         GetUpdateContVals(file, EmpRef, ContRef, Amt, EPED, EPSD, DueDate, PaymentSource, Frequency)
-                        Dim DC As New DataConnection(PayrollsFile, "VELROLIX243860")
+                        Dim DC As New DataConnection(PayrollsFile, NESTPayrollsPassword)
                         DC.OpenNestDBCon()
                         Try
                             DC.SaveContSchedule(OwnerID, EmpRef, ContRef, Amt, Stat, EPED, EPSD, DueDate, PaymentSource, Frequency)
@@ -173,7 +181,7 @@ Module NESTMods
                     Case NEST_ApprovePayment
                         Dim ContRef As String = ""
                         GetApprPaytVals(file, ContRef)
-                        Dim DC As New DataConnection(PayrollsFile, "VELROLIX243860")
+                        Dim DC As New DataConnection(PayrollsFile, NESTPayrollsPassword)
                         DC.OpenNestDBCon()
                         Try
                             DC.NESTSetSchedstat(OwnerID, NEST_STAT_AP)
@@ -209,7 +217,7 @@ Module NESTMods
             Dim res As String
             Dim N As String = "rsp:RetrieveSchedulesResponse/rsp:Header/res:Employer/emp:NESTEmployerReferenceNumber"
             res = GetValue(Doc, N, NSM)
-            Dim DC As New DataConnection(PayrollsFile, "VELROLIX243860")
+            Dim DC As New DataConnection(PayrollsFile, NESTPayrollsPassword)
             DC.OpenNestDBCon()
             Try
             ' An empty schedule list leaves the stored schedules unchanged; the connection is
