@@ -85,4 +85,19 @@ Public Class QueryRuleTests
             Assert.True(SToB(Back.NoStarter))
         End Using
     End Sub
+
+    ''' <summary>
+    ''' The employer payment schedule counts a student loan deduction on a payment that holds no
+    ''' postgraduate loan figure.
+    ''' </summary>
+    <Fact>
+    Public Sub PaymentScheduleKeepsAStudentLoanWithoutAPostgraduateLoan()
+        Using Db As New PayrollDb
+            Dim PrID As Long = Db.NewPayroll("Main")
+            Db.NewPayment(PrID, Db.NewEmployee(PrID, "Smith"), "30/04/2024", 2000D, 150D, Loan:=20D)
+            Dim Rpt As EmpPaytSchedRpt = Nothing
+            PayrollDb.Within(Sub() Rpt = Db.Data.EmpPaymentSchedReport(PrID, "2024-04-06", "2024-05-05", "2024-04-06", 1))
+            Assert.Equal(20D, Rpt.GTStudentLn)
+        End Using
+    End Sub
 End Class
