@@ -55,4 +55,23 @@ Public Class PaymentTests
             Assert.Null(Refunded)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' The figures to date count a payment once, also when its NI is split over two letters.
+    ''' </summary>
+    <Fact>
+    Public Sub FiguresToDateCountAPaymentWithTwoNILettersOnce()
+        Using Db As New PayrollDb
+            Dim PrID As Long = Db.NewPayroll("Main")
+            Dim EmpID As Long = Db.NewEmployee(PrID, "Smith")
+            Dim Pay As New Employment With {.PmtDate = "30/04/2024", .PayFreq = "M1", .GrossPay = "2000", .TaxDeductedOrRefunded = "150",
+                                            .NILV = {New NILettersV With {.Letter = "A", .GrossForNI = 1200D, .EmeConts = 50D},
+                                                     New NILettersV With {.Letter = "M", .GrossForNI = 800D, .EmeConts = 30D}}}
+            PayrollDb.Within(Sub() Db.Data.SaveEmployment(Pay, PrID, EmpID))
+            Dim FTD As FiguresTodDate = Nothing
+            PayrollDb.Within(Sub() FTD = Db.Data.GetRecalculatedFTD(PrID, EmpID, 0))
+            Assert.Equal(2000D, FTD.FTD_GrossPay)
+            Assert.Equal(2000D, FTD.FTD_GrossEarningsForNICsYTD)
+        End Using
+    End Sub
 End Class
