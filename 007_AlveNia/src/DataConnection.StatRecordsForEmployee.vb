@@ -129,7 +129,7 @@ Partial Public Class DataConnection
                     ' first pass also skips payments already sent on an FPS.
                     Dim cmd As OleDbCommand = New OleDbCommand("SELECT TOP 1 PaymentID FROM payments  " & _
                                                                 "WHERE employeeID=? AND NOT ((Refunded = 1 OR Refunded=YES) AND (SubID>0)) " & _
-                                                                    "AND NOT (FPSSubmitted = 1 OR FPSSubmitted=YES) " & _
+                                                                    "AND (FPSSubmitted Is Null OR NOT (FPSSubmitted = 1 OR FPSSubmitted=YES)) " & _
                                                                 "ORDER BY PmtDate DESC, paymentID DESC;", cnn)
                     cmd.Parameters.AddWithValue("[ID]", eID)
                     reader = cmd.ExecuteReader()

@@ -341,7 +341,7 @@ Module Queries
     ''' for FPSSubmitted. Payments that are refunded and already carry a submission ID (SubID &gt;
     ''' 0) are skipped, as are submitted ones.
     ''' </summary>
-    Public Const LASTPAYMENTIDNONSUB As String = "SELECT TOP 1 PaymentID FROM payments  WHERE employeeID=? AND NOT ((Refunded = 1 OR Refunded=YES) AND (SubID>0)) AND NOT (FPSSubmitted = 1 OR FPSSubmitted=YES) ORDER BY PmtDate DESC, paymentID DESC;"
+    Public Const LASTPAYMENTIDNONSUB As String = "SELECT TOP 1 PaymentID FROM payments  WHERE employeeID=? AND NOT ((Refunded = 1 OR Refunded=YES) AND (SubID>0)) AND (FPSSubmitted Is Null OR NOT (FPSSubmitted = 1 OR FPSSubmitted=YES)) ORDER BY PmtDate DESC, paymentID DESC;"
     ''' <summary>
     ''' Same as LASTPAYMENTIDNONSUB, except that submitted payments are not skipped.
     ''' </summary>

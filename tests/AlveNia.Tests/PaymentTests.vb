@@ -74,4 +74,29 @@ Public Class PaymentTests
             Assert.Equal(2000D, FTD.FTD_GrossEarningsForNICsYTD)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' View Last Pay Period: a payment whose FPS flag is empty (Null, as other queries allow for)
+    ''' is not yet submitted, so it is found ahead of an older unsubmitted payment.
+    ''' </summary>
+    <Fact>
+    Public Sub LastPayPeriodTakesAPaymentWithAnEmptyFPSFlagAsNotSubmitted()
+        Using Db As New PayrollDb
+            Dim PrID As Long = Db.NewPayroll("Main")
+            Dim EmpID As Long = Db.NewEmployee(PrID, "Smith")
+            Db.NewPayment(PrID, EmpID, "30/04/2024", 2000D, 150D)
+            Dim Latest As Long = Db.NewPayment(PrID, EmpID, "31/05/2024", 2000D, 150D)
+            Using Con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(Db.Folder, "Settings", "Database", "Payrolls.mdb"))
+                Con.Open()
+                Using Cmd = Con.CreateCommand()
+                    Cmd.CommandText = "UPDATE Payments SET FPSSubmitted = NULL WHERE paymentID = @ID"
+                    Cmd.Parameters.AddWithValue("@ID", Latest)
+                    Cmd.ExecuteNonQuery()
+                End Using
+            End Using
+            Dim Found As Long
+            PayrollDb.Within(Sub() Found = Db.Data.LastPPID(PrID, EmpID))
+            Assert.Equal(Latest, Found)
+        End Using
+    End Sub
 End Class
