@@ -5,11 +5,10 @@ Partial Public Class DataConnection
     ''' <summary>
     ''' Writes one yearEnds row for payroll prID dated Dt, then a P60s row per element of R, each
     ''' followed by its NI letter rows. Each insert is its own statement, so after a failure the
-    ''' rows already written remain and the error is only shown in a message box.
+    ''' rows already written remain; the error is shown in a message box and False is returned.
     ''' </summary>
     Public Function CreateP60Recs(prID As Long, Dt As Date, R() As P60Rec) As Boolean
         Dim RetVal As Boolean = False
-        RetVal = True
         Dim Conn As OleDbConnection = Nothing 'Open Connection
         Try
             Conn = Connection
@@ -112,7 +111,6 @@ Partial Public Class DataConnection
     ''' </summary>
     Public Function CreateP60Recs(prID As Long, Dt As Date, R() As P60Rec, ByRef IDV As String) As Boolean
         Dim RetVal As Boolean = False
-        RetVal = True
         Dim Conn As OleDbConnection = Nothing 'Open Connection
         Try
             Conn = Connection
@@ -248,7 +246,6 @@ Partial Public Class DataConnection
     ''' </summary>
     Public Function SaveNewP60Rec(R As P60Rec, yeID As Long) As Boolean
         Dim RetVal As Boolean = False
-        RetVal = True
         Dim Conn As OleDbConnection = Nothing 'Open Connection
         Try
             Conn = Connection

@@ -44,6 +44,24 @@ Public Class PayrollDb
         If Failure IsNot Nothing Then Throw New Exception(Failure.Message, Failure)
     End Sub
 
+    ''' <summary>Runs Work while a timer on this thread closes the message boxes it shows, as a user does.</summary>
+    Public Shared Sub Answered(Work As Action)
+        Using T As New Timer With {.Interval = 300}
+            AddHandler T.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(F) F.Modal).ToList.ForEach(Sub(F) F.Close())
+            T.Start()
+            Work()
+        End Using
+    End Sub
+
+    ''' <summary>Renames Table in this database, so that a write to it fails.</summary>
+    Public Sub Rename(Table As String)
+        Dim Db As String = Path.Combine(Folder, "Settings", "Database", "Payrolls.mdb")
+        Using P As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("sqlite3", $"""{Db}"" ""ALTER TABLE {Table} RENAME TO Gone{Table}""") With {.UseShellExecute = False})
+            P.WaitForExit()
+            Assert.Equal(0, P.ExitCode)
+        End Using
+    End Sub
+
     Public Function NewPayroll(Name As String) As Long
         Dim PR As New Payroll
         PR.payrollName = Name

@@ -11,4 +11,37 @@ Public Class YearEndTests
             Assert.Equal(First, Second)
         End Using
     End Sub
+
+    ' Year end: P60s that cannot be written (their table gone from this copy) are not reported saved.
+    <Fact>
+    Public Sub P60sThatFailAreNotReportedSaved()
+        Using Db As New PayrollDb
+            Dim PrID As Long = Db.NewPayroll("Year end")
+            Db.Rename("P60s")
+            Dim Saved As Boolean = True
+            PayrollDb.Answered(Sub() Saved = Db.Data.CreateP60Recs(PrID, #4/5/2027#, {New P60Rec With {.EmployeeID = "1"}}))
+            Assert.False(Saved)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub P60sThatFailAreNotReportedSavedWithTheirYearEndID()
+        Using Db As New PayrollDb
+            Dim PrID As Long = Db.NewPayroll("Year end")
+            Db.Rename("P60s")
+            Dim Saved As Boolean = True, ID As String = ""
+            PayrollDb.Answered(Sub() Saved = Db.Data.CreateP60Recs(PrID, #4/5/2027#, {New P60Rec With {.EmployeeID = "1"}}, ID))
+            Assert.False(Saved)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AP60ThatFailsIsNotReportedSaved()
+        Using Db As New PayrollDb
+            Db.Rename("P60s")
+            Dim Saved As Boolean = True
+            PayrollDb.Answered(Sub() Saved = Db.Data.SaveNewP60Rec(New P60Rec With {.EmployeeID = "1"}, 1))
+            Assert.False(Saved)
+        End Using
+    End Sub
 End Class
