@@ -506,6 +506,7 @@ Partial Public Class DataConnection
         Catch ex As Exception
             If conn IsNot Nothing Then conn.Close()
             MsgBox(ex.Message)
+            Throw
         End Try
     End Sub
 

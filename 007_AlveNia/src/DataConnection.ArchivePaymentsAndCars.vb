@@ -6,7 +6,7 @@ Partial Public Class DataConnection
     ''' Copies one payroll's employees, prior figures, statutory records with their working days and
     ''' schedules, and company cars into the Arc tables, stamping every copied row with arcID. Each
     ''' INSERT commits on its own, so an error stops the rest but leaves rows already copied; the
-    ''' error is only shown to the user and never reaches the caller.
+    ''' error is shown to the user and then passed on to the caller.
     ''' </summary>
     Public Sub ArchiveEmployees(ByVal prID As Long, ByVal arcID As Long)
         Dim connection As OleDbConnection = Nothing
@@ -81,13 +81,14 @@ Partial Public Class DataConnection
                 connection.Close()
             End If
             MsgBox(ex.Message)
+            Throw
         End Try
     End Sub
 
     ''' <summary>
     ''' Copies the payments of this payroll's employees, with their NI letter rows and
     ''' scheduled-payment links, into the Arc tables under arcID. As above, each INSERT commits
-    ''' separately, and a failure is only shown to the user.
+    ''' separately, and a failure is shown to the user and passed on to the caller.
     ''' </summary>
     Public Sub ArchivePayments(ByVal prID As Long, ByVal arcID As Long)
         Dim connection As OleDbConnection = Nothing
@@ -130,6 +131,7 @@ Partial Public Class DataConnection
                 connection.Close()
             End If
             MsgBox(ex.Message)
+            Throw
         End Try
     End Sub
 

@@ -44,4 +44,32 @@ Public Class YearEndTests
             Assert.False(Saved)
         End Using
     End Sub
+
+    ' Year end: an archive step that cannot be written reaches the year end, which then stops.
+    <Fact>
+    Public Sub AFailedEmployeeArchiveReachesTheYearEnd()
+        Using Db As New PayrollDb
+            Dim PrID As Long = Db.NewPayroll("Year end")
+            Db.Rename("ArcPayrolledCars")
+            Assert.ThrowsAny(Of Exception)(Sub() PayrollDb.Answered(Sub() Db.Data.ArchiveEmployees(PrID, 1)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AFailedPaymentArchiveReachesTheYearEnd()
+        Using Db As New PayrollDb
+            Dim PrID As Long = Db.NewPayroll("Year end")
+            Db.Rename("ArcSchedRecPayt")
+            Assert.ThrowsAny(Of Exception)(Sub() PayrollDb.Answered(Sub() Db.Data.ArchivePayments(PrID, 1)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AFailedP32ArchiveReachesTheYearEnd()
+        Using Db As New PayrollDb
+            Dim PrID As Long = Db.NewPayroll("Year end")
+            Db.Rename("ArcP32s")
+            Assert.ThrowsAny(Of Exception)(Sub() PayrollDb.Answered(Sub() Db.Data.ArchiveP32s(PrID, 1)))
+        End Using
+    End Sub
 End Class
