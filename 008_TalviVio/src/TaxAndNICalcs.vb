@@ -1275,7 +1275,7 @@ Public Class TaxAndNICalcs
                 PTtoFUST2 -= PTtoFUST
                 FUSTtoUEL2 -= FUSTtoUEL
                 ST2 -= ST
-                STtoLEL2 -= STtoLEL2
+                STtoLEL2 -= STtoLEL
                 V(i4).BulkSetWithLELtoST(NILetter, SCON, curPay, tmpTransAmt, LEL2, LtoST2, LtoPt2, UAP2, UEL2, OvUel2, Ere_Cons2, Emp_cons2, False, PTtoFUST2, FUSTtoUEL2, ST2, STtoLEL2)
             End If
         End If
