@@ -901,7 +901,7 @@ Public Class cRunPayroll
                         m_Rows(i).Week1Month1 = E.BasisNonCumulative
                     End If
                     If SToB(m_Rows(i).IncBACSHash) Then
-                        If m_Rows(i).BACRandomString = "" Then GenerateBRS()
+                        If m_Rows(i).BACRandomString = "" Then m_Rows(i).BACRandomString = GenerateBRS()
                         If m_Rows(i).RSortCode = "" Then m_Rows(i).RSortCode = E.RecSortCode
                         If m_Rows(i).OSortCode = "" Then m_Rows(i).OSortCode = E.OrigSortCode
                     End If
@@ -1029,7 +1029,7 @@ Public Class cRunPayroll
                         m_Rows(i).Week1Month1 = E.BasisNonCumulative
                     End If
                     If SToB(m_Rows(i).IncBACSHash) Then
-                        If m_Rows(i).BACRandomString = "" Then GenerateBRS()
+                        If m_Rows(i).BACRandomString = "" Then m_Rows(i).BACRandomString = GenerateBRS()
                         If m_Rows(i).RSortCode = "" Then m_Rows(i).RSortCode = E.RecSortCode
                         If m_Rows(i).OSortCode = "" Then m_Rows(i).OSortCode = E.OrigSortCode
                     End If
