@@ -1710,9 +1710,9 @@ Public Class cRunPayroll
 
                 i = CDecI(itm.Tag)
                 Rw = CDecI(itm.SubItems(3).Tag)
-                Dim Payroll As Payroll = DataCon.GetPayroll(PRID, Nothing)
                 PR = m_Rows(Rw)
                 If UseSSRef Then PRID = CDecI(PR.PRID)
+                Dim Payroll As Payroll = DataCon.GetPayroll(PRID, Nothing)
                 PayDate = CDate(PR.PaymentDate)
 
                 Emp = DataCon.GetEmployee(PRID, i)

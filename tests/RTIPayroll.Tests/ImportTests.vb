@@ -80,6 +80,60 @@ Public Class ImportTests
         Assert.Equal(2000D, CDec(Assert.Single(Pays).GrossPay))
     End Sub
 
+    ' Rows naming their own payroll by PAYE ref, the first payroll chosen: the second row's payment
+    ' takes its own payroll's small employer recovery rate.
+    <Fact>
+    Public Sub APaymentImportByPAYERefTakesEachRowsOwnPayroll()
+        Assert.True(Start())
+        Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
+        Dim PR1 As New SolveTo.Payroll With {.payrollName = "Ref One", .HMRCOfficeNo = "123", .HMRCOfficeRef = "AB1"}
+        Dim PR2 As New SolveTo.Payroll With {.payrollName = "Ref Two", .HMRCOfficeNo = "123", .HMRCOfficeRef = "AB2", .SmallEmpStatRecRate = "True"}
+        DC.SavePayroll(PR1) : DC.SavePayroll(PR2)
+        Dim Emp2 As SolveTo.Employee = Nothing
+        For Each P In {PR1, PR2}
+            Emp2 = New SolveTo.Employee With {.Fore1 = "Ann", .Sur = P.HMRCOfficeRef, .NINO = "AB12345" & P.HMRCOfficeRef.Last & "C", .TaxCode = "1257L", .PayFreq = "M1",
+                                              .BirthDate = "1980-01-02", .Gender = "F", .Line1 = "1 High St", .UKPostcode = "AB1 2CD"}
+            DC.SaveEmployee(Emp2, P.ID)
+        Next
+        Dim Menu As New RTIPayroll.PayDataMenu With {.AutoSelectPayrollID = PR1.ID, .Refs = New RTIPayroll.RefsCol With {.Typ = "PAY"}}
+        RTIPayroll.Properties.UsePAYERefFromSS = True
+        Try
+            Menu.Show()
+            Dim Paid As Date = SolveTo.GlobalProcs.GetTaxYrStartDate(Today).AddDays(24)
+            Menu.Refs.OpenDoc(Sheet(Path.Combine(Path.GetTempPath(), "payments-" & Guid.NewGuid.ToString("N") & ".xls"),
+                                    {"PAYE Ref", "NINO", "Name", "Tax Code", "Frequency", "Payment Date", "Basic Pay"},
+                                    {"123/AB1", "AB123451C", "Ann AB1", "1257L", "M1", Paid, "2000"},
+                                    {"123/AB2", "AB123452C", "Ann AB2", "1257L", "M1", Paid, "2000"}))
+            Dim Clicked As New List(Of Form)
+            Driving(Sub()
+                        Menu.EmpValidateBtn.PerformClick()
+                        Menu.EmpImportBtn.PerformClick()
+                    End Sub,
+                    Sub(F As Form)
+                        If Clicked.Contains(F) Then Return
+                        Clicked.Add(F)
+                        If TypeOf F Is RTIPayroll.ImportPayData Then
+                            F.BeginInvoke(Sub()
+                                              CType(F, RTIPayroll.ImportPayData).lvPayrolls.Items(0).Selected = True
+                                              CType(F, RTIPayroll.ImportPayData).ProcBtn.PerformClick()
+                                          End Sub)
+                        ElseIf TypeOf F Is TalviVio.RunPayroll1 Then
+                            F.BeginInvoke(Sub()
+                                              CType(F.Controls.Find("CheckAllBtn", True)(0), Button).PerformClick()
+                                              CType(F.Controls.Find("CPaytBtn", True)(0), Button).PerformClick()
+                                              F.Close()
+                                          End Sub)
+                        Else
+                            F.Close()
+                        End If
+                    End Sub)
+        Finally
+            RTIPayroll.Properties.UsePAYERefFromSS = False
+            Menu.Close()
+        End Try
+        Assert.Equal("True", Assert.Single(DC.GetEmployments(PR2.ID, Emp2.ID)).SmallEmpStatRecRate)
+    End Sub
+
     ''' <summary>
     ''' A payroll file with the sender's ID and password, imported through the Import of PRMenu's payroll
     ''' screen: Setup > Payrolls opens the payroll showing them as typed, and its FPS reaches the gateway
