@@ -134,6 +134,50 @@ Public Class ImportTests
         Assert.Equal("True", Assert.Single(DC.GetEmployments(PR2.ID, Emp2.ID)).SmallEmpStatRecRate)
     End Sub
 
+    ' After a submitted payment of the year with 100.00 SAP, an imported payment records 100.00 as its
+    ' SAP to date and nothing as its SPP to date.
+    <Fact>
+    Public Sub AnImportedPaymentKeepsTheSAPToDateApartFromTheSPP()
+        Assert.True(Start())
+        Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
+        Dim PR As New SolveTo.Payroll With {.payrollName = "SAP To Date"}
+        DC.SavePayroll(PR)
+        Dim Emp As New SolveTo.Employee With {.Fore1 = "Ann", .Sur = "Smith", .NINO = "AB123456C", .TaxCode = "1257L", .PayFreq = "M1",
+                                              .BirthDate = "1980-01-02", .Gender = "F", .Line1 = "1 High St", .UKPostcode = "AB1 2CD"}
+        DC.SaveEmployee(Emp, PR.ID)
+        Dim YearStart As Date = SolveTo.GlobalProcs.GetTaxYrStartDate(Today)
+        DC.SaveEmployment(New SolveTo.Employment With {.PmtDate = Format(YearStart.AddDays(24), "yyyy-MM-dd"), .PayFreq = "M1", .MonthNo = "1", .TaxCode = "1257L",
+            .GrossPay = "2000", .TaxablePay = "2000", .SAPYTD = "100", .FPSSubmitted = True}, PR.ID, Emp.ID)
+        Dim Menu As New RTIPayroll.PayDataMenu With {.AutoSelectPayrollID = PR.ID, .Refs = New RTIPayroll.RefsCol With {.Typ = "PAY"}}
+        Menu.Show()
+        Menu.Refs.OpenDoc(Sheet(Path.Combine(Path.GetTempPath(), "payments-" & Guid.NewGuid.ToString("N") & ".xls"),
+                                {"NINO", "Name", "Tax Code", "Frequency", "Payment Date", "Basic Pay"},
+                                {"AB123456C", "Ann Smith", "1257L", "M1", YearStart.AddMonths(1).AddDays(24), "2000"}))
+        Dim Clicked As New List(Of Form)
+        Driving(Sub()
+                    Menu.EmpValidateBtn.PerformClick()
+                    Menu.EmpImportBtn.PerformClick()
+                End Sub,
+                Sub(F As Form)
+                    If Clicked.Contains(F) Then Return
+                    Clicked.Add(F)
+                    If TypeOf F Is RTIPayroll.ImportPayData Then
+                        F.BeginInvoke(New Action(AddressOf CType(F, RTIPayroll.ImportPayData).ProcBtn.PerformClick))
+                    ElseIf TypeOf F Is TalviVio.RunPayroll1 Then
+                        F.BeginInvoke(Sub()
+                                          CType(F.Controls.Find("CheckAllBtn", True)(0), Button).PerformClick()
+                                          CType(F.Controls.Find("CPaytBtn", True)(0), Button).PerformClick()
+                                          F.Close()
+                                      End Sub)
+                    Else
+                        F.Close()
+                    End If
+                End Sub)
+        Menu.Close()
+        Dim Made As SolveTo.Employment = DC.GetEmployments(PR.ID, Emp.ID).Single(Function(P) Not P.FPSSubmitted)
+        Assert.Equal({100D, 0D}, {SolveTo.GlobalProcs.CDecS(Made.FTD_SAPYTD), SolveTo.GlobalProcs.CDecS(Made.FTD_OSPPYTD)})
+    End Sub
+
     ''' <summary>
     ''' A payroll file with the sender's ID and password, imported through the Import of PRMenu's payroll
     ''' screen: Setup > Payrolls opens the payroll showing them as typed, and its FPS reaches the gateway
