@@ -53,28 +53,7 @@ Public Class ImportTests
         Menu.Refs.OpenDoc(Sheet(Path.Combine(Path.GetTempPath(), "payments-" & Guid.NewGuid.ToString("N") & ".xls"),
                                 {"NINO", "Name", "Tax Code", "Frequency", "Payment Date", "Basic Pay"},
                                 {"AB123456C", "Ann Smith", "1257L", "M1", SolveTo.GlobalProcs.GetTaxYrStartDate(Today).AddDays(24), "2000"}))
-        Dim Clicked As New List(Of Form)
-        Driving(Sub()
-                    Menu.EmpValidateBtn.PerformClick()
-                    Menu.EmpImportBtn.PerformClick()
-                End Sub,
-                Sub(F As Form)
-                    If Clicked.Contains(F) Then Return
-                    If TypeOf F Is RTIPayroll.ImportPayData Then
-                        Clicked.Add(F)
-                        F.BeginInvoke(New Action(AddressOf CType(F, RTIPayroll.ImportPayData).ProcBtn.PerformClick))
-                    ElseIf TypeOf F Is TalviVio.RunPayroll1 Then
-                        ' The pay run screen: all ticked, the payments created, closed.
-                        Clicked.Add(F)
-                        F.BeginInvoke(Sub()
-                                          CType(F.Controls.Find("CheckAllBtn", True)(0), Button).PerformClick()
-                                          CType(F.Controls.Find("CPaytBtn", True)(0), Button).PerformClick()
-                                          F.Close()
-                                      End Sub)
-                    Else
-                        F.Close()
-                    End If
-                End Sub)
+        ImportPayments(Menu)
         Menu.Close()
         Dim Pays = DC.GetEmployments(PR.ID, Emp.ID)
         Assert.Equal(2000D, CDec(Assert.Single(Pays).GrossPay))
@@ -104,29 +83,7 @@ Public Class ImportTests
                                     {"PAYE Ref", "NINO", "Name", "Tax Code", "Frequency", "Payment Date", "Basic Pay"},
                                     {"123/AB1", "AB123451C", "Ann AB1", "1257L", "M1", Paid, "2000"},
                                     {"123/AB2", "AB123452C", "Ann AB2", "1257L", "M1", Paid, "2000"}))
-            Dim Clicked As New List(Of Form)
-            Driving(Sub()
-                        Menu.EmpValidateBtn.PerformClick()
-                        Menu.EmpImportBtn.PerformClick()
-                    End Sub,
-                    Sub(F As Form)
-                        If Clicked.Contains(F) Then Return
-                        Clicked.Add(F)
-                        If TypeOf F Is RTIPayroll.ImportPayData Then
-                            F.BeginInvoke(Sub()
-                                              CType(F, RTIPayroll.ImportPayData).lvPayrolls.Items(0).Selected = True
-                                              CType(F, RTIPayroll.ImportPayData).ProcBtn.PerformClick()
-                                          End Sub)
-                        ElseIf TypeOf F Is TalviVio.RunPayroll1 Then
-                            F.BeginInvoke(Sub()
-                                              CType(F.Controls.Find("CheckAllBtn", True)(0), Button).PerformClick()
-                                              CType(F.Controls.Find("CPaytBtn", True)(0), Button).PerformClick()
-                                              F.Close()
-                                          End Sub)
-                        Else
-                            F.Close()
-                        End If
-                    End Sub)
+            ImportPayments(Menu, Sub(F) F.lvPayrolls.Items(0).Selected = True)
         Finally
             RTIPayroll.Properties.UsePAYERefFromSS = False
             Menu.Close()
@@ -153,26 +110,7 @@ Public Class ImportTests
         Menu.Refs.OpenDoc(Sheet(Path.Combine(Path.GetTempPath(), "payments-" & Guid.NewGuid.ToString("N") & ".xls"),
                                 {"NINO", "Name", "Tax Code", "Frequency", "Payment Date", "Basic Pay"},
                                 {"AB123456C", "Ann Smith", "1257L", "M1", YearStart.AddMonths(1).AddDays(24), "2000"}))
-        Dim Clicked As New List(Of Form)
-        Driving(Sub()
-                    Menu.EmpValidateBtn.PerformClick()
-                    Menu.EmpImportBtn.PerformClick()
-                End Sub,
-                Sub(F As Form)
-                    If Clicked.Contains(F) Then Return
-                    Clicked.Add(F)
-                    If TypeOf F Is RTIPayroll.ImportPayData Then
-                        F.BeginInvoke(New Action(AddressOf CType(F, RTIPayroll.ImportPayData).ProcBtn.PerformClick))
-                    ElseIf TypeOf F Is TalviVio.RunPayroll1 Then
-                        F.BeginInvoke(Sub()
-                                          CType(F.Controls.Find("CheckAllBtn", True)(0), Button).PerformClick()
-                                          CType(F.Controls.Find("CPaytBtn", True)(0), Button).PerformClick()
-                                          F.Close()
-                                      End Sub)
-                    Else
-                        F.Close()
-                    End If
-                End Sub)
+        ImportPayments(Menu)
         Menu.Close()
         Dim Made As SolveTo.Employment = DC.GetEmployments(PR.ID, Emp.ID).Single(Function(P) Not P.FPSSubmitted)
         Assert.Equal({100D, 0D}, {SolveTo.GlobalProcs.CDecS(Made.FTD_SAPYTD), SolveTo.GlobalProcs.CDecS(Made.FTD_OSPPYTD)})
@@ -212,5 +150,36 @@ Public Class ImportTests
         Dim Sent As Xml.Linq.XElement = Xml.Linq.XElement.Load(Assert.Single(Directory.GetFiles(Kept)))
         Assert.Equal("IMPSENDER", Sent.Descendants.Single(Function(X) X.Name.LocalName = "SenderID").Value)
         Directory.Delete(Kept, True)
+    End Sub
+
+    ''' <summary>
+    ''' Validates and imports the sheet open in Menu: the import screen (after Choose, if given) processes
+    ''' it, and the pay run screen ticks all its rows, creates their payments and closes.
+    ''' </summary>
+    Private Sub ImportPayments(Menu As RTIPayroll.PayDataMenu, Optional Choose As Action(Of RTIPayroll.ImportPayData) = Nothing)
+        Dim Clicked As New List(Of Form)
+        Driving(Sub()
+                    Menu.EmpValidateBtn.PerformClick()
+                    Menu.EmpImportBtn.PerformClick()
+                End Sub,
+                Sub(F As Form)
+                    If Clicked.Contains(F) Then Return
+                    If TypeOf F Is RTIPayroll.ImportPayData Then
+                        Clicked.Add(F)
+                        F.BeginInvoke(Sub()
+                                          If Choose IsNot Nothing Then Choose(CType(F, RTIPayroll.ImportPayData))
+                                          CType(F, RTIPayroll.ImportPayData).ProcBtn.PerformClick()
+                                      End Sub)
+                    ElseIf TypeOf F Is TalviVio.RunPayroll1 Then
+                        Clicked.Add(F)
+                        F.BeginInvoke(Sub()
+                                          CType(F.Controls.Find("CheckAllBtn", True)(0), Button).PerformClick()
+                                          CType(F.Controls.Find("CPaytBtn", True)(0), Button).PerformClick()
+                                          F.Close()
+                                      End Sub)
+                    Else
+                        F.Close()
+                    End If
+                End Sub)
     End Sub
 End Class
