@@ -48,7 +48,7 @@ Public Class ImportExportTests
         Try
             Dim Imp As New VELROLIXGen.cEYUImport With {.UseTaxYearEnd = 2024}
             Dim Read As Boolean = True
-            Answered(Sub() Read = Imp.ProcessSheet2013(F, False, False))
+            PayrollDb.Answered(Sub() Read = Imp.ProcessSheet2013(F, False, False))
             Assert.False(Read)
             Assert.Equal("3", Imp.Excs.Single.R)
             Assert.Contains("[Surname]", Imp.Excs.Single.Msg)

@@ -82,17 +82,6 @@ Public Class RTIPayroll
     End Sub
 End Class
 
-''' <summary>Runs Work while a timer on its thread answers the message boxes it shows, as a user closes them.</summary>
-Friend Module Answering
-    Public Sub Answered(Work As Action)
-        Using T As New Timer With {.Interval = 300}
-            AddHandler T.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(F) F.Modal).ToList.ForEach(Sub(F) F.Close())
-            T.Start()
-            Work()
-        End Using
-    End Sub
-End Module
-
 Public Class RTITests
     Private Shared Function Pick(ByVal Doc As XDocument, ByVal Sur As String, ByVal Path As String) As String
         Dim Emp As XElement = Doc.Descendants.Where(Function(X) X.Name.LocalName = "Employee").
@@ -140,7 +129,7 @@ Public Class RTITests
             Dim Moved As New List(Of String), Cleared As New List(Of String)
             Using F As FPS13 = NewFPS(P, Moved, Cleared)
                 Dim OK As Boolean
-                PayrollDb.Within(Sub() Answered(Sub() OK = F.SubmitAll()))
+                PayrollDb.Within(Sub() PayrollDb.Answered(Sub() OK = F.SubmitAll()))
                 Assert.True(OK)
                 Assert.True(F.Submitted)
                 Assert.Equal({"FPS"}, Moved.ToArray)
@@ -162,7 +151,7 @@ Public Class RTITests
             Next
             Dim Again As New cFPSImport With {.UseTaxYearEnd = 2025}
             Dim Found As Boolean = True
-            PayrollDb.Within(Sub() Answered(Sub() Found = Again.LoadPayrollFile(P.Db.Data, P.PrID)))
+            PayrollDb.Within(Sub() PayrollDb.Answered(Sub() Found = Again.LoadPayrollFile(P.Db.Data, P.PrID)))
             Assert.False(Found)
         End Using
     End Sub
@@ -174,7 +163,7 @@ Public Class RTITests
             Dim Moved As New List(Of String), Cleared As New List(Of String)
             Using F As FPS13 = NewFPS(P, Moved, Cleared)
                 Dim OK As Boolean = True
-                PayrollDb.Within(Sub() Answered(Sub() OK = F.SubmitAll()))
+                PayrollDb.Within(Sub() PayrollDb.Answered(Sub() OK = F.SubmitAll()))
                 Assert.False(OK)
                 Assert.False(F.Submitted)
                 Assert.Empty(Moved)
