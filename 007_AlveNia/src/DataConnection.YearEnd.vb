@@ -63,6 +63,9 @@ Partial Public Class DataConnection
                     NewRec.AddN("OSPPYTD", R(i).OSPPYTD, True)
                     NewRec.AddN("SAPYTD", R(i).SAPYTD, True)
                     NewRec.AddN("ASPPYTD", R(i).ASPPYTD, True)
+                    NewRec.AddN("ShPPYTD", R(i).ShPPYTD, True)
+                    NewRec.AddN("SPBPYTD", R(i).SPBPYTD, True)
+                    NewRec.AddN("SNCPYTD", R(i).SNCPYTD, True)
                     Dim P60id As Long = 0
                     If NewRec.CanExecute Then
                         yCmd = New OleDbCommand(NewRec.BuildStatements, Conn)
@@ -105,9 +108,8 @@ Partial Public Class DataConnection
     End Function
 
     ''' <summary>
-    ''' Same as the overload above, but it also passes back the new year-end ID in IDV and writes
-    ''' three more YTD columns. IDV is set right after the year-end insert, so it holds the ID even
-    ''' if a later P60 insert fails.
+    ''' Same as the overload above, but it also passes back the new year-end ID in IDV. IDV is set
+    ''' right after the year-end insert, so it holds the ID even if a later P60 insert fails.
     ''' </summary>
     Public Function CreateP60Recs(prID As Long, Dt As Date, R() As P60Rec, ByRef IDV As String) As Boolean
         Dim RetVal As Boolean = False
@@ -164,7 +166,6 @@ Partial Public Class DataConnection
                     NewRec.AddN("OSPPYTD", R(i).OSPPYTD, True)
                     NewRec.AddN("SAPYTD", R(i).SAPYTD, True)
                     NewRec.AddN("ASPPYTD", R(i).ASPPYTD, True)
-                    ' These three columns are written only by this overload.
                     NewRec.AddN("ShPPYTD", R(i).ShPPYTD, True)
                     NewRec.AddN("SPBPYTD", R(i).SPBPYTD, True)
                     NewRec.AddN("SNCPYTD", R(i).SNCPYTD, True)
@@ -279,6 +280,7 @@ Partial Public Class DataConnection
                 NewRec.AddB("Week1", R.Week1, True)
                 NewRec.AddB("Month1", R.Month1, True)
                 NewRec.AddN("StudentLoanDeductions", R.StudentLoanDeductions, True)
+                NewRec.AddN("PGLoan", R.PGLoanDeductions, True)
 
                 NewRec.AddN("SSPYTD", R.SSPYTD, True)
                 NewRec.AddN("SMPYTD", R.SMPYTD, True)
@@ -286,6 +288,8 @@ Partial Public Class DataConnection
                 NewRec.AddN("SAPYTD", R.SAPYTD, True)
                 NewRec.AddN("ASPPYTD", R.ASPPYTD, True)
                 NewRec.AddN("ShPPYTD", R.ShPPYTD, True)
+                NewRec.AddN("SPBPYTD", R.SPBPYTD, True)
+                NewRec.AddN("SNCPYTD", R.SNCPYTD, True)
                 Dim P60id As Long = 0
                 If NewRec.CanExecute Then
                     Dim yCmd As New OleDbCommand(NewRec.BuildStatements, Conn)

@@ -45,6 +45,22 @@ Public Class YearEndTests
         End Using
     End Sub
 
+    ' Year end: a P60 added to a year end keeps the employee's postgraduate loan deductions.
+    <Fact>
+    Public Sub AP60KeepsItsPostgraduateLoan()
+        Using Db As New PayrollDb
+            Dim PrID As Long = Db.NewPayroll("Year end")
+            Dim Saved As P60Rec = Nothing
+            PayrollDb.Within(Sub()
+                                 Dim YeID As Long = Db.Data.CreateYEarEnd(PrID, #4/5/2027#)
+                                 Assert.True(Db.Data.SaveNewP60Rec(New P60Rec With {.EmployeeID = "1", .PGLoanDeductions = "120"}, YeID))
+                                 ' The first P60 in a new database has ID 1.
+                                 Saved = Db.Data.GetP60Rec(PrID, #4/5/2027#, 1)
+                             End Sub)
+            Assert.Equal(120.0, Val(Saved.PGLoanDeductions))
+        End Using
+    End Sub
+
     ' Year end: an archive step that cannot be written reaches the year end, which then stops.
     <Fact>
     Public Sub AFailedEmployeeArchiveReachesTheYearEnd()
