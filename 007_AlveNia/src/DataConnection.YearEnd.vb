@@ -81,9 +81,9 @@ Partial Public Class DataConnection
                         For j As Integer = 0 To R(i).NICount - 1
                             Dim ValRec As New SQLBuilder
                             ValRec.TableName = "P60NILandV"
-                            NewRec.IDName = "P60NILnVID"
-                            NewRec.IDValue = CStr(0)
-                            NewRec.IsInsert = True
+                            ValRec.IDName = "P60NILnVID"
+                            ValRec.IDValue = CStr(0)
+                            ValRec.IsInsert = True
                             ValRec.Add("P60ID", CStr(P60id), True)
                             ValRec.Add("NILetter", R(i).NILs(j).NILetter, True)
                             ValRec.AddN("LEL", R(i).NILs(j).LEL, True)
@@ -182,9 +182,9 @@ Partial Public Class DataConnection
                         For j As Integer = 0 To R(i).NICount - 1
                             Dim ValRec As New SQLBuilder
                             ValRec.TableName = "P60NILandV"
-                            NewRec.IDName = "P60NILnVID"
-                            NewRec.IDValue = CStr(0)
-                            NewRec.IsInsert = True
+                            ValRec.IDName = "P60NILnVID"
+                            ValRec.IDValue = CStr(0)
+                            ValRec.IsInsert = True
                             ValRec.Add("P60ID", CStr(P60id), True)
                             ValRec.Add("NILetter", R(i).NILs(j).NILetter, True)
                             ValRec.AddN("LEL", R(i).NILs(j).LEL, True)
@@ -302,9 +302,9 @@ Partial Public Class DataConnection
                     For j As Integer = 0 To R.NICount - 1
                         Dim ValRec As New SQLBuilder
                         ValRec.TableName = "P60NILandV"
-                        NewRec.IDName = "P60NILnVID"
-                        NewRec.IDValue = CStr(0)
-                        NewRec.IsInsert = True
+                        ValRec.IDName = "P60NILnVID"
+                        ValRec.IDValue = CStr(0)
+                        ValRec.IsInsert = True
                         ValRec.Add("P60ID", CStr(P60id), True)
                         ValRec.Add("NILetter", R.NILs(j).NILetter, True)
                         ValRec.AddN("LEL", R.NILs(j).LEL, True)
