@@ -456,7 +456,7 @@ Partial Public Class DataConnection
                 .ID = CDecI(GetText(reader0, "schRecID"))
                 .Date = CDateS(GetText(reader0, "StartDate"))
                 .Amount = CDecS(GetText(reader0, "Amount"), 2)
-                .Linked = LinkedToPayt(Conn0, .ID)
+                .Linked = LinkedToPayt(Conn1, .ID)
                 .IsPaid = SToB(GetText(reader0, "IsPaid"))
               End With
               resCnt += 1
