@@ -348,7 +348,7 @@ Partial Public Class DataConnection
             .ASPP = CDecS(GetText(reader, "ASPPYTD"))
             .SAP = CDecS(GetText(reader, "SAPYTD"))
             .ShPP = CDecS(GetText(reader, "ShPPYTD"))
-            .SPBP = CDecS(GetText(reader, "SPBPYRD"))
+            .SPBP = CDecS(GetText(reader, "SPBPYTD"))
             .SNCP = CDecS(GetText(reader, "SNCPYTD"))
           End With
           ' The paymentID is joined to an empty string first, so a DBNull becomes text before it

@@ -30,6 +30,24 @@ Public Class StatutoryTests
     End Sub
 
     ''' <summary>
+    ''' The statutory pay of a payroll's payments in a period includes parental bereavement pay.
+    ''' </summary>
+    <Fact>
+    Public Sub StatutoryPayAmountsHoldParentalBereavementPay()
+        Using Db As New PayrollDb
+            Dim PrID As Long = Db.NewPayroll("Main")
+            Dim EmpID As Long = Db.NewEmployee(PrID, "Smith")
+            Dim Pay As New Employment With {.PmtDate = "2024-05-31", .PayFreq = "M1", .SPBPYTD = "150"}
+            Dim Amts() As StatPaytsAmt = Nothing
+            PayrollDb.Within(Sub()
+                                 Db.Data.SaveEmployment(Pay, PrID, EmpID)
+                                 Amts = Db.Data.GetStatPaytAmount(PrID, #5/1/2024#, #5/31/2024#)
+                             End Sub)
+            Assert.Equal(150D, Amts.Single().SPBP)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' An SSP record saved again, unchanged, keeps its schedule days under the IDs that payments
     ''' link to.
     ''' </summary>
