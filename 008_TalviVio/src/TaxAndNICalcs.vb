@@ -1452,7 +1452,7 @@ Public Class TaxAndNICalcs
                     NICalc.NICalcs(Dt, tmpNICalcUse, NILetter, "Annually", LEL3, LELtoST3, LELtoPT3, UEL3, PTtoFUST3, FUSTtoUEL3, OverUEL3, EmrConts3, EmeConts3, 0, True, ST3, STtoLEL3)
                 Else
                     tmpNICalcUse = tmpNICalcUse + Datacon.GrossPlusCurrToDate(pr, pe, pp, DateAppt, curPayIf, V(iv).Letter)
-                    NICalc.NICalcs(Dt, tmpNICalcUse, V(iv).Letter, "Annually", LEL3, LtrLELtoST, LELtoPT3, UEL3, PTtoFUST3, FUSTtoUEL3, OverUEL3, EmrConts3, EmeConts3, -1, ST3, STtoLEL3, 0)
+                    NICalc.NICalcs(Dt, tmpNICalcUse, V(iv).Letter, "Annually", LEL3, LtrLELtoST, LELtoPT3, UEL3, PTtoFUST3, FUSTtoUEL3, OverUEL3, EmrConts3, EmeConts3, 0, True, ST3, STtoLEL3)
                     ' For later records, LELtoST is rebuilt as LELtoPT less the letter's own
                     ' figure.
                     LELtoST3 = LELtoPT3 - LtrLELtoST
