@@ -70,11 +70,13 @@ Public Class TaxAndNICalcs
         StudentLoan = 0
         EmpPenConts = 0
         Dim RV() As NILettersV = Nothing
-        ' TermPayt is left out and PayNotSubjectToNic added in. This value, not GrossPay, is what
-        ' CalcAE and CalcTax receive as their gross, and both subtract PayNotSubjectToNic again,
-        ' which cancels the addition. Example: GrossPay 2000, PayNotSubjectToNic 100 and TermPayt
-        ' 0 give 2100, and CalcTax starts its taxable pay from 2000.
-        Dim GrossForTax As Decimal = GrossPay + PayNotSubjectToNic - TermPayt
+        ' TermPayt up to 30000 is left out and PayNotSubjectToNic added in, as the pay run's
+        ' wizard does; CalcTax takes the part above 30000 off the NI gross itself. This value, not
+        ' GrossPay, is what CalcAE and CalcTax receive as their gross, and both subtract
+        ' PayNotSubjectToNic again, which cancels the addition. Example: GrossPay 2000,
+        ' PayNotSubjectToNic 100 and TermPayt 0 give 2100, and CalcTax starts its taxable pay from
+        ' 2000.
+        Dim GrossForTax As Decimal = GrossPay + PayNotSubjectToNic - Math.Min(TermPayt, 30000D)
         ' The same eight statutory payments are summed again in CalcTax; both lists must stay in
         ' step.
         Dim NCoveredByPay As Decimal = SSP + SMP + OSPP + SAP + ASPP + ShPP + SPBP + SNCP
