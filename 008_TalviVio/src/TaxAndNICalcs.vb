@@ -1460,7 +1460,7 @@ Public Class TaxAndNICalcs
                     LELtoST3 = LELtoPT3 - LtrLELtoST
                 End If
 
-                V(iv).GrossForNI = curPay
+                V(iv).GrossForNI = curPayIf
                 V(iv).LEL = LEL3 - LEL2
                 V(iv).LELtoST = LELtoST3 - LELtoST2
                 V(iv).LELtoPT = LELtoPT3 - LELtoPT2
