@@ -555,10 +555,10 @@ Public Class cRunPayroll
                         AERes1, AERes2, AERes3, AERes4, AERes5, AERes6, Emp.AEStat, 0, Emp.AETaxRelief, 0)
                     Dim AEEmpC As Decimal = 0
                     Dim AERel As Decimal = 0
-                    ' The third CalcAE result is used in one of two ways. With AETaxRelief set it
-                    ' goes in as the employee contribution; otherwise it goes in as relief. The
+                    ' The third CalcAE result is used in one of two ways. With AETaxRelief "NETPAY"
+                    ' it goes in as the employee contribution; otherwise it goes in as relief. The
                     ' other one is zero.
-                    If SToB(Emp.AETaxRelief) Then
+                    If UCase(Emp.AETaxRelief) = "NETPAY" Then
                         AEEmpC = CDecS(AERes3)
                     Else
                         AERel = CDecS(AERes3)
@@ -1760,7 +1760,7 @@ Public Class cRunPayroll
                        AERes1, AERes2, AERes3, AERes4, AERes5, AERes6, Emp.AEStat, 0, PR.EMEPensionTaxReliefBasis, 0)
                 Dim AEEmpC As Decimal = 0
                 Dim AERel As Decimal = 0
-                If SToB(Emp.AETaxRelief) Then
+                If UCase(PR.EMEPensionTaxReliefBasis) = "NETPAY" Then
                     AEEmpC = CDecS(AERes3)
                 Else
                     AERel = CDecS(AERes3)

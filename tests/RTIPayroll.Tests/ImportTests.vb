@@ -116,6 +116,29 @@ Public Class ImportTests
         Assert.Equal({100D, 0D}, {SolveTo.GlobalProcs.CDecS(Made.FTD_SAPYTD), SolveTo.GlobalProcs.CDecS(Made.FTD_OSPPYTD)})
     End Sub
 
+    ' A payment imported with a fixed employee pension of 100.00 on the net pay arrangement, for an
+    ' employee with no pension settings of their own: the 100.00 is paid out of pay before tax, not
+    ' recorded as a contribution not paid.
+    <Fact>
+    Public Sub AnImportedNetPayPensionIsPaidBeforeTax()
+        Assert.True(Start())
+        Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
+        Dim PR As New SolveTo.Payroll With {.payrollName = "Net Pay Pension"}
+        DC.SavePayroll(PR)
+        Dim Emp As New SolveTo.Employee With {.Fore1 = "Ann", .Sur = "Smith", .NINO = "AB123456C", .TaxCode = "1257L", .PayFreq = "M1",
+                                              .BirthDate = "1980-01-02", .Gender = "F", .Line1 = "1 High St", .UKPostcode = "AB1 2CD"}
+        DC.SaveEmployee(Emp, PR.ID)
+        Dim Menu As New RTIPayroll.PayDataMenu With {.AutoSelectPayrollID = PR.ID, .Refs = New RTIPayroll.RefsCol With {.Typ = "PAY"}}
+        Menu.Show()
+        Menu.Refs.OpenDoc(Sheet(Path.Combine(Path.GetTempPath(), "payments-" & Guid.NewGuid.ToString("N") & ".xls"),
+                                {"NINO", "Name", "Tax Code", "Frequency", "Payment Date", "Basic Pay", "EME Pension Calc Basis", "EME Pension Amount", "EME Pension Tax Relief Basis"},
+                                {"AB123456C", "Ann Smith", "1257L", "M1", SolveTo.GlobalProcs.GetTaxYrStartDate(Today).AddDays(24), "2000", "FI", "100", "NETPAY"}))
+        ImportPayments(Menu)
+        Menu.Close()
+        Dim Made As SolveTo.Employment = Assert.Single(DC.GetEmployments(PR.ID, Emp.ID))
+        Assert.Equal({100D, 0D}, {SolveTo.GlobalProcs.CDecS(Made.EmpeeContribnsPaid), SolveTo.GlobalProcs.CDecS(Made.EmpeeContribnsNotPaid)})
+    End Sub
+
     ''' <summary>
     ''' A payroll file with the sender's ID and password, imported through the Import of PRMenu's payroll
     ''' screen: Setup > Payrolls opens the payroll showing them as typed, and its FPS reaches the gateway
