@@ -1142,9 +1142,11 @@ Public Class cRunPayroll
     ''' frequency and its Tag on subitem 2 becomes False.
     ''' </summary>
     Private Function LoadPayment(frm As RunPayroll1, pe As Long, pp As Long, itm As ListViewItem) As Boolean
-        LPS.Invoke(m_prID, pe, pp)
-        Dim E As Employee = DataCon.GetEmployee(m_prID, pe)
-        Dim PY As Employment = DataCon.GetEmployment(m_prID, pe, pp)
+        Dim PprID As Int64 = m_prID
+        If UseSSRef Then PprID = CDecL(m_Rows(CDecI(itm.SubItems(3).Tag)).PRID)
+        LPS.Invoke(PprID, pe, pp)
+        Dim E As Employee = DataCon.GetEmployee(PprID, pe)
+        Dim PY As Employment = DataCon.GetEmployment(PprID, pe, pp)
         Dim PPList As New PayPerLUList2
         If PY.ID > 0 Then
             itm.SubItems(4).Text = PPList.Lookup(PY.PayFreq)
@@ -1182,10 +1184,12 @@ Public Class cRunPayroll
     ''' exists, the row shows it and subitem 2's Tag becomes True.
     ''' </summary>
     Private Function AddPayment(frm As RunPayroll1, pe As Long, itm As ListViewItem) As Boolean
-        Dim ppid As Long = APS(m_prID, pe)
+        Dim PprID As Int64 = m_prID
+        If UseSSRef Then PprID = CDecL(m_Rows(CDecI(itm.SubItems(3).Tag)).PRID)
+        Dim ppid As Long = APS(PprID, pe)
         If ppid > 0 Then
-            Dim E As Employee = DataCon.GetEmployee(m_prID, pe)
-            Dim PY As Employment = DataCon.GetEmployment(m_prID, pe, ppid)
+            Dim E As Employee = DataCon.GetEmployee(PprID, pe)
+            Dim PY As Employment = DataCon.GetEmployment(PprID, pe, ppid)
             Dim PPList As New PayPerLUList2
             If PY.ID > 0 Then
                 itm.SubItems(4).Text = PPList.Lookup(PY.PayFreq)
@@ -1224,9 +1228,11 @@ Public Class cRunPayroll
     ''' the fallback uses the employee's regular taxable and non-taxable amounts.
     ''' </summary>
     Private Function LoadPayment(frm As PenRunPayroll1, pe As Long, pp As Long, itm As ListViewItem) As Boolean
-        LPS.Invoke(m_prID, pe, pp)
-        Dim E As Employee = DataCon.GetEmployee(m_prID, pe)
-        Dim PY As Employment = DataCon.GetEmployment(m_prID, pe, pp)
+        Dim PprID As Int64 = m_prID
+        If UseSSRef Then PprID = CDecL(m_Rows(CDecI(itm.SubItems(3).Tag)).PRID)
+        LPS.Invoke(PprID, pe, pp)
+        Dim E As Employee = DataCon.GetEmployee(PprID, pe)
+        Dim PY As Employment = DataCon.GetEmployment(PprID, pe, pp)
         Dim PPList As New PayPerLUList2
         If PY.ID > 0 Then
             itm.SubItems(4).Text = PPList.Lookup(PY.PayFreq)
@@ -1253,10 +1259,12 @@ Public Class cRunPayroll
     ''' Pension version of AddPayment, with the same column layout as the pension LoadPayment.
     ''' </summary>
     Private Function AddPayment(frm As PenRunPayroll1, pe As Long, itm As ListViewItem) As Boolean
-        Dim ppid As Long = APS(m_prID, pe)
+        Dim PprID As Int64 = m_prID
+        If UseSSRef Then PprID = CDecL(m_Rows(CDecI(itm.SubItems(3).Tag)).PRID)
+        Dim ppid As Long = APS(PprID, pe)
         If ppid > 0 Then
-            Dim E As Employee = DataCon.GetEmployee(m_prID, pe)
-            Dim PY As Employment = DataCon.GetEmployment(m_prID, pe, ppid)
+            Dim E As Employee = DataCon.GetEmployee(PprID, pe)
+            Dim PY As Employment = DataCon.GetEmployment(PprID, pe, ppid)
             Dim PPList As New PayPerLUList2
             If PY.ID > 0 Then
                 itm.SubItems(4).Text = PPList.Lookup(PY.PayFreq)

@@ -139,6 +139,69 @@ Public Class ImportTests
         Assert.Equal({100D, 0D}, {SolveTo.GlobalProcs.CDecS(Made.EmpeeContribnsPaid), SolveTo.GlobalProcs.CDecS(Made.EmpeeContribnsNotPaid)})
     End Sub
 
+    ' Rows naming their own payroll by PAYE ref, the first payroll chosen: a payment entered from the
+    ' pay run screen for the second row's employee takes the second payroll's small employer
+    ' recovery rate.
+    <Fact>
+    Public Sub APaymentEnteredInAPayRunByPAYERefTakesTheRowsOwnPayroll()
+        Assert.True(Start())
+        Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
+        Dim YearStart As Date = SolveTo.GlobalProcs.GetTaxYrStartDate(Today)
+        Dim YearEnd As String = Format(YearStart.AddYears(1).AddDays(-1), "yyyy-MM-dd")
+        Dim PR1 As New SolveTo.Payroll With {.payrollName = "Entry One", .HMRCOfficeNo = "321", .HMRCOfficeRef = "CD1", .CurrTaxYrEndDate = YearEnd}
+        Dim PR2 As New SolveTo.Payroll With {.payrollName = "Entry Two", .HMRCOfficeNo = "321", .HMRCOfficeRef = "CD2", .CurrTaxYrEndDate = YearEnd, .SmallEmpStatRecRate = "True"}
+        DC.SavePayroll(PR1) : DC.SavePayroll(PR2)
+        Dim Emp2 As SolveTo.Employee = Nothing
+        For Each P In {PR1, PR2}
+            Emp2 = New SolveTo.Employee With {.Fore1 = "Ann", .Sur = P.HMRCOfficeRef, .NINO = "AB12346" & P.HMRCOfficeRef.Last & "C", .TaxCode = "1257L", .PayFreq = "M1",
+                                              .BirthDate = "1980-01-02", .Gender = "F", .Line1 = "1 High St", .UKPostcode = "AB1 2CD"}
+            DC.SaveEmployee(Emp2, P.ID)
+        Next
+        Dim Menu As New RTIPayroll.PayDataMenu With {.AutoSelectPayrollID = PR1.ID, .Refs = New RTIPayroll.RefsCol With {.Typ = "PAY"}}
+        RTIPayroll.Properties.UsePAYERefFromSS = True
+        Try
+            Menu.Show()
+            Menu.Refs.OpenDoc(Sheet(Path.Combine(Path.GetTempPath(), "payments-" & Guid.NewGuid.ToString("N") & ".xls"),
+                                    {"PAYE Ref", "NINO", "Name", "Tax Code", "Frequency", "Payment Date", "Basic Pay"},
+                                    {"321/CD1", "AB123461C", "Ann CD1", "1257L", "M1", YearStart.AddDays(24), "2000"},
+                                    {"321/CD2", "AB123462C", "Ann CD2", "1257L", "M1", YearStart.AddDays(24), "2000"}))
+            ' The import screen takes the first payroll; the pay run screen enters a payment for the
+            ' second row's employee (today, 2,000.00), shows it and is closed.
+            Dim Clicked As New List(Of Form)
+            Driving(Sub()
+                        Menu.EmpValidateBtn.PerformClick()
+                        Menu.EmpImportBtn.PerformClick()
+                    End Sub,
+                    Sub(F As Form)
+                        If F IsNot Application.OpenForms.Cast(Of Form).Last(Function(X) X.Modal) Then Return
+                        If Clicked.Contains(F) OrElse TypeOf F Is RTIPayroll.PayDetails Then
+                            F.Close()
+                        ElseIf TypeOf F Is RTIPayroll.ImportPayData Then
+                            Dim I As RTIPayroll.ImportPayData = F
+                            I.lvPayrolls.Items(0).Selected = True
+                            I.BeginInvoke(New Action(AddressOf I.ProcBtn.PerformClick))
+                        ElseIf TypeOf F Is TalviVio.RunPayroll1 Then
+                            Dim Rows As ListView = F.Controls.Find("lvEmp", True)(0)
+                            Rows.Items.Cast(Of ListViewItem).Single(Function(R) CStr(R.Tag) = CStr(Emp2.ID)).Selected = True
+                            F.BeginInvoke(New Action(AddressOf CType(F.Controls.Find("EPPBtn", True)(0), Button).PerformClick))
+                        ElseIf TypeOf F Is RTIPayroll.WizPayDets1 Then
+                            Dim W As RTIPayroll.WizPayDets1 = F
+                            W.paymentDate.Text = Format(Today, "dd/MM/yyyy")
+                            W.BasicPay.Text = "2000.00"
+                            W.GrossPay.Text = "2000.00"
+                            W.BeginInvoke(New Action(AddressOf W.ContinueBtn.PerformClick))
+                        Else
+                            F.Close()
+                        End If
+                        Clicked.Add(F)
+                    End Sub)
+        Finally
+            RTIPayroll.Properties.UsePAYERefFromSS = False
+            Menu.Close()
+        End Try
+        Assert.True(SolveTo.GlobalProcs.SToB(Assert.Single(DC.GetEmployments(PR2.ID, Emp2.ID)).SmallEmpStatRecRate))
+    End Sub
+
     ''' <summary>
     ''' A payroll file with the sender's ID and password, imported through the Import of PRMenu's payroll
     ''' screen: Setup > Payrolls opens the payroll showing them as typed, and its FPS reaches the gateway
