@@ -113,8 +113,8 @@ Public Class cRunPayroll
 
     ''' <summary>
     ''' Checks run in a fixed order and only the first failure is reported. The order is: no row
-    ''' selected, blank date, date before TYSD, date after TYED, then per-row payment checks. Both
-    ''' date bounds are inclusive. The per-row exceptions are shown in frmPRExc.
+    ''' selected, blank or invalid date, date before TYSD, date after TYED, then per-row payment
+    ''' checks. Both date bounds are inclusive. The per-row exceptions are shown in frmPRExc.
     ''' </summary>
     Public Function ValidateRunPayroll1(frm As Form) As Boolean
         Dim ctrl As Boolean = False
@@ -140,7 +140,7 @@ Public Class cRunPayroll
         PayExcStrb.AppendFormat("Please enter a valid [Payment Date] that is between {0} and {1}.", Format(TYSD, "d MMMM yyyy"), Format(TYED, "d MMMM yyyy"))
         If lv.CheckedItems.Count = 0 Then
             MsgBox("Please make sure that at least 1 " & EmpText & " has been selected.", vbExclamation + vbOKOnly, "   Run Payroll")
-        ElseIf txtDate.Text = "" Then
+        ElseIf Not IsDate(txtDate.Text) Then
             MsgBox(PayExcStrb.ToString, vbExclamation + vbOKOnly)
             txtDate.Focus()
         ElseIf CDate(txtDate.Text) < TYSD Then
