@@ -106,11 +106,13 @@ Public Class ShPPCalc
 
     Private Sub DtCalcDates1_TextChanged(sender As Object, e As EventArgs) Handles BabyDueDate.TextChanged
         CalcDates()
+        ShowHideLabel(True)
         SaveRecord()
     End Sub
 
     Private Sub DtCalcDates2_TextChanged(sender As Object, e As EventArgs) Handles BabyBornDate.TextChanged
         CalcDates()
+        ShowHideLabel(True)
         CalcDates2()
         SaveRecord()
     End Sub
@@ -132,6 +134,7 @@ Public Class ShPPCalc
     Private Sub opt2_CheckedChanged(sender As Object, e As EventArgs) Handles optCalcShPPForBirth.CheckedChanged, optCalcShPPForAdoption.CheckedChanged
         setOptions()
         CalcDates()
+        ShowHideLabel(True)
         SaveRecord()
     End Sub
 

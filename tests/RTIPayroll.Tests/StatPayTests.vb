@@ -138,4 +138,29 @@ Public Class StatPayTests
             F.Close()
         End Using
     End Sub
+
+    ''' <summary>
+    ''' An employee who started on 01/06/2024 has worked 26 weeks by the qualifying week of a baby
+    ''' due 10/06/2025 but not by that of one due 10/01/2025: moving the due date to the earlier one
+    ''' answers the conditions No and disables Calculate.
+    ''' </summary>
+    <Fact>
+    Public Sub ShPPDueDateMovedBeforeTwentySixWeeksOfEmploymentIsNotEntitled()
+        Assert.True(Start())
+        Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
+        Dim PR As New SolveTo.Payroll With {.payrollName = "ShPP Due"}
+        DC.SavePayroll(PR)
+        Dim Emp As New SolveTo.Employee With {.Fore1 = "Lee", .Sur = "Fox", .NINO = "AB123460C", .TaxCode = "1257L", .PayFreq = "M1", .StartDate = "2024-06-01"}
+        DC.SaveEmployee(Emp, PR.ID)
+        Using F As New RTIPayroll.ShPPCalc
+            F.LoadData(PR.ID, Emp.ID)
+            F.optCalcShPPForBirth.Checked = True
+            F.BabyDueDate.Text = "10/06/2025"
+            F.ShPPEntCondMet.Yes = True
+            Assert.True(F.CalcShPPBtn.Enabled)
+            F.BabyDueDate.Text = "10/01/2025"
+            Assert.True(F.ShPPEntCondMet.No)
+            Assert.False(F.CalcShPPBtn.Enabled)
+        End Using
+    End Sub
 End Class
