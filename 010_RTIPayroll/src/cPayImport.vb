@@ -31,6 +31,8 @@ Public Class cPayImport
     Private SC As Integer
     Private Keys As Collection
     Private UsePR As Boolean
+    ' The file's line number of each record GetData keeps, which Validation reports.
+    Private LNos() As Integer
     Public PayrollIDLookup As Dictionary(Of String, String)
 
     ''' <summary>
@@ -377,8 +379,8 @@ L0:
             Call GetData(CSVFile, R, RC, Except, EC, NR, Del, IncHdr, IsCSV)
 
             Call Me.IncPB()
-            ' Not IncHdr is passed as IsXML. With a heading row, the first record is reported as
-            ' row 2; without one, as row 1.
+            ' Each record is reported by its line in the file, so with a heading row the first
+            ' line of data is row 2.
             Call Me.Validation(R, RC, Except, EC, Not IncHdr)
 
             If EC > 0 Then
@@ -474,6 +476,7 @@ L0:
                 Lbl.Refresh()
                 ReDim Preserve R(RC)
                 R(RC) = Lst
+                ReDim Preserve LNos(RC) : LNos(RC) = LNo
                 RC = RC + 1
                 Call IncPB()
             Else : Call IncPB(2)
@@ -491,7 +494,7 @@ L0:
         Dim I As Long
 
         For I = 0 To RC - 1
-            Call Validate(R(I), I + IIf(IsXML, 1, 2), E, EC)
+            Call Validate(R(I), LNos(I), E, EC)
             Lbl.Text = "Validation: Import Payment Details: Record - " & I + 1
             Lbl.Refresh()
             Call IncPB()

@@ -202,6 +202,33 @@ Public Class ImportTests
         Assert.True(SolveTo.GlobalProcs.SToB(Assert.Single(DC.GetEmployments(PR2.ID, Emp2.ID)).SmallEmpStatRecRate))
     End Sub
 
+    ' A blank row between the headings and a payment with a faulty NI number: the validation reports
+    ' the payment's own row, 3.
+    <Fact>
+    Public Sub APaymentImportReportsTheFaultyRowPastABlankOne()
+        Assert.True(Start())
+        Dim DC As AlveNia.DataConnection = RTIPayroll.My.MyProject.Application.DataCon
+        Dim PR As New SolveTo.Payroll With {.payrollName = "Blank Row"}
+        DC.SavePayroll(PR)
+        Dim Menu As New RTIPayroll.PayDataMenu With {.AutoSelectPayrollID = PR.ID, .Refs = New RTIPayroll.RefsCol With {.Typ = "PAY"}}
+        Menu.Show()
+        Menu.Refs.OpenDoc(Sheet(Path.Combine(Path.GetTempPath(), "payments-" & Guid.NewGuid.ToString("N") & ".xls"),
+                                {"NINO", "Name", "Tax Code", "Frequency", "Payment Date", "Basic Pay"}, {},
+                                {"AB12", "Ann Smith", "1257L", "M1", SolveTo.GlobalProcs.GetTaxYrStartDate(Today).AddDays(24), "2000"}))
+        Dim Faults As New List(Of String)
+        Driving(Sub() Menu.EmpValidateBtn.PerformClick(),
+                Sub(F As Form)
+                    If TypeOf F Is RTIPayroll.frmExc Then
+                        For Each I As ListViewItem In CType(F, RTIPayroll.frmExc).lvExcs.Items
+                            Faults.Add(I.Text & ": " & I.SubItems(1).Text)
+                        Next
+                    End If
+                    F.Close()
+                End Sub)
+        Menu.Close()
+        Assert.Equal({"3: Invalid [NI Number] field."}, Faults)
+    End Sub
+
     ''' <summary>
     ''' A payroll file with the sender's ID and password, imported through the Import of PRMenu's payroll
     ''' screen: Setup > Payrolls opens the payroll showing them as typed, and its FPS reaches the gateway
