@@ -100,6 +100,8 @@ Public Class cEmpImport
     Public Rows() As EmpRows = Nothing
     Public RC As Long
     Private UsePR As Boolean
+    ' The file's line number of each record GetData keeps, which Validation reports.
+    Private LNos() As Integer
     Public PayrollIDLookup As Dictionary(Of String, String)
 #End Region
     Public CSV_Delimeter As String
@@ -449,8 +451,6 @@ L0:
             If UsePAYERefFromSS Then
                 Con = My.Application.DataCon.Opencon
             End If
-            ' Not ImpIH is passed as IsXML, which only selects the row-number offset in
-            ' Validation.
             Validation(R, RC, E, EC, Not ImpIH, Con)
             If Con IsNot Nothing Then
                 Con.Close()
@@ -561,6 +561,7 @@ L0:
                 ' R grows by one element per kept row, so RC ends as the number of records.
                 ReDim Preserve R(RC)
                 R(RC) = E1
+                ReDim Preserve LNos(RC) : LNos(RC) = I
                 RC = RC + 1
 
                 IncPB()
@@ -585,22 +586,15 @@ L0:
 #End Region
 #Region "Data Validation"
     Public Sub Validation(ByVal R() As EmpRows, ByVal RC As Long, ByRef E() As VELROLIXBase.Exceptions, ByRef EC As Integer, ByVal IsXML As Boolean, ByVal Con As AlveNia.DataConnection.ConnectionObj)
-        Dim O As Integer
-        ' This offset turns a record index into the row number shown to the user. With a header
-        ' line the first record is reported as 2, without one as 1. The index counts only rows
-        ' kept by ValidRow, so skipped rows are not counted.
-        If IsXML Then
-            O = 1
-        Else
-            O = 2
-        End If
+        ' Each record is reported by its line in the file, so with a header line the first line of
+        ' data is row 2, and rows that ValidRow skips still count.
         Dim I As Long
         For I = 0 To RC - 1
             With R(I)
                 ' Arrays are references even when passed ByVal, and R(I) goes ByRef to Validate.
                 ' So the MatchToID set there lands in the same array that ProcessSheet later
                 ' stores in Rows.
-                Validate(R(I), I + O, E, EC, Con)
+                Validate(R(I), LNos(I), E, EC, Con)
             End With
             Lbl.Text = "Validation: Import Employee Details: Record - " & (I + 1)
             Lbl.Refresh()

@@ -22,11 +22,12 @@ Public Class ImportTests
                          End If
                          F.Close()
                      End Sub
-        ' The second employee has no surname: the validation reports row 3 and nothing is imported.
-        Dim File As String = Sheet(Path.Combine(Path.GetTempPath(), "import-" & Guid.NewGuid.ToString("N") & ".xls"), Hdr, Good, New Object() {"AB123457C", "Mr", "Bob", "", "2 High Street", "Leeds", "M", "1257L", "M1", "A", New Date(1980, 5, 1), "C"})
+        ' The second employee, past a blank row, has no surname: the validation reports row 4 and
+        ' nothing is imported.
+        Dim File As String = Sheet(Path.Combine(Path.GetTempPath(), "import-" & Guid.NewGuid.ToString("N") & ".xls"), Hdr, Good, {}, New Object() {"AB123457C", "Mr", "Bob", "", "2 High Street", "Leeds", "M", "1257L", "M1", "A", New Date(1980, 5, 1), "C"})
         Menu.Refs.OpenDoc(File)
         Driving(Sub() Menu.EmpValidateBtn.PerformClick(), Answer)
-        Assert.Equal({"3: Invalid [Surname] field."}, Faults)
+        Assert.Equal({"4: Invalid [Surname] field."}, Faults)
         ' With the faulty row taken out of the sheet, it validates and the import saves one employee.
         Menu.Refs.OpenDoc(Sheet(File, Hdr, Good))
         Driving(Sub()
