@@ -1137,13 +1137,21 @@ Public Class cRunPayroll
     End Function
 
     ''' <summary>
+    ''' The payroll of the row's employee: the row's own when each row names its payroll by PAYE
+    ''' ref, else the payroll the pay run was opened for.
+    ''' </summary>
+    Private Function RowPayrollID(itm As ListViewItem) As Int64
+        If UseSSRef Then Return CDecL(m_Rows(CDecI(itm.SubItems(3).Tag)).PRID)
+        Return m_prID
+    End Function
+
+    ''' <summary>
     ''' Shows the payment screen through LPS, then refreshes the row from storage. If the payment no
     ''' longer exists (ID not positive), the row falls back to the employee's regular pay and
     ''' frequency and its Tag on subitem 2 becomes False.
     ''' </summary>
     Private Function LoadPayment(frm As RunPayroll1, pe As Long, pp As Long, itm As ListViewItem) As Boolean
-        Dim PprID As Int64 = m_prID
-        If UseSSRef Then PprID = CDecL(m_Rows(CDecI(itm.SubItems(3).Tag)).PRID)
+        Dim PprID As Int64 = RowPayrollID(itm)
         LPS.Invoke(PprID, pe, pp)
         Dim E As Employee = DataCon.GetEmployee(PprID, pe)
         Dim PY As Employment = DataCon.GetEmployment(PprID, pe, pp)
@@ -1184,8 +1192,7 @@ Public Class cRunPayroll
     ''' exists, the row shows it and subitem 2's Tag becomes True.
     ''' </summary>
     Private Function AddPayment(frm As RunPayroll1, pe As Long, itm As ListViewItem) As Boolean
-        Dim PprID As Int64 = m_prID
-        If UseSSRef Then PprID = CDecL(m_Rows(CDecI(itm.SubItems(3).Tag)).PRID)
+        Dim PprID As Int64 = RowPayrollID(itm)
         Dim ppid As Long = APS(PprID, pe)
         If ppid > 0 Then
             Dim E As Employee = DataCon.GetEmployee(PprID, pe)
@@ -1228,8 +1235,7 @@ Public Class cRunPayroll
     ''' the fallback uses the employee's regular taxable and non-taxable amounts.
     ''' </summary>
     Private Function LoadPayment(frm As PenRunPayroll1, pe As Long, pp As Long, itm As ListViewItem) As Boolean
-        Dim PprID As Int64 = m_prID
-        If UseSSRef Then PprID = CDecL(m_Rows(CDecI(itm.SubItems(3).Tag)).PRID)
+        Dim PprID As Int64 = RowPayrollID(itm)
         LPS.Invoke(PprID, pe, pp)
         Dim E As Employee = DataCon.GetEmployee(PprID, pe)
         Dim PY As Employment = DataCon.GetEmployment(PprID, pe, pp)
@@ -1259,8 +1265,7 @@ Public Class cRunPayroll
     ''' Pension version of AddPayment, with the same column layout as the pension LoadPayment.
     ''' </summary>
     Private Function AddPayment(frm As PenRunPayroll1, pe As Long, itm As ListViewItem) As Boolean
-        Dim PprID As Int64 = m_prID
-        If UseSSRef Then PprID = CDecL(m_Rows(CDecI(itm.SubItems(3).Tag)).PRID)
+        Dim PprID As Int64 = RowPayrollID(itm)
         Dim ppid As Long = APS(PprID, pe)
         If ppid > 0 Then
             Dim E As Employee = DataCon.GetEmployee(PprID, pe)
