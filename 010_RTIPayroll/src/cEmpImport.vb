@@ -451,7 +451,7 @@ L0:
             If UsePAYERefFromSS Then
                 Con = My.Application.DataCon.Opencon
             End If
-            Validation(R, RC, E, EC, Not ImpIH, Con)
+            Validation(R, RC, E, EC, Con)
             If Con IsNot Nothing Then
                 Con.Close()
             End If
@@ -585,7 +585,7 @@ L0:
     End Sub
 #End Region
 #Region "Data Validation"
-    Public Sub Validation(ByVal R() As EmpRows, ByVal RC As Long, ByRef E() As VELROLIXBase.Exceptions, ByRef EC As Integer, ByVal IsXML As Boolean, ByVal Con As AlveNia.DataConnection.ConnectionObj)
+    Public Sub Validation(ByVal R() As EmpRows, ByVal RC As Long, ByRef E() As VELROLIXBase.Exceptions, ByRef EC As Integer, ByVal Con As AlveNia.DataConnection.ConnectionObj)
         ' Each record is reported by its line in the file, so with a header line the first line of
         ' data is row 2, and rows that ValidRow skips still count.
         Dim I As Long

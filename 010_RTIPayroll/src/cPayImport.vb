@@ -381,7 +381,7 @@ L0:
             Call Me.IncPB()
             ' Each record is reported by its line in the file, so with a heading row the first
             ' line of data is row 2.
-            Call Me.Validation(R, RC, Except, EC, Not IncHdr)
+            Call Me.Validation(R, RC, Except, EC)
 
             If EC > 0 Then
                 frmExc.Text = "   Import Payment Details Exceptions"
@@ -490,7 +490,7 @@ L0:
         End Try
     End Sub
 
-    Public Sub Validation(R() As TalviVio.PayRows, RC As Long, ByRef E() As VELROLIXBase.Exceptions, ByRef EC As Integer, IsXML As Boolean)
+    Public Sub Validation(R() As TalviVio.PayRows, RC As Long, ByRef E() As VELROLIXBase.Exceptions, ByRef EC As Integer)
         Dim I As Long
 
         For I = 0 To RC - 1
